@@ -1,0 +1,14 @@
+using System;
+
+namespace DevExpress.Xpo {
+	[Serializable]
+	public enum BinaryOperatorType { 
+		Equal,
+		NotEqual,
+		Greater,
+		Less,
+		LessOrEqual,
+		GreaterOrEqual,
+		Like
+	}
+}

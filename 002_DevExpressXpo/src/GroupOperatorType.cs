@@ -1,0 +1,11 @@
+using System;
+
+namespace DevExpress.Xpo {
+
+	[Serializable]
+	public enum GroupOperatorType {
+		And,
+		Or
+	}
+
+}

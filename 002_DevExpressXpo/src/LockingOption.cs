@@ -1,0 +1,6 @@
+namespace DevExpress.Xpo {
+	/// <summary>
+	/// None is 0, the default.
+	/// </summary>
+	public enum LockingOption { None, Optimistic }
+}

@@ -1,0 +1,6 @@
+namespace DevExpress.Xpo {
+	/// <summary>
+	/// ParentTable is 0, the default.
+	/// </summary>
+	public enum MapInheritanceType { ParentTable, OwnTable }
+}

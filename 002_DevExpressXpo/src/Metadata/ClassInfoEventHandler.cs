@@ -1,0 +1,6 @@
+namespace DevExpress.Xpo.Metadata {
+	/// <summary>
+	/// Callback receiving class metadata.
+	/// </summary>
+	public delegate void ClassInfoEventHandler(XPClassInfo classInfo);
+}

@@ -1,0 +1,6 @@
+namespace DevExpress.Xpo {
+	/// <summary>
+	/// Ascending is 0, the default.
+	/// </summary>
+	public enum SortingDirection { Ascending, Descending }
+}

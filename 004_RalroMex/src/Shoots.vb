@@ -1,0 +1,71 @@
+Public Module Shoots
+
+    ''' <summary>
+    ''' Adds a folder entry to both the control's Items and the group's links and returns it, or
+    ''' Nothing after an error. The caption comes from sFullName, not sName.
+    ''' </summary>
+    Public Function ItemCreateFast(ByRef cBar As DevExpress.XtraNavBar.NavBarControl, ByVal gGroup As DevExpress.XtraNavBar.NavBarGroup, ByVal sName As String, ByVal sFullName As String, ByVal iIcon As Integer) As DevExpress.XtraNavBar.NavBarItem
+        On Error GoTo werr
+        Dim iLink As DevExpress.XtraNavBar.NavLinkCollection
+
+        Dim fFolder As dpFolder
+        Dim fPath As String
+        Dim fElement As DevExpress.XtraNavBar.NavBarItem
+
+        iLink = gGroup.ItemLinks
+        fFolder = New dpFolder
+        fPath = New String(sFullName)
+
+        fFolder.fName = sName
+        fFolder.sPathName = fPath
+        fElement = New DevExpress.XtraNavBar.NavBarItem
+        fElement.Caption = System.IO.Path.GetFileNameWithoutExtension(fPath)
+        fElement.SmallImageIndex = iIcon
+        ' The key is the count before adding, so the Tag below matches it. For example, with 3
+        ' entries the key is 3, the count becomes 4, and Tag is 3. This holds only while the keys
+        ' run from 0 to Count-1.
+        fMain.folderCache.Add(fMain.folderCache.Count, fFolder)
+        fElement.Tag = fMain.folderCache.Count - 1
+        cBar.Items.Add(fElement)
+        gGroup.ItemLinks.Add(fElement)
+
+        tracePrint("Have added link to collection")
+        Return fElement
+        Exit Function
+' Any error is reported through dpError and the function returns Nothing.
+werr:
+        dpError("Creating new Item")
+    End Function
+
+    ''' <summary>
+    ''' Same as ItemCreateFast, but the name and path come from the DirectoryInfo.
+    ''' GetFileNameWithoutExtension trims dotted folder names, so "Trip.final" shows as "Trip".
+    ''' </summary>
+    Public Function ItemCreate(ByRef cBar As DevExpress.XtraNavBar.NavBarControl, ByVal gGroup As DevExpress.XtraNavBar.NavBarGroup, ByRef fFolder As System.IO.DirectoryInfo, ByRef iIcon As Integer) As DevExpress.XtraNavBar.NavBarItem
+        On Error GoTo werr
+        Dim iLink As DevExpress.XtraNavBar.NavLinkCollection
+
+        Dim sName As dpFolder
+        Dim fPath As String
+        Dim fElement As DevExpress.XtraNavBar.NavBarItem
+
+        iLink = gGroup.ItemLinks
+        sName = New dpFolder
+        fPath = New String(fFolder.FullName)
+
+        sName.fName = fFolder.Name
+        sName.sPathName = fPath
+        fElement = New DevExpress.XtraNavBar.NavBarItem
+        fElement.Caption = System.IO.Path.GetFileNameWithoutExtension(fPath)
+        fElement.SmallImageIndex = iIcon
+        fMain.folderCache.Add(fMain.folderCache.Count, sName)
+        fElement.Tag = fMain.folderCache.Count - 1
+        cBar.Items.Add(fElement)
+        gGroup.ItemLinks.Add(fElement)
+
+        Return fElement
+        Exit Function
+werr:
+        dpError("Creating new Item")
+    End Function
+End Module

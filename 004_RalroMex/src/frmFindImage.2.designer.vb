@@ -1,0 +1,4 @@
+Partial Class frmFindImage
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,56 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents btnRecreateThumbnail As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents subTools As DevExpress.XtraBars.BarSubItem
+    Friend WithEvents btnToolsAutoRenameimages As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnToolsDeliveryMemo As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnToolsTravelReturn As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnCatalogOfflineMediaforArchiving As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnToolsOptions As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnToolsClearPreviewCache As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents subWebSites As DevExpress.XtraBars.BarSubItem
+    Friend WithEvents btnRalroMexProductPage As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnRalroMexSupportResources As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnTorsaBex As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnZalbeZaLLC As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnCardinalPhoto As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnNikonUSATechSupportSite As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnwwwnikondigitalorg As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents subWindow As DevExpress.XtraBars.BarSubItem
+    Friend WithEvents btnWindowReset As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents subHelp As DevExpress.XtraBars.BarSubItem
+    Friend WithEvents btnHelpContents As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnHelpReadMe As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnIHAVELOSTIMAGESONMYCARD As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnBirdFilingGuidelines As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnHelpMammals As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents LeftStatus As DevExpress.XtraBars.BarStaticItem
+    Friend WithEvents StatusCenter As DevExpress.XtraBars.BarStaticItem
+    Friend WithEvents StatusRight As DevExpress.XtraBars.BarStaticItem
+    Friend WithEvents btnLoadCard As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnDelete As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents BarDockControl1 As DevExpress.XtraBars.BarDockControl
+    Friend WithEvents BarDockControl2 As DevExpress.XtraBars.BarDockControl
+    Friend WithEvents BarDockControl3 As DevExpress.XtraBars.BarDockControl
+    Friend WithEvents BarDockControl4 As DevExpress.XtraBars.BarDockControl
+    Friend WithEvents ImageList1 As System.Windows.Forms.ImageList
+    Friend WithEvents Sep1 As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents Sep2 As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnLexarMedia As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnHelpIndex As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnHelpSearch As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents Sep3 As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnCascade1 As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnTileHorizontal1 As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnTileVertical1 As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnArrangeIcons1 As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnHelpAbout As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents cmdDeleteProject As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents subProjectMenu As DevExpress.XtraBars.BarSubItem
+    Friend WithEvents ImageList2 As System.Windows.Forms.ImageList
+    Friend WithEvents cDockInfo As DevExpress.XtraBars.BarDockWindow
+    Friend WithEvents cDockFileCabinet As DevExpress.XtraBars.BarDockWindow
+    Friend WithEvents cDockLightTable As DevExpress.XtraBars.BarDockWindow
+    Friend WithEvents cDockProjects As DevExpress.XtraBars.BarDockWindow
+End Class
