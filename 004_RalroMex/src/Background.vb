@@ -95,7 +95,7 @@ Module Background
         ' The setting is read only until the first call gets past this point; after that the
         ' thread stays enabled whatever the setting says.
         If Not bRunning Then
-            If GetSetting(DP.dpLicense.AppName, "Performance", "Thread-LightTableDisplay", "True") = "False" Then
+            If GetSetting(DP.dpLicense_Renamed.AppName, "Performance", "Thread-LightTableDisplay", "True") = "False" Then
                 Exit Sub
             End If
         End If
@@ -171,7 +171,7 @@ Module Background
     Sub backgroundCreatePreviewThread(ByRef sFolderName As String, ByVal bDisplay As Boolean, ByVal iCell As Integer, ByVal iGeneration As Integer)
         sBackgroundImageFolder = sFolderName
         If cFolders Is Nothing Then
-            If GetSetting(DP.dpLicense.AppName, "Performance", "Thread-PreviewGeneration", "True") = "False" Then
+            If GetSetting(DP.dpLicense_Renamed.AppName, "Performance", "Thread-PreviewGeneration", "True") = "False" Then
                 Exit Sub
             End If
             cFolders = New ArrayList
@@ -225,7 +225,7 @@ Module Background
         End Try
     End Sub
     Sub backgroundCreateCacheThread(ByRef sImageName As String)
-        If GetSetting(DP.dpLicense.AppName, "Performance", "Thread-Cache", "True") = "False" Then
+        If GetSetting(DP.dpLicense_Renamed.AppName, "Performance", "Thread-Cache", "True") = "False" Then
             Exit Sub
         End If
 
@@ -260,8 +260,8 @@ Module Background
             once = True
             ' A transform is built only when both profiles exist and differ; with InitializedOK =
             ' 0 the bitmaps are shown uncorrected.
-            If System.IO.File.Exists(DP.dpSettings.sICC_WORKING) AndAlso System.IO.File.Exists(DP.dpSettings.sICC_MONITOR) AndAlso DP.dpSettings.sICC_WORKING <> DP.dpSettings.sICC_MONITOR Then
-                InitializedOK = exifCtrl.SetColorTransform(DPEXIFLib.DP_COLORSPACE.dp_colorspace_rgb24, DP.dpSettings.sICC_WORKING, Nothing, DP.dpSettings.sICC_MONITOR)
+            If System.IO.File.Exists(DP.dpSettings_Renamed.sICC_WORKING) AndAlso System.IO.File.Exists(DP.dpSettings_Renamed.sICC_MONITOR) AndAlso DP.dpSettings_Renamed.sICC_WORKING <> DP.dpSettings_Renamed.sICC_MONITOR Then
+                InitializedOK = exifCtrl.SetColorTransform(DPEXIFLib.DP_COLORSPACE.dp_colorspace_rgb24, DP.dpSettings_Renamed.sICC_WORKING, Nothing, DP.dpSettings_Renamed.sICC_MONITOR)
             Else
                 InitializedOK = 0
             End If
@@ -346,7 +346,7 @@ Module Background
                             iBitmap = dpImaging.HBitmap(PaintDCWorkspace)
 
                             If iBitmap <> 0 Then
-                                If (tmpImage.CanCorrect AndAlso DP.dpSettings.sColorCorrect <> "Off") And System.IO.File.Exists(DP.dpSettings.sICC_MONITOR) Then
+                                If (tmpImage.CanCorrect AndAlso DP.dpSettings_Renamed.sColorCorrect <> "Off") And System.IO.File.Exists(DP.dpSettings_Renamed.sICC_MONITOR) Then
                                     If InitializedOK <> 0 Then
                                         iColorCorrectBitmap = exifCtrl.ConvertColor(iBitmap, "", "", "")
                                     Else
@@ -910,7 +910,7 @@ Module Background
 
     Sub backgroundCreateLoadImageThread(ByRef sSetname As String, ByVal sImageName As String)
         Static bJustChecking As Boolean
-        If GetSetting(DP.dpLicense.AppName, "Performance", "Thread-LoadSlides", "True") = "False" Then
+        If GetSetting(DP.dpLicense_Renamed.AppName, "Performance", "Thread-LoadSlides", "True") = "False" Then
             Exit Sub
         End If
         Try
@@ -1138,7 +1138,7 @@ Keep_Looping:
     Sub backgroundCreateCatalogThread(ByRef sFolderName As String, ByVal bForce As Boolean, ByVal bRecursive As Boolean)
         dpLog("About to catalog: " & sFolderName & " with Force: " & bForce.ToString, " and Recurse: " & bRecursive.ToString, True)
         If cCatalogFolders Is Nothing Then
-            If GetSetting(DP.dpLicense.AppName, "Performance", "Thread-Catalog", "True") = "False" Then
+            If GetSetting(DP.dpLicense_Renamed.AppName, "Performance", "Thread-Catalog", "True") = "False" Then
                 Exit Sub
             End If
             cCatalogFolders = New ArrayList
@@ -1200,7 +1200,7 @@ Keep_Looping:
         End If
         ' The thumbnail-while-cataloging setting is read once when the thread starts. A change
         ' takes effect only for a new catalog thread.
-        Dim bGeneratePreview As Boolean = CBool(GetSetting(DP.dpLicense.AppName, "Settings", "thumbnail_when_cataloging", "false"))
+        Dim bGeneratePreview As Boolean = CBool(GetSetting(DP.dpLicense_Renamed.AppName, "Settings", "thumbnail_when_cataloging", "false"))
         While True
             Try
                 Dim curitem As imageInfo

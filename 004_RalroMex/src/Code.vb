@@ -260,6 +260,7 @@ Partial Public Module exifCode
         Friend Seconds As New eRational ' EXIF Tag 7 
     End Class
 
+#If False Then ' BiasArray is built from its Structure in exifcode.5.vb
     Public Class BiasArray
         Friend RBias As Single
         Friend GBias As Single
@@ -276,6 +277,7 @@ Partial Public Module exifCode
             OBias = 1
         End Sub
     End Class
+#End If
 
     Public Class ColorBalanceArray
         Friend VOne As Single      'red

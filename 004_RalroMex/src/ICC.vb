@@ -326,7 +326,7 @@ READ_ERR:
     ''' when a camera RAW profile file was chosen, and 0 when correction is off or no output profile
     ''' file exists. The input and proof fields are always reset first.
     ''' </summary>
-    Public Function iccGetProfiles(ByRef useProfiles As imgCode.imgDisplayInfo, ByRef eStruct As imageDB.ImageMetaData, _
+    Friend Function iccGetProfiles(ByRef useProfiles As imgCode.imgDisplayInfo, ByRef eStruct As imageDB.ImageMetaData, _
                 ByRef eImageFileType As imgCode.imageFileType) As Short
 
         Dim sPrinterProfile As String
@@ -516,7 +516,7 @@ READ_ERR:
     ''' Applies the profiles in useProfiles to the EXIF control and mirrors them in
     ''' currentTransform. Any case without two existing profile files clears the transform instead.
     ''' </summary>
-    Public Function iccSetCorrectionTransform(ByRef ctlEXIF As DPEXIFLib.DPEXIFCtrl, ByRef useProfiles As imgCode.imgDisplayInfo, _
+    Friend Function iccSetCorrectionTransform(ByRef ctlEXIF As DPEXIFLib.DPEXIFCtrl, ByRef useProfiles As imgCode.imgDisplayInfo, _
                         ByRef eImageFileType As imgCode.imageFileType) As Boolean
 
         On Error GoTo TRANSFORM_ERR

@@ -52,12 +52,12 @@ Module cardCode
         End Try
     End Function
     Public Function oldCardMoveImages(ByRef sFrom As String, ByRef sTo As String) As System.Int16
-        Dim oShellDirectory As Shell32.Folder
-        Dim oShellDriveFiles As Shell32.Folder
+        Dim oShellDirectory As System.IO.DirectoryInfo
+        Dim oShellDriveFiles As System.IO.DirectoryInfo
 
         oShellDirectory = New System.IO.DirectoryInfo(sFrom)
         oShellDriveFiles = New System.IO.DirectoryInfo(sTo)
-        For Each oFile As System.IO.FileInfo In oShellDirectory.Files
+        For Each oFile As System.IO.FileInfo In oShellDirectory.GetFiles()
             Debug.WriteLine("moving " & oFile.Name & " to " & sTo)
             ' The separator is added here, so sTo should not end with a backslash.
             oFile.MoveTo(sTo & "\" & oFile.Name)

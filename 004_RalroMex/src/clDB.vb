@@ -412,8 +412,8 @@ Public Class clDB
                             Dim useraction As MsgBoxResult
                             ' When the shoot or submission root is online, a missing folder under
                             ' it is removed without asking.
-                            If (Directory.Exists(dpSettings.sShootDir) AndAlso ThisFolder.StartsWith(LCase(dpSettings.sShootDir))) _
-                            OrElse (Directory.Exists(dpSettings.sSubmissionDir) AndAlso ThisFolder.StartsWith(LCase(dpSettings.sSubmissionDir))) Then
+                            If (Directory.Exists(dpSettings_Renamed.sShootDir) AndAlso ThisFolder.StartsWith(LCase(dpSettings_Renamed.sShootDir))) _
+                            OrElse (Directory.Exists(dpSettings_Renamed.sSubmissionDir) AndAlso ThisFolder.StartsWith(LCase(dpSettings_Renamed.sSubmissionDir))) Then
                                 useraction = vbYes ' If the folder doesn't exist but our Ingest & Submit dirs are online, it needs to be removed.
                             Else
                                 useraction = MsgBox("The folder: " & ThisFolder & " is not accessible. If it has been deleted, RalroMex can remove all catalog entries for images within it. Would you like to do that? (Note that if the folder is just offline or temporarily unavailable you should say no.", MsgBoxStyle.YesNoCancel)
@@ -747,7 +747,7 @@ Public Class clDB
     'generate dynamic paths
     Private Function dbFolder() As String
         ' Called by every path function, so the folder is created on demand.
-        Dim sDir As String = dpSettings.sWorkingDir & "\Catalogs\"
+        Dim sDir As String = dpSettings_Renamed.sWorkingDir & "\Catalogs\"
         Try
             If Not Directory.Exists(sDir) Then Directory.CreateDirectory(sDir)
         Catch ex As Exception

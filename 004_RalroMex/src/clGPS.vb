@@ -42,7 +42,7 @@ Public Class clGPS
         With objOpenDialog
             .Title = "Locate GPS Track Log to Import"
             .Multiselect = False
-            .InitialDirectory = dpSettings.sWorkingDir
+            .InitialDirectory = dpSettings_Renamed.sWorkingDir
             .Filter = "GPS track logs (*.txt)|*.txt"
             .ShowDialog()
         End With

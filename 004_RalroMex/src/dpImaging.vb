@@ -635,7 +635,7 @@ Public Class dpImaging
     Return False
   End Function
 
-  Public Shared Function IsImageFile(ByRef sPathName As String) As imgCode.eImageType
+  Friend Shared Function IsImageFile(ByRef sPathName As String) As imgCode.eImageType
     ' An empty path and any extension not listed are both treated as ignored files.
     If sPathName = "" Then Return imgCode.eImageType.dp_ignore
     Dim ext As String = dpExt(sPathName)

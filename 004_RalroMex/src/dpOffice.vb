@@ -73,7 +73,7 @@ Public Module dpOffice
                 oNewPara.Range.Bold = 1
                 oNewPara.Range.Font.Size = 16
                 oNewPara.Range.ParagraphFormat.Alignment = Word.WdParagraphAlignment.wdAlignParagraphCenter
-                oNewPara.Range.InsertBefore(dpLicense.UserName & " Stock File List")
+                oNewPara.Range.InsertBefore(dpLicense_Renamed.UserName & " Stock File List")
             End If
 
             If bIndent Then

@@ -489,7 +489,7 @@ Public Class dpWorkspace
         ' later unsupported model, -15 ProcessNEF failed, -10 exception, 0 success through a
         ' preview or raw processing. The Finally below closes and frees the control on every
         ' path inside the Try.
-        Dim dp As DPEXIFLib.DPEXIFCtrl = New DPEXIFLib.DPEXIFCtrl
+        Dim dpExif As DPEXIFLib.DPEXIFCtrl = New DPEXIFLib.DPEXIFCtrl
         Dim loadok As Integer
         Dim lResult As Integer
         Dim blResult As Boolean
@@ -526,7 +526,7 @@ Public Class dpWorkspace
 
 
             'Open the raw (nef) file
-            loadok = dpMeta.Open(dp, tmpimage.sFullPath)
+            loadok = dpMeta.Open(dpExif, tmpimage.sFullPath)
 
 
             If loadok = 0 Then
@@ -539,7 +539,7 @@ Public Class dpWorkspace
             tmpimage.GetWhiteBalance(eStruct, lRED, lGREEN, lBLUE, lTINT)
 
             'Set NEF Color Matrix - From the registry
-            dp.SetNEFColorMapVBString(dpRaw.NEFD1.ToString, 2048)
+            dpExif.SetNEFColorMapVBString(dpRaw.NEFD1.ToString, 2048)
 
 
             'Try to return a TURBO first
@@ -667,7 +667,7 @@ Public Class dpWorkspace
 
                     End Select
 
-                    lResult = Me.GetNEF(dp, eStruct, NEFMax, lRED, lGREEN, lBLUE, eMode, imageProfiles)
+                    lResult = Me.GetNEF(dpExif, eStruct, NEFMax, lRED, lGREEN, lBLUE, eMode, imageProfiles)
                     If lResult = 0 Then
                         Return -198 'NEF read error
                     End If
@@ -708,7 +708,7 @@ Public Class dpWorkspace
 
                     End Select
 
-                    lResult = Me.GetNEF(dp, eStruct, NEFMax, lRED, lGREEN, lBLUE, eMode, imageProfiles)
+                    lResult = Me.GetNEF(dpExif, eStruct, NEFMax, lRED, lGREEN, lBLUE, eMode, imageProfiles)
                     If lResult = 0 Then
                         Return -198 'NEF read error
                     End If
@@ -747,7 +747,7 @@ Public Class dpWorkspace
 
                     End Select
 
-                    lResult = Me.GetNEF(dp, eStruct, NEFMax, lRED, lGREEN, lBLUE, eMode, imageProfiles)
+                    lResult = Me.GetNEF(dpExif, eStruct, NEFMax, lRED, lGREEN, lBLUE, eMode, imageProfiles)
                     If lResult = 0 Then
                         Return -198 'NEF read error
                     End If
@@ -782,7 +782,7 @@ Public Class dpWorkspace
 
                     End Select
 
-                    lResult = Me.GetNEF(dp, eStruct, NEFMax, lRED, lGREEN, lBLUE, eMode, imageProfiles)
+                    lResult = Me.GetNEF(dpExif, eStruct, NEFMax, lRED, lGREEN, lBLUE, eMode, imageProfiles)
                     If lResult = 0 Then
                         Return -198 'NEF read error
                     End If
@@ -814,7 +814,7 @@ Public Class dpWorkspace
 
                     bNoDemosaic = False
 
-                    lResult = Me.GetNEF(dp, eStruct, NEFMax, lRED, lGREEN, lBLUE, eMode, imageProfiles)
+                    lResult = Me.GetNEF(dpExif, eStruct, NEFMax, lRED, lGREEN, lBLUE, eMode, imageProfiles)
                     If lResult = 0 Then
                         Return -198 'NEF read error
                     End If
@@ -824,7 +824,7 @@ Public Class dpWorkspace
                 ' eMode at its default and imageProfiles as passed in.
                 Case "CANON EOS-1D", "CANON EOS-1D MARK II", "CANON EOS-1DS", "CANON EOS 20D"  'Preliminary, may be more no need to block
 
-                    lResult = Me.GetNEF(dp, eStruct, NEFMax, lRED, lGREEN, lBLUE, eMode, imageProfiles)
+                    lResult = Me.GetNEF(dpExif, eStruct, NEFMax, lRED, lGREEN, lBLUE, eMode, imageProfiles)
                     If lResult = 0 Then
                         Return -198 'NEF read error
                     End If
@@ -882,9 +882,9 @@ Public Class dpWorkspace
         Finally
             ' This runs on every path inside the Try, including the early turbo returns, so
             ' the COM control is closed and freed once per call.
-            If Not dp Is Nothing Then
-                dp.Close()
-                Call winCode.FreeCOM(dp)
+            If Not dpExif Is Nothing Then
+                dpExif.Close()
+                Call winCode.FreeCOM(dpExif)
             End If
         End Try
 

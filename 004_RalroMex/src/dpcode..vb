@@ -944,7 +944,7 @@ L0:
     ''' The log opens on first use in the working folder, or the startup folder if that doesn't
     ''' exist. StreamWriter truncates any existing dpevent.log.
     ''' </summary>
-    Public Sub dpLog(ByVal sKey As String, ByVal sValue As String, Optional ByVal bForce As Boolean = False)
+    Public Sub dpLog(ByVal sKey As String, Optional ByVal sValue As String = "", Optional ByVal bForce As Boolean = False)
         Try
             If ckLogActive = False Then
                 If Directory.Exists(dpSettings_Renamed.sWorkingDir) Then
@@ -1169,10 +1169,10 @@ done:
             ' Handshake with the licensing control: a date-derived value is masked with the
             ' constant, and the reply, once unmasked, must equal year minus month minus day. On
             ' 2003-03-31 it sends 2037 masked and expects 1969. A mismatch ends the process.
-            iCheck1 = (Year(Today) + Month(Today) + Day(Today)) Xor &HA7BC3421
+            iCheck1 = (Year(Today) + Month(Today) + DateAndTime.Day(Today)) Xor &HA7BC3421
             iCheck2 = cDPL.Initialize(iCheck1)
             itemp = (iCheck2 Xor &HA7BC3421)
-            If itemp <> (Year(Today) - Month(Today) - Day(Today)) Then
+            If itemp <> (Year(Today) - Month(Today) - DateAndTime.Day(Today)) Then
                 MessageBox.Show("The licensing control for " & dpLicense_Renamed.AppName & " has been tampered with. Exiting", "Error", _
                                 MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End

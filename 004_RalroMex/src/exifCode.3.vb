@@ -361,7 +361,7 @@ ErrHand:
     End Sub
 
 
-    Private Function ExifPrint(ByRef sPrint As String, ByRef iFlags As Short) As Short
+    Private Function ExifPrint(ByRef sPrint As String, Optional ByRef iFlags As Short = 0) As Short
 
     End Function
 

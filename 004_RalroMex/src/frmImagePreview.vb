@@ -404,7 +404,7 @@ Friend Class frmImagePreview
     End Sub
 	Friend Sub SetTimer(ByRef bOn As Boolean)
 		Dim tmpInterval As Short
-		tmpInterval = VB.Int(VB.Val(GetSetting(DP.dpLicense_Renamed.AppName, "Settings", "SlideshowTimerAdvance", "10")))
+		tmpInterval = VB.Int(VB.Val(GetSetting(DP.dpLicense_Renamed.AppName, "Settings", "SlideShowTimerAdvance", "10")))
 		If bOn Then
 			'turning on the timer to auto display a series of images
             VB.MsgBox("Turning auto-display timer on. Interval is " & Str(tmpInterval) & " seconds per image.")
@@ -587,7 +587,7 @@ Friend Class frmImagePreview
         rotate = rotate + 1
 
         Dim iCount As Int16
-        Dim nextImage As clImage
+        Dim nextImg As clImage
         Dim strFile As String
 
         If lCurImage < previewCollection.Count - 1 Then
@@ -598,8 +598,8 @@ Friend Class frmImagePreview
                 tCurrentImage = previewCollection.GetByIndex(lCurImage)
 
                 If previewCollection.Count > lCurImage + 1 Then
-                    nextImage = previewCollection.Item(previewCollection.GetKey(lCurImage + 1))
-                Else : nextImage = Nothing
+                    nextImg = previewCollection.Item(previewCollection.GetKey(lCurImage + 1))
+                Else : nextImg = Nothing
                 End If
                 lCurImageIndex = tCurrentImage.lIndex
                 previewDisplayImage(tCurrentImage, ctlImageViewer)

@@ -656,9 +656,9 @@ Partial Class frmMain
 
     ' 3.15
     Private Sub btnReportEvents_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnReportEvents.ItemClick
-        Dim rptEvents As rptEventList
+        Dim rptEvents As rptEventDetail
 
-        rptEvents = New rptEventList
+        rptEvents = New rptEventDetail
 
         Try
             Dim Events As New XPCollection(GetType(RalroMex.imageDB.DPEvent))

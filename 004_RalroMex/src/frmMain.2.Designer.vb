@@ -14,7 +14,7 @@ Partial Class frmMain
     Friend WithEvents btnRalroMexSupportResources As DevExpress.XtraBars.BarLargeButtonItem
     Friend WithEvents btnTorsaBex As DevExpress.XtraBars.BarLargeButtonItem
     Friend WithEvents btnZalbeZaLLC As DevExpress.XtraBars.BarLargeButtonItem
-    Friend WithEvents btnCardinalPhoto As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnObviDex As DevExpress.XtraBars.BarLargeButtonItem
     Friend WithEvents btnNikonUSATechSupportSite As DevExpress.XtraBars.BarLargeButtonItem
     Friend WithEvents btnwwwnikondigitalorg As DevExpress.XtraBars.BarLargeButtonItem
     Friend WithEvents subWindow As DevExpress.XtraBars.BarSubItem

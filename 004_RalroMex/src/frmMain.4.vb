@@ -399,7 +399,7 @@ Partial Public Class frmMain
         Me.subWebSites.Caption = "&Web Sites"
         Me.subWebSites.CategoryGuid = New System.Guid("e8d13d66-449c-419a-94aa-9b986e2d0eec")
         Me.subWebSites.Id = 108
-        Me.subWebSites.LinksPersistInfo.AddRange(New DevExpress.XtraBars.LinkPersistInfo() {New DevExpress.XtraBars.LinkPersistInfo(Me.btnRalroMexProductPage), New DevExpress.XtraBars.LinkPersistInfo(Me.btnRalroMexSupportResources), New DevExpress.XtraBars.LinkPersistInfo(Me.btnWildlifeResearchPhotography, True), New DevExpress.XtraBars.LinkPersistInfo(Me.btnZalbeZaLLC), New DevExpress.XtraBars.LinkPersistInfo(Me.btnCardinalPhoto), New DevExpress.XtraBars.LinkPersistInfo(Me.btnNikonUSATechSupportSite), New DevExpress.XtraBars.LinkPersistInfo(Me.btnwwwnikondigitalorg, True)})
+        Me.subWebSites.LinksPersistInfo.AddRange(New DevExpress.XtraBars.LinkPersistInfo() {New DevExpress.XtraBars.LinkPersistInfo(Me.btnRalroMexProductPage), New DevExpress.XtraBars.LinkPersistInfo(Me.btnRalroMexSupportResources), New DevExpress.XtraBars.LinkPersistInfo(Me.btnTorsaBex, True), New DevExpress.XtraBars.LinkPersistInfo(Me.btnZalbeZaLLC), New DevExpress.XtraBars.LinkPersistInfo(Me.btnObviDex), New DevExpress.XtraBars.LinkPersistInfo(Me.btnNikonUSATechSupportSite), New DevExpress.XtraBars.LinkPersistInfo(Me.btnwwwnikondigitalorg, True)})
         Me.subWebSites.Name = "subWebSites"
         Me.btnRalroMexProductPage.Caption = "RalroMex Product Page"
         Me.btnRalroMexProductPage.CategoryGuid = New System.Guid("9a6ef3e5-e363-4d38-98f2-953e1f83f73e")
@@ -411,22 +411,22 @@ Partial Public Class frmMain
         Me.btnRalroMexSupportResources.Id = 110
         Me.btnRalroMexSupportResources.Name = "btnRalroMexSupportResources"
         Me.btnRalroMexSupportResources.Tag = "http://www.softwarevendor.example/support2/"
-        Me.btnWildlifeResearchPhotography.Caption = "Nature Imaging Studio"
-        Me.btnWildlifeResearchPhotography.CategoryGuid = New System.Guid("9a6ef3e5-e363-4d38-98f2-953e1f83f73e")
-        Me.btnWildlifeResearchPhotography.Glyph = CType(resources.GetObject("btnWildlifeResearchPhotography.Glyph"), System.Drawing.Image)
-        Me.btnWildlifeResearchPhotography.Id = 111
-        Me.btnWildlifeResearchPhotography.Name = "btnWildlifeResearchPhotography"
-        Me.btnWildlifeResearchPhotography.Tag = "http://www.naturestudio.example"
+        Me.btnTorsaBex.Caption = "Nature Imaging Studio"
+        Me.btnTorsaBex.CategoryGuid = New System.Guid("9a6ef3e5-e363-4d38-98f2-953e1f83f73e")
+        Me.btnTorsaBex.Glyph = CType(resources.GetObject("btnWildlifeResearchPhotography.Glyph"), System.Drawing.Image)
+        Me.btnTorsaBex.Id = 111
+        Me.btnTorsaBex.Name = "btnWildlifeResearchPhotography"
+        Me.btnTorsaBex.Tag = "http://www.naturestudio.example"
         Me.btnZalbeZaLLC.Caption = "Example Camera Co"
         Me.btnZalbeZaLLC.CategoryGuid = New System.Guid("9a6ef3e5-e363-4d38-98f2-953e1f83f73e")
         Me.btnZalbeZaLLC.Id = 112
         Me.btnZalbeZaLLC.Name = "btnZalbeZaLLC"
         Me.btnZalbeZaLLC.Tag = "http://www.softwarevendor.example"
-        Me.btnCardinalPhoto.Caption = "Partner Studio"
-        Me.btnCardinalPhoto.CategoryGuid = New System.Guid("9a6ef3e5-e363-4d38-98f2-953e1f83f73e")
-        Me.btnCardinalPhoto.Id = 113
-        Me.btnCardinalPhoto.Name = "btnCardinalPhoto"
-        Me.btnCardinalPhoto.Tag = "http://www.partnerstudio.example"
+        Me.btnObviDex.Caption = "Partner Studio"
+        Me.btnObviDex.CategoryGuid = New System.Guid("9a6ef3e5-e363-4d38-98f2-953e1f83f73e")
+        Me.btnObviDex.Id = 113
+        Me.btnObviDex.Name = "btnCardinalPhoto"
+        Me.btnObviDex.Tag = "http://www.partnerstudio.example"
         Me.btnNikonUSATechSupportSite.Caption = "Nikon USA Tech Support Site"
         Me.btnNikonUSATechSupportSite.CategoryGuid = New System.Guid("9a6ef3e5-e363-4d38-98f2-953e1f83f73e")
         Me.btnNikonUSATechSupportSite.Id = 114

@@ -16,8 +16,6 @@ Partial Public Class frmMain
 	Inherits System.Windows.Forms.Form
 	
 #Region " Windows Form Designer generated code "
-    Public Const dp_IMAGE_INDEX_BACKUPS As Int32 = 19
-    Public Const dp_IMAGE_INDEX_OFFLINE As Int32 = 26
 
     Friend Sub initPriorities()
         ' The collection is created on the first call. Later calls reload it, so changed labels

@@ -9,7 +9,7 @@ Imports Microsoft.Office.Interop.Word
 Imports RalroMex.dpUtil
 Imports RalroMex.dpRegEx
 Imports RalroMex.DPImages
-Imports DP = RalroMex.DPGlobal
+Imports DP = RalroMex.DP
 
 Imports Atalasoft.Imaging
 Imports Atalasoft.Imaging.ImageProcessing.Channels
@@ -320,7 +320,7 @@ Partial Public Class frmMain
 #Region "Help Subs"
 
     Private Sub btnWebURL_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles _
-     btnCardinalPhoto.ItemClick, _
+     btnObviDex.ItemClick, _
      btnLexarMedia.ItemClick, _
      btnNikonUSATechSupportSite.ItemClick, _
      btnZalbeZaLLC.ItemClick, _

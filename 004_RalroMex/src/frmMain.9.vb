@@ -135,7 +135,7 @@ Partial Public Class frmMain
         Dim LayoutFolder As String
 
         Try
-            LayoutFolder = IO.Path.Combine(dpSettings.sWorkingDir, "layouts")
+            LayoutFolder = IO.Path.Combine(dpSettings_Renamed.sWorkingDir, "layouts")
             ' Both reset types need the layouts folder to exist, even "System", whose file path
             ' comes from dpDefaultLayout.
             If IO.Directory.Exists(LayoutFolder) Then
@@ -184,7 +184,7 @@ Partial Public Class frmMain
         Dim sLayout As New SaveFileDialog
         Dim LayoutFolder As String
 
-        LayoutFolder = IO.Path.Combine(dpSettings.sWorkingDir, "layouts")
+        LayoutFolder = IO.Path.Combine(dpSettings_Renamed.sWorkingDir, "layouts")
         If IO.Directory.Exists(LayoutFolder) Then
             sLayout.InitialDirectory = LayoutFolder
         End If
@@ -215,7 +215,7 @@ Partial Public Class frmMain
 
         sLayout.Filter = "DP Layout files (*.layout3)|*.layout3"
         sLayout.Title = "Restore Layout"
-        LayoutFolder = IO.Path.Combine(dpSettings.sWorkingDir, "layouts")
+        LayoutFolder = IO.Path.Combine(dpSettings_Renamed.sWorkingDir, "layouts")
         If IO.Directory.Exists(LayoutFolder) Then
             sLayout.InitialDirectory = LayoutFolder
         End If
@@ -329,7 +329,7 @@ Partial Public Class frmMain
 
         'This is the default for users -- saved as default layout to reset to.
         Try
-            LayoutFolder = IO.Path.Combine(dpSettings.sWorkingDir, "layouts")
+            LayoutFolder = IO.Path.Combine(dpSettings_Renamed.sWorkingDir, "layouts")
             layoutname = dpUserLayoutName()
             userLayout = IO.Path.Combine(LayoutFolder, layoutname)
             If IO.Directory.Exists(userLayout) Then
@@ -346,24 +346,24 @@ Partial Public Class frmMain
             ' dpLicense.AppName.
             Select Case WindowState
                 Case FormWindowState.Normal
-                    SaveSetting(dpLicense.AppName, "Settings", "DP2-MainLeft", Me.Left)
-                    SaveSetting(dpLicense.AppName, "Settings", "DP2-MainTop", Me.Top)
-                    SaveSetting(dpLicense.AppName, "Settings", "DP2-MainWidth", Me.Width)
-                    SaveSetting(dpLicense.AppName, "Settings", "DP2-MainHeight", Me.Height)
-                    SaveSetting(dpLicense.AppName, "Settings", "DP2-MainWindowState", FormWindowState.Normal)
+                    SaveSetting(dpLicense_Renamed.AppName, "Settings", "DP2-MainLeft", Me.Left)
+                    SaveSetting(dpLicense_Renamed.AppName, "Settings", "DP2-MainTop", Me.Top)
+                    SaveSetting(dpLicense_Renamed.AppName, "Settings", "DP2-MainWidth", Me.Width)
+                    SaveSetting(dpLicense_Renamed.AppName, "Settings", "DP2-MainHeight", Me.Height)
+                    SaveSetting(dpLicense_Renamed.AppName, "Settings", "DP2-MainWindowState", FormWindowState.Normal)
                 Case FormWindowState.Maximized
                     'Strategy is to FIRST put the window in a maximized state, THEN move it to the correct place and restore the normal dimensions.
                     'This solves issues with vertical placement.
-                    SaveSetting(dpLicense.AppName, "Settings", "DP2-MainLeft", Me.Left)
-                    SaveSetting(dpLicense.AppName, "Settings", "DP2-MainTop", Me.Top)
-                    SaveSetting(dpLicense.AppName, "Settings", "DP2-MainWidth", Me.Width)
-                    SaveSetting(dpLicense.AppName, "Settings", "DP2-MainHeight", Me.Height)
-                    SaveSetting(dpLicense.AppName, "Settings", "DP2-MainWindowState", FormWindowState.Maximized)
+                    SaveSetting(dpLicense_Renamed.AppName, "Settings", "DP2-MainLeft", Me.Left)
+                    SaveSetting(dpLicense_Renamed.AppName, "Settings", "DP2-MainTop", Me.Top)
+                    SaveSetting(dpLicense_Renamed.AppName, "Settings", "DP2-MainWidth", Me.Width)
+                    SaveSetting(dpLicense_Renamed.AppName, "Settings", "DP2-MainHeight", Me.Height)
+                    SaveSetting(dpLicense_Renamed.AppName, "Settings", "DP2-MainWindowState", FormWindowState.Maximized)
                 ' Only the state is written here. The bounds from the last Normal or Maximized
                 ' save stay in the registry.
                 Case FormWindowState.Minimized
                     'Might not be necessary.
-                    SaveSetting(dpLicense.AppName, "Settings", "DP2-MainWindowState", FormWindowState.Minimized)
+                    SaveSetting(dpLicense_Renamed.AppName, "Settings", "DP2-MainWindowState", FormWindowState.Minimized)
             End Select
         Catch ex As Exception
             dpEx(ex, "Error saving window state to registry", True)

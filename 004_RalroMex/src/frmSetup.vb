@@ -27,10 +27,10 @@ Public Class frmSetup
         txtCopyrightString.Text = GetSetting(dpLicense_Renamed.AppName, "Options", "copyright", "")
 
         ' The upgrade option is offered only when a previous filing location is known.
-        If FC.LocationDP2 <> "" Then
+        If dpUtil.FC.LocationDP2 <> "" Then
             btnFCfromDP2.Visible = True
             lblDP2FC.Visible = True
-            lblDP2FC.Text = FC.LocationDP2
+            lblDP2FC.Text = dpUtil.FC.LocationDP2
         Else
             btnFCfromDP2.Visible = False
             lblDP2FC.Visible = False
@@ -53,7 +53,7 @@ Public Class frmSetup
             ElseIf btnFCfromDP2.Checked Then
                 ' Reusing the earlier location needs no folder page, so go straight to the
                 ' captioning page.
-                FC.Location = FC.LocationDP2
+                dpUtil.FC.Location = dpUtil.FC.LocationDP2
                 wizSetup.SelectedPage = pgIPTC
             Else
                 MsgBox("Please Select a filing option before proceeding.")
@@ -108,7 +108,7 @@ Public Class frmSetup
         ' The location and label change only when the chosen path exists. Otherwise both keep
         ' their previous values.
         If System.IO.Directory.Exists(fldImage.SelectedPath) Then
-            FC.Location = fldImage.SelectedPath
+            dpUtil.FC.Location = fldImage.SelectedPath
             lblImageFolder.Text = fldImage.SelectedPath
         Else
             MsgBox("Folder: " & fldImage.SelectedPath & " does not exist.")
@@ -121,17 +121,17 @@ Public Class frmSetup
         Try
             ' Stored as text and inverted. Checking "show only my image location" gives Multi =
             ' "False".
-            FC.Multi = CStr(IIf(chkDisplayFCOnly.Checked, "False", "True"))
+            dpUtil.FC.Multi = CStr(IIf(chkDisplayFCOnly.Checked, "False", "True"))
             ' The label keeps its "(image location)" placeholder until a folder is browsed. That
             ' is not an existing folder, so the location falls back to the per-user app data path
             ' and the cataloging step below is skipped.
             If System.IO.Directory.Exists(lblImageFolder.Text) Then
-                FC.Location = lblImageFolder.Text
+                dpUtil.FC.Location = lblImageFolder.Text
             Else
                 'Location not exists, so default back.
-                FC.Location = Windows.Forms.Application.LocalUserAppDataPath
+                dpUtil.FC.Location = Windows.Forms.Application.LocalUserAppDataPath
             End If
-            FC.Refresh()
+            dpUtil.FC.Refresh()
         Catch ex As Exception
             dpEx(ex, "Error setting file cabinet to: " & lblImageFolder.Text, True)
         End Try
@@ -209,7 +209,7 @@ Public Class frmSetup
         End If
 
         'New folder created. Set our Filing Cabinet to this folder, and we're done!
-        FC.Location = sParentFolder
+        dpUtil.FC.Location = sParentFolder
 
     End Sub
 
@@ -233,7 +233,7 @@ Public Class frmSetup
     End Sub
 
     Private Sub pgExistingFiles_HelpButtonClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles pgExistingFiles.HelpButtonClick, pgFiling.HelpButtonClick, pgFinish.HelpButtonClick, pgIPTC.HelpButtonClick, pgNewFiles.HelpButtonClick, pgUserInfo.HelpButtonClick, pgWelcome.HelpButtonClick
-        dpHelp.ShowTopic(Me, "Getting Started")
+        dpUtil.dpHelp.ShowTopic(Me, "Getting Started")
     End Sub
 
 End Class

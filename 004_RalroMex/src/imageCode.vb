@@ -292,7 +292,7 @@ Module iniCode
 
             ' Val yields 0 for a non-numeric value instead of throwing.
             dpSettings_Renamed.JPEGQuality = Val(GetSetting(dpLicense_Renamed.AppName, "Performance", "JPEGQuality", "80"))
-            dpSettings_Renamed.JPEGQualityWeb = Val(GetSetting(dpLicense_Renamed.AppName, "Performance", "JPEGQuality", "40"))
+            dpSettings_Renamed.JPEGQualityWeb = Val(GetSetting(dpLicense_Renamed.AppName, "Performance", "JPEGQualityWeb", "40"))
 
             'File Dialog Settings
             stFileDialog.iRenameOption = -1

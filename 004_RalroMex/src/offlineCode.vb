@@ -15,15 +15,15 @@ Public Module offlineCode
             'Does the key exist in the registry?
             Dim sDir As String
             Dim diDir As IO.DirectoryInfo
-            sDir = GetSetting(dpLicense.AppName, "Options", "offline_archive_dir", "")
+            sDir = GetSetting(dpLicense_Renamed.AppName, "Options", "offline_archive_dir", "")
             If Not sDir = "" And IO.Directory.Exists(sDir) Then
-                dpSettings.sOfflineDir = sDir
+                dpSettings_Renamed.sOfflineDir = sDir
                 Return True
             Else
                 'Just assume it is in the dp_working_dir.
-                sDir = IO.Path.Combine(dpSettings.sWorkingDir, "offline")
+                sDir = IO.Path.Combine(dpSettings_Renamed.sWorkingDir, "offline")
                 If IO.Directory.Exists(sDir) Then
-                    dpSettings.sOfflineDir = sDir
+                    dpSettings_Renamed.sOfflineDir = sDir
                     Return True
                 Else
                     Try
@@ -31,7 +31,7 @@ Public Module offlineCode
                         If diDir Is Nothing Then
                             Return False
                         Else
-                            dpSettings.sOfflineDir = sDir
+                            dpSettings_Renamed.sOfflineDir = sDir
                             Return True
                         End If
                     Catch ex As Exception
@@ -90,16 +90,16 @@ Public Module offlineCode
                 End If
 
 
-                sArchivePath = IO.Path.Combine(dpSettings.sOfflineDir, sName)
+                sArchivePath = IO.Path.Combine(dpSettings_Renamed.sOfflineDir, sName)
                 If IO.Directory.Exists(sArchivePath) Then
                     bIsLoaded = True
                 Else
                     bIsLoaded = False
                     Try
-                        If IO.Directory.Exists(dpSettings.sOfflineDir) Then
+                        If IO.Directory.Exists(dpSettings_Renamed.sOfflineDir) Then
                             IO.Directory.CreateDirectory(sArchivePath)
                         Else
-                            IO.Directory.CreateDirectory(dpSettings.sOfflineDir)
+                            IO.Directory.CreateDirectory(dpSettings_Renamed.sOfflineDir)
                             IO.Directory.CreateDirectory(sArchivePath)
                         End If
                     Catch ex As Exception
@@ -125,7 +125,7 @@ Public Module offlineCode
                 dpImage = New dpWorkspace
                 ' Files are processed in the SortedList's key order.
                 For Each fiSource In colFiles.Values
-                    If IsImageFile(fiSource.FullName) = eImageType.dp_image Then
+                    If dpImaging.IsImageFile(fiSource.FullName) = eImageType.dp_image Then
                         oClImage.Init(fiSource.FullName, True)
                         Dim sOffImage As String
                         sOffImage = IO.Path.Combine(sArchivePath, dpSafeName(fiSource.Name, DP_OFFLINE_EXTENSION))

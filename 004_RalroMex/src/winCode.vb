@@ -350,16 +350,16 @@ Module winCode
         MyColorSpace.lcsCSType = 0
         'Adobe RGB (1998) color profile file name
         'to give to the color space.
-        If File.Exists(dpSettings.sICC_D1X_MODE2) Then
+        If File.Exists(dpSettings_Renamed.sICC_D1X_MODE2) Then
             ' Initialize must come before the copy, because lcsFileName is Nothing until it is
             ' sized to 261 bytes.
             MyColorSpace.Initialize()
-            fileLen = Len(dpSettings.sICC_D1X_MODE2)
+            fileLen = Len(dpSettings_Renamed.sICC_D1X_MODE2)
             ' Each character becomes one byte through Asc. Bytes past the name stay zero from
             ' Initialize, and that zero ends the string. A name longer than 261 characters runs
             ' past the array and throws.
             For i = 1 To fileLen
-                MyColorSpace.lcsFileName(i - 1) = Asc(Mid$(dpSettings.sICC_D1X_MODE2, i, 1))
+                MyColorSpace.lcsFileName(i - 1) = Asc(Mid$(dpSettings_Renamed.sICC_D1X_MODE2, i, 1))
             Next
         Else
             ' When the profile file is missing, only this message is shown. The color space is
@@ -590,7 +590,7 @@ Module winCode
         Cursor.Current = Cursors.WaitCursor
         ' The wallpaper is always written to the same file in the preview folder, so each call
         ' overwrites the previous one.
-        sJpegDir = Path.Combine(dpSettings.sPreviewDir, "wallpaper.bmp")
+        sJpegDir = Path.Combine(dpSettings_Renamed.sPreviewDir, "wallpaper.bmp")
         oInfo.outputType = "Monitor"
         Dim imge As New clImage
         imge.Init(FileName, True)
@@ -672,7 +672,7 @@ ErrHandler:
                 Case "Application Data"
                     ' Only the shared application data path gets the program's own folder name
                     ' added.
-                    getDefaultPath = System.IO.Path.Combine(pathRet, dpLicense.AppName)
+                    getDefaultPath = System.IO.Path.Combine(pathRet, dpLicense_Renamed.AppName)
                 Case Else
                     getDefaultPath = pathRet
 
@@ -682,7 +682,7 @@ ErrHandler:
         Catch ex As Exception
             dpLog("Error Getting default path for: " + sPathType, ex.Message, True)
             ' On any error the working folder is returned, so callers always get a path string.
-            getDefaultPath = dpSettings.sWorkingDir
+            getDefaultPath = dpSettings_Renamed.sWorkingDir
 
         End Try
 

@@ -137,7 +137,7 @@ Public Class ImageMetaData : Inherits XPBaseObject
 
     Protected Overrides Sub BeforeSave()
         MyBase.BeforeSave()
-        TrimData(Me)
+        dbUtilities.TrimData(Me)
         ' A new EXIF record is saved ahead of the image so the image row can refer to it.
         If EXIF IsNot Nothing AndAlso Session.IsNewObject(EXIF) Then EXIF.Save()
         If IPTC IsNot Nothing AndAlso Session.IsNewObject(EXIF) Then IPTC.Save()
@@ -635,7 +635,7 @@ Public Class Category : Inherits XPBaseObject
 
     Protected Overrides Sub BeforeSave()
         MyBase.BeforeSave()
-        TrimData(Me)
+        dbUtilities.TrimData(Me)
     End Sub
 
 End Class
@@ -678,7 +678,7 @@ Public Class Keyword : Inherits XPBaseObject
 
     Protected Overrides Sub BeforeSave()
         MyBase.BeforeSave()
-        TrimData(Me)
+        dbUtilities.TrimData(Me)
     End Sub
 
 End Class
