@@ -4,6 +4,11 @@
 
 Partial Public Module exifCode
 
+	' Bytes read by the rational and GPS loaders: two longs, and three rationals.
+	Private Const sizeRational As Integer = 8
+	Private Const sizeGPSLong As Integer = 24
+	Private Const sizeGPSTime As Integer = 24
+
 #Region " Parse Tags "
 
 	''' <summary>

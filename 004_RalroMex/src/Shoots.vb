@@ -1,6 +1,21 @@
 Public Module Shoots
 
     ''' <summary>
+    ''' Creates the shoot folder sName under the shoots folder and adds its entry to the Shoots
+    ''' group, as AddSubmission does for submissions. If the folder already exists, the user is
+    ''' told and the function returns Nothing.
+    ''' </summary>
+    Public Function AddShoot(ByVal sName As String) As DevExpress.XtraNavBar.NavBarItem
+        Dim sDirName As String = System.IO.Path.Combine(dpSettings_Renamed.sShootDir, sName)
+        If (System.IO.Directory.Exists(sDirName)) Then
+            MsgBox("Error:  The Shoot you asked to create already exists!")
+        Else
+            AddShoot = ItemCreate(fMain.cProjects, fMain.cProjects.Groups(0), System.IO.Directory.CreateDirectory(sDirName), 3)
+            gStats.AddShoot(True)
+        End If
+    End Function
+
+    ''' <summary>
     ''' Adds a folder entry to both the control's Items and the group's links and returns it, or
     ''' Nothing after an error. The caption comes from sFullName, not sName.
     ''' </summary>

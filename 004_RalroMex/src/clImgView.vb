@@ -11,6 +11,12 @@ Public Class clImgView
     ''' FindMeta can walk both in step.
     ''' </summary>
     Private p_Images As DevExpress.Xpo.XPCollection
+    Private bDebug As Boolean = False
+    Public Enum eErr
+        dp_Err_OK = 0
+        dp_Err_NoImage
+        dp_Err_LoadImage
+    End Enum
     'pretty constants for the glyphs
     Public Enum GlyphNumber As Short
         ''' <summary>

@@ -781,6 +781,13 @@ L0:
             dpEx(ex, "Error checking for Liberty support.", False)
         End Try
     End Function
+    Public Function dpIsGALNORIA() As Boolean
+        If InStr(UCase(dpLicense_Renamed.UserName), "GALNORIA") > 0 Then
+            Return True
+        Else
+            Return False
+        End If
+    End Function
     Public Function dpIsDJC() As Boolean
         If (dpLicense_Renamed.UserName = "Jordan Q. Sample") Or _
             (dpLicense_Renamed.UserName = "Jordan Sample") Then

@@ -419,6 +419,7 @@ Partial Friend Class frmSubmission
         ' Static keeps the folder resolved on the first call; later calls on this instance rescan
         ' the same folder.
         Static dir As DirectoryInfo
+        Static sWorkingSubmissionsTemplateDir As String
         Dim numTemplates As Short
         Dim tempFullFileName As String
 

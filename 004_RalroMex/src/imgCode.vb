@@ -28,6 +28,14 @@ Module imgCode
         dp_image
     End Enum
 
+    ''' <summary>
+    ''' Tags clImage.ReadTag and WriteTag take: the rating tag, and the orientation tag, written
+    ''' as a rotation in degrees.
+    ''' </summary>
+    Public Enum eExifTag
+        TAG_SEMA_ROTATION = &H112
+        TAG_ACDSEE_RATING = &H4746
+    End Enum
     Private Const TURBO_LEN As Integer = 40000
     ''' <summary>
     ''' Pack 1 with a ByValArray makes this marshal as exactly TURBO_LEN bytes inline.
@@ -301,6 +309,10 @@ Module imgCode
         dp_image_half
         dp_image_thumb_large
         dp_image_thumb_any
+        dp_image_tenth
+        dp_image
+        Preview
+        DPView
 
     End Enum
 
