@@ -29,12 +29,12 @@ Module imgCode
     End Enum
 
     ''' <summary>
-    ''' Tags clImage.ReadTag and WriteTag take: the rating tag, and the orientation tag, written
-    ''' as a rotation in degrees.
+    ''' The program's own tags that clImage.ReadTag and WriteTag take by number: 1 the priority
+    ''' rating, 2 the on-screen rotation in degrees.
     ''' </summary>
     Public Enum eExifTag
-        TAG_SEMA_ROTATION = &H112
-        TAG_ACDSEE_RATING = &H4746
+        TAG_ACDSEE_RATING = 1
+        TAG_SEMA_ROTATION = 2
     End Enum
     Private Const TURBO_LEN As Integer = 40000
     ''' <summary>
