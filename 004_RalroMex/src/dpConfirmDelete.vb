@@ -1,0 +1,7 @@
+Public Class dpConfirmDelete
+
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+    End Sub
+End Class
