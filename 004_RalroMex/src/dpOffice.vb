@@ -118,4 +118,98 @@ Public Module dpOffice
         End Try
     End Function
 
+    ''' <summary>
+    ''' Fills the delivery memo: opens the memo template (or a blank document), writes the date
+    ''' and the customer into the bookmarks of the same names, and lists the delivered images
+    ''' with the columns chosen in the memo options. Word is left open for the user.
+    ''' </summary>
+    Public Function officeWordDoc(ByVal sMemo As String, ByVal cust As imageDB.Customer, ByVal images As SortedList)
+        Dim oWordApp As Word.Application
+        Dim oWordDoc As Word.Document
+        Dim sColumns() As String = {"SequenceNumber", "ImageName", "ImageDescription", "ImageCaption", "ImageCredit", "ImageCopyright"}
+        Dim sDefaults() As String = {"0", "1", "1", "0", "0", "0"}
+        Dim i As Integer, iCol As Integer
+        Dim sLine As String
+        Try
+            oWordApp = CreateObject("Word.Application")
+            If System.IO.File.Exists(sMemo) Then
+                oWordDoc = oWordApp.Documents.Add(sMemo)
+            Else
+                oWordDoc = oWordApp.Documents.Add()
+            End If
+            With oWordDoc
+                .Activate()
+                officeBookmark(oWordDoc, "Date", Now.ToLongDateString)
+                If cust IsNot Nothing Then
+                    officeBookmark(oWordDoc, "OrganizationName", cust.OrganizationName)
+                    officeBookmark(oWordDoc, "ContactName", cust.ContactName)
+                    officeBookmark(oWordDoc, "StreetAddress1", cust.StreetAddress1)
+                    officeBookmark(oWordDoc, "StreetAddress2", cust.StreetAddress2)
+                    officeBookmark(oWordDoc, "City", cust.City)
+                    officeBookmark(oWordDoc, "State", cust.State)
+                    officeBookmark(oWordDoc, "Code", cust.Code)
+                    officeBookmark(oWordDoc, "Country", cust.Country)
+                End If
+                For Each img As clImage In images.Values
+                    i = i + 1
+                    sLine = ""
+                    For iCol = DP_COLUMN_SEQUENCE_NUMBER To DP_COLUMN_COPYRIGHT
+                        If Val(GetSetting(dpLicense_Renamed.AppName, "DeliveryMemo", sColumns(iCol), sDefaults(iCol))) = 1 Then
+                            sLine = sLine & officeImageColumn(img, iCol, i) & vbTab
+                        End If
+                    Next
+                    .Range.InsertAfter(sLine & vbCrLf)
+                Next
+                .ActiveWindow.Visible = True
+            End With
+        Catch ex As Exception
+            dpEx(ex, "Creating delivery memo from: " & sMemo, True)
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Opens the submission letter template, relative to the template folder, with the date and
+    ''' the user's name in its bookmarks. Word is left open for the user.
+    ''' </summary>
+    Public Function officeSubmission(ByVal sDoc As String, ByVal cust As imageDB.Customer)
+        Dim oWordApp As Word.Application
+        Dim oWordDoc As Word.Document
+        Dim sFile As String = System.IO.Path.Combine(dpSettings_Renamed.sTemplateDir, sDoc)
+        Try
+            oWordApp = CreateObject("Word.Application")
+            If System.IO.File.Exists(sFile) Then
+                oWordDoc = oWordApp.Documents.Add(sFile)
+            Else
+                oWordDoc = oWordApp.Documents.Add()
+            End If
+            oWordDoc.Activate()
+            officeBookmark(oWordDoc, "Date", Now.ToLongDateString)
+            officeBookmark(oWordDoc, "UserName", dpLicense_Renamed.UserName)
+            If cust IsNot Nothing Then officeBookmark(oWordDoc, "OrganizationName", cust.OrganizationName)
+            oWordDoc.ActiveWindow.Visible = True
+        Catch ex As Exception
+            dpEx(ex, "Creating submission letter from: " & sFile, True)
+        End Try
+    End Function
+
+    Private Sub officeBookmark(ByVal docref As Word.Document, ByVal sName As String, ByVal sText As String)
+        If docref.Bookmarks.Exists(sName) Then docref.Bookmarks.Item(sName).Range.Text = sText
+    End Sub
+
+    Private Function officeImageColumn(ByVal img As clImage, ByVal iCol As Integer, ByVal iSequence As Integer) As String
+        Dim iptc As imageDB.IPTCData = Nothing
+        If img.Meta IsNot Nothing Then iptc = img.Meta.IPTC
+        Select Case iCol
+            Case DP_COLUMN_SEQUENCE_NUMBER : Return CStr(iSequence)
+            Case DP_COLUMN_IMAGE_NAME : Return img.sTitle
+        End Select
+        If iptc Is Nothing Then Return ""
+        Select Case iCol
+            Case DP_COLUMN_IMAGE_DESCRIPTION : Return iptc.Headline
+            Case DP_COLUMN_IMAGE_CAPTION : Return iptc.Caption
+            Case DP_COLUMN_CREDIT : Return iptc.Credit
+            Case Else : Return iptc.Copyright
+        End Select
+    End Function
+
 End Module
