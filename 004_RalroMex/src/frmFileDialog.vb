@@ -355,6 +355,54 @@ Public Class frmFileDialog
 		Next
 	End Sub
 	
+	
+	''' <summary>
+	''' Files the images: each is moved or copied into the destination, named by the chosen
+	''' option (prefix and sequence number, name pattern, or its own name), and the next sequence
+	''' number is kept in the folder's dpinfo.txt. The catalog path and the sidecars follow the
+	''' file through clImage.MoveFile.
+	''' </summary>
+	Private Sub OKButton_Click(eventSender As Object, eventArgs As EventArgs)
+		Dim sDest As String = pGetDest()
+		Dim sNewName As String
+		Dim lFiled As Integer
+		If sDest = "" Then Exit Sub
+		Dim bCopy As Boolean = _optMoveCopy_1.Checked
+		sPrefix = txtFilingCode.Text
+		lSequenceNumber = Val(txtSequenceNumber.Text)
+		lSequenceNumberLength = Len(txtSequenceNumber.Text)
+		If lSequenceNumberLength = 0 Then lSequenceNumberLength = 4
+		OKButton.Enabled = False
+		Try
+			For Each cLclImage As clImage In cProcessImages.Values
+				If optRename0.Checked Then
+					Do
+						sNewName = System.IO.Path.Combine(sDest, sPrefix & Format(lSequenceNumber, New String("0"c, lSequenceNumberLength)) & System.IO.Path.GetExtension(cLclImage.sFullPath))
+						lSequenceNumber = lSequenceNumber + 1
+					Loop While System.IO.File.Exists(sNewName)
+				ElseIf optRename4.Checked Then
+					cLclImage.MetaLoad(DpDB.dbSession, False, True, False, False)
+					sNewName = System.IO.Path.Combine(sDest, fileCode.fileNamePattern(txtImageRename.Text, cLclImage.Meta, cLclImage.sFullPath) & System.IO.Path.GetExtension(cLclImage.sFullPath))
+				Else
+					sNewName = System.IO.Path.Combine(sDest, System.IO.Path.GetFileName(cLclImage.sFullPath))
+				End If
+				If System.IO.File.Exists(sNewName) Then sNewName = dpMakeName(sDest, System.IO.Path.GetFileName(sNewName))
+				SetProgress("Filing: " & cLclImage.sTitle)
+				If cLclImage.MoveFile(sNewName, bCopy, True, "") Then
+					lFiled = lFiled + 1
+					gStats.ImageFile(True)
+				End If
+			Next
+			If optRename0.Checked Then dpSetFilingInfo(sDest, sPrefix, Format(lSequenceNumber, New String("0"c, lSequenceNumberLength)))
+			SetProgress("Filed " & lFiled.ToString & " images.")
+			If Not bExternalSource Then imgCode.pubImages.DisplayFolder("", True)
+			Close()
+		Catch excep As Exception
+			dpEx(excep, "Filing images to: " & sDest, True)
+		Finally
+			OKButton.Enabled = True
+		End Try
+	End Sub
 	Private Sub SetProgress(ByRef sMessage As String)
 		lblProgress.Text = sMessage
 		' Refresh repaints at once, so the message shows even while the UI thread is busy.
