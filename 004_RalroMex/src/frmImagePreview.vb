@@ -659,6 +659,24 @@ Friend Class frmImagePreview
         End If
     End Sub
 
+
+    ''' <summary>
+    ''' Slideshow keys: Right, Down, Page Down and Space show the next image, Left, Up and Page Up
+    ''' the previous one, and Escape closes the viewer.
+    ''' </summary>
+    Private Sub frmImagePreview_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+        Select Case e.KeyCode
+            Case Keys.Right, Keys.Down, Keys.PageDown, Keys.Space
+                NextImage()
+            Case Keys.Left, Keys.Up, Keys.PageUp
+                PreviousImage()
+            Case Keys.Escape
+                Me.Close()
+            Case Else
+                Exit Sub
+        End Select
+        e.Handled = True
+    End Sub
     Private Sub frmImagePreview_Closing(ByVal eventSender As System.Object, ByVal eventArgs As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
 
         ' The desired and current names are cleared so a later preview can't match a stale cache.

@@ -700,4 +700,9 @@ Partial Public Class frmMain
 
     End Sub
 
+    Private Sub btnToolsClearPreviewCache_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnToolsClearPreviewCache.ItemClick
+        Windows.Forms.Cursor.Current = Windows.Forms.Cursors.WaitCursor
+        pubCache.CleanCache()
+        Windows.Forms.Cursor.Current = Windows.Forms.Cursors.Default
+    End Sub
 End Class
