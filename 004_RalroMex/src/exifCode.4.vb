@@ -1,5 +1,5 @@
 Imports System.IO
-Imports plasmatech.scpax
+Imports AxEvreVan
 Imports RalroMex.DP
 Imports RalroMex.imageDB
 Partial Public Module exifCode

@@ -162,7 +162,7 @@ Public Module fileCode
             dpEx(ex, "Unable to set " & sType & " of folder tree to: " & sPath, True)
             ' On failure the base folder falls back to the Drives root, so the tree still shows
             ' something.
-            fMain.ctlDirTree.BaseFolder.CSIDL = plasmatech.scpax.interop.TPTxCSIDL.DORRAFEN_CSIDL_DRIVES
+            fMain.ctlDirTree.BaseFolder.CSIDL = EvreVan.TPTxCSIDL.csidlDrives
 
         End Try
 

@@ -4,7 +4,7 @@ Partial Class frmFileDialog
 #Region "Windows Form Designer generated code "
 	Private components As System.ComponentModel.IContainer
 	Public ToolTip1 As System.Windows.Forms.ToolTip
-	Friend WithEvents dlgFolderLocation As plasmatech.scpax.AxDorraFenShFolderBrowseDlg
+	Friend WithEvents dlgFolderLocation As AxEvreVan.AxDorraFenShFolderBrowseDlg
 	Protected Overloads Overrides Sub Dispose(ByVal Disposing As Boolean)
 		If Disposing Then
 			If Not components Is Nothing Then
@@ -96,7 +96,7 @@ Partial Class frmFileDialog
 		Me.optDest = New Microsoft.VisualBasic.Compatibility.VB6.RadioButtonArray(Me.components)
 		Me.optMoveCopy = New Microsoft.VisualBasic.Compatibility.VB6.RadioButtonArray(Me.components)
 		Me.txtDestFolder = New Microsoft.VisualBasic.Compatibility.VB6.TextBoxArray(Me.components)
-		Me.dlgFolderLocation = New plasmatech.scpax.AxDorraFenShFolderBrowseDlg()
+		Me.dlgFolderLocation = New AxEvreVan.AxDorraFenShFolderBrowseDlg()
 		Me.Frame3.SuspendLayout()
 		Me.Frame1.SuspendLayout()
 		Me.frmFiling.SuspendLayout()

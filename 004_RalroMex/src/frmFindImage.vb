@@ -28,7 +28,7 @@ Partial Public Class frmFindImage
         Try
             ' Browsing is rooted at the desktop and opens on the current folder location. A
             ' failure here is reported, and the grid and tree setup below still runs.
-            ctlSearchFolder.BaseFolder.CSIDL = EvreVan.TPTxCSIDL.CSIDL_DESKTOP
+            ctlSearchFolder.BaseFolder.CSIDL = EvreVan.TPTxCSIDL.csidlDesktop
             ctlSearchFolder.SelectedFolder.PathName = dpUtil.FC.Location
         Catch ex As Exception
             dpEx(ex, "Unable to initialize search folder.", True)

@@ -1137,9 +1137,9 @@ Public Class frmLoadCardWiz
 
             ' Searches for a drive when a letter was given, or when the saved selection is not an
             ' existing folder and is not the local application-data folder.
-            If mvar_DriveLetter <> "" OrElse (Not IO.Directory.Exists(ctlDrives.SelectedFolder.PathName) AndAlso ctlDrives.SelectedFolder.CSIDL <> EvreVan.TPTxCSIDL.CSIDL_LOCAL_APPDATA) Then
+            If mvar_DriveLetter <> "" OrElse (Not IO.Directory.Exists(ctlDrives.SelectedFolder.PathName) AndAlso ctlDrives.SelectedFolder.CSIDL <> EvreVan.TPTxCSIDL.csidlNone) Then
                 ctlDrives.SelectedFolder.Clear()
-                ctlDrives.SelectedFolder.CSIDL = EvreVan.TPTxCSIDL.CSIDL_DRIVES
+                ctlDrives.SelectedFolder.CSIDL = EvreVan.TPTxCSIDL.csidlDrives
 
                 Static oFileSys As Scripting.FileSystemObject = New Scripting.FileSystemObject
 
@@ -1161,7 +1161,7 @@ Public Class frmLoadCardWiz
             End If
         Catch ex As Exception
             ' Any failure leaves the picker at the root of the drives list.
-            ctlDrives.SelectedFolder.CSIDL = EvreVan.TPTxCSIDL.CSIDL_DRIVES
+            ctlDrives.SelectedFolder.CSIDL = EvreVan.TPTxCSIDL.csidlDrives
         End Try
 
     End Sub

@@ -1,7 +1,7 @@
 Imports plasmatech
 
-Imports plasmatech.scpax.interop
-Imports plasmatech.scpax
+Imports EvreVan
+Imports AxEvreVan
 
 Imports Atalasoft.Imaging
 Imports Atalasoft.Imaging.ImageProcessing

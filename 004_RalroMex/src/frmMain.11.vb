@@ -12,7 +12,7 @@ Imports RalroMex.dpImages
 Imports Microsoft.Win32
 Imports System.Runtime.InteropServices
 Imports plasmatech.foto
-Imports plasmatech.scpax
+Imports AxEvreVan
 Imports RalroMex.imgCode
 Imports RalroMex.fileCode
 Imports RalroMex.iptcCode

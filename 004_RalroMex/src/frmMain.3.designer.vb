@@ -36,11 +36,11 @@ Partial Class frmMain
     Friend WithEvents btnWindowResetUser As DevExpress.XtraBars.BarLargeButtonItem
     Friend WithEvents cDockSBS1 As DevExpress.XtraBars.BarDockWindow
     Friend WithEvents cFloatViewerPicture As Atalasoft.Imaging.WinControls.WorkspaceViewer
-    Friend WithEvents ctlFolderBrowser As plasmatech.scpax.AxDorraFenShFolderBrowseDlg
+    Friend WithEvents ctlFolderBrowser As AxEvreVan.AxDorraFenShFolderBrowseDlg
     Friend WithEvents btnFileCopyImage As DevExpress.XtraBars.BarLargeButtonItem
     Friend WithEvents cDockHistogram As DevExpress.XtraBars.BarDockWindow
 
-    Friend WithEvents ctlDirTree As plasmatech.scpax.AxDorraFenShTree
+    Friend WithEvents ctlDirTree As AxEvreVan.AxDorraFenShTree
     Friend WithEvents btnHelpVideos As DevExpress.XtraBars.BarSubItem
     Friend WithEvents btnVideosLayout As DevExpress.XtraBars.BarLargeButtonItem
     Friend WithEvents btnVideosOptions As DevExpress.XtraBars.BarLargeButtonItem

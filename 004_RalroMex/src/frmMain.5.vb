@@ -6,7 +6,7 @@ Imports System.Drawing.Printing
 
 Imports DevExpress.XtraBars
 Imports DevExpress.XtraEditors.Repository
-Imports plasmatech.scpax.interop
+Imports EvreVan
 
 #End Region
 
@@ -188,14 +188,14 @@ Partial Public Class frmMain
                 If sLocSetting = "True" Then
                     'show whole tree
                     Try
-                        fMain.ctlDirTree.BaseFolder.CSIDL = TPTxCSIDL.dorrafenCSIDL_DRIVES
+                        fMain.ctlDirTree.BaseFolder.CSIDL = TPTxCSIDL.csidlDrives
                     Catch ex As Exception
                         dpEx(ex, "Unable to set base of tree to Drives", True)
                     End Try
                 Else
                     If sLocSetting = "Network" Then
                         Try
-                            fMain.ctlDirTree.BaseFolder.CSIDL = TPTxCSIDL.dorrafenCSIDL_NETWORK
+                            fMain.ctlDirTree.BaseFolder.CSIDL = TPTxCSIDL.csidlNetwork
                         Catch ex As Exception
                             dpEx(ex, "Unable to set base of tree to Network", True)
                         End Try
@@ -203,7 +203,7 @@ Partial Public Class frmMain
                     Else
                         If sLocSetting = "Desktop" Then
                             Try
-                                fMain.ctlDirTree.BaseFolder.CSIDL = TPTxCSIDL.dorrafenCSIDL_DESKTOP
+                                fMain.ctlDirTree.BaseFolder.CSIDL = TPTxCSIDL.csidlDesktop
                             Catch ex As Exception
                                 dpEx(ex, "Unable to set base of tree to Desktop", True)
                             End Try
@@ -213,7 +213,7 @@ Partial Public Class frmMain
                                 If Directory.Exists(dpSettings_Renamed.sFileCabinetDir) Then
                                     setDirTree(dpSettings_Renamed.sFileCabinetDir, "Base")
                                 Else
-                                    fMain.ctlDirTree.BaseFolder.CSIDL = TPTxCSIDL.dorrafenCSIDL_DRIVES
+                                    fMain.ctlDirTree.BaseFolder.CSIDL = TPTxCSIDL.csidlDrives
                                 End If
                             Catch ex As Exception
                                 dpEx(ex, "Unable to set base of tree to Folder in Else Clause", True)

@@ -1,6 +1,6 @@
 Option Strict Off
 Option Explicit On
-Imports plasmatech.scpax 'SHTreeView
+Imports AxEvreVan 'SHTreeView
 Imports DevExpress.Utils
 Imports DevExpress.XtraEditors
 Imports DevExpress.XtraEditors.Repository
@@ -610,7 +610,7 @@ Partial Public Class frmMain
         End Try
     End Sub
 
-    Private Sub ctlDirTree_OnAfterSelChange(ByVal sender As System.Object, ByVal e As plasmatech.scpax.IPTxShTreeEvents_OnAfterSelChangeEvent) Handles ctlDirTree.OnAfterSelChange
+    Private Sub ctlDirTree_OnAfterSelChange(ByVal sender As System.Object, ByVal e As AxEvreVan.IPTxShTreeEvents_OnAfterSelChangeEvent) Handles ctlDirTree.OnAfterSelChange
         Try
             ' Selection changes during form initialisation, or raised off the UI thread, leave the
             ' status and caption untouched.
@@ -624,7 +624,7 @@ Partial Public Class frmMain
         End Try
     End Sub
 
-    Private Sub ctlDirTree_OnAfterShellMenuSelection(ByVal sender As System.Object, ByVal e As plasmatech.scpax.IPTxShTreeEvents_OnAfterShellMenuSelectionEvent) Handles ctlDirTree.OnAfterShellMenuSelection
+    Private Sub ctlDirTree_OnAfterShellMenuSelection(ByVal sender As System.Object, ByVal e As AxEvreVan.IPTxShTreeEvents_OnAfterShellMenuSelectionEvent) Handles ctlDirTree.OnAfterShellMenuSelection
         Try
             Select Case e.aSelectedMenuId
                 Case dp_newFolderItemID

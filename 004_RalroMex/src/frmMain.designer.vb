@@ -1,6 +1,6 @@
 Option Strict Off
 Option Explicit On
-Imports plasmatech.scpax
+Imports AxEvreVan
 Imports DevExpress.XtraBars
 Imports DevExpress.XtraEditors
 Imports Microsoft.VisualBasic.Compatibility

@@ -12,7 +12,7 @@ Imports Microsoft.Office.Interop.Word
 Imports System.Threading
 Imports Microsoft.Win32
 
-Imports plasmatech.scpax.interop
+Imports EvreVan
 Imports RalroMex.DP
 Imports AxDPWEBLib.AxDPWeb
 Imports DevExpress.XtraNavBar

@@ -74,7 +74,7 @@ Partial Friend Class frmOptions
 		Me.chkIgnoreCard = New System.Windows.Forms.CheckBox
 		Me.lblTimerAdvance = New System.Windows.Forms.Label
 		Me.lblZoom = New System.Windows.Forms.Label
-		Me.ctlFolderBrowser = New plasmatech.scpax.AxDorraFenShFolderBrowseDlg
+		Me.ctlFolderBrowser = New AxEvreVan.AxDorraFenShFolderBrowseDlg
 		Me.Frame2 = New System.Windows.Forms.GroupBox
 		Me.editSplashImage = New DevExpress.XtraEditors.ButtonEdit
 		Me.Label10 = New System.Windows.Forms.Label

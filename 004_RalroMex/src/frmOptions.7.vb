@@ -182,7 +182,7 @@ Partial Friend Class frmOptions
 	Private Sub btnLibertyFolder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLibertyFolder.Click
 
 		' Capture monitored hot folder for Liberty
-		ctlFolderBrowser.BaseFolder.CSIDL = plasmatech.scpax.interop.TPTxCSIDL.csidlDESKTOP
+		ctlFolderBrowser.BaseFolder.CSIDL = EvreVan.TPTxCSIDL.csidlDESKTOP
 		ctlFolderBrowser.Title = "Select the folder which will be monitored for Liberty files."
 		' Preselects the current folder in the browser when one is set.
 		If Me.lblLibertyFolder.Text <> "" Then ctlFolderBrowser.SelectedFolder.PathName = Me.lblLibertyFolder.Text

@@ -1,6 +1,6 @@
 Option Strict Off
 Option Explicit On
-imports plasmatech.scpax
+imports AxEvreVan
 imports RalroMex.s
 imports RalroMex.UI.Providers
 imports DevExpress.Xpo
@@ -72,7 +72,7 @@ Partial Friend Class frmOptions
 	''' This Ax wrapper hosts an ActiveX control through AxHost. The form cannot create it unless
 	''' that COM control is registered on the machine.
 	''' </summary>
-	Friend WithEvents ctlFolderBrowser As plasmatech.scpax.AxDorraFenShFolderBrowseDlg
+	Friend WithEvents ctlFolderBrowser As AxEvreVan.AxDorraFenShFolderBrowseDlg
 	Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
 	Friend WithEvents Label5 As System.Windows.Forms.Label
 	Private components As System.ComponentModel.IContainer

@@ -59,7 +59,7 @@ Partial Friend Class frmSubmission
         Me.lblRadius = New System.Windows.Forms.Label
         Me.lblAmount = New System.Windows.Forms.Label
         Me.lblPixels = New System.Windows.Forms.Label
-        Me.ctlFolderBrowse = New plasmatech.scpax.AxDorraFenShFolderBrowseDlg
+        Me.ctlFolderBrowse = New AxEvreVan.AxDorraFenShFolderBrowseDlg
         Me.Frame1 = New System.Windows.Forms.GroupBox
         Me.lstImages = New System.Windows.Forms.ListBox
         Me.CancelButton_Renamed = New System.Windows.Forms.Button

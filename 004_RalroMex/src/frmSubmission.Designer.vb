@@ -15,7 +15,7 @@ Partial Friend Class frmSubmission
     Public WithEvents optDest As Microsoft.VisualBasic.Compatibility.VB6.RadioButtonArray
     Public WithEvents txtDestFolder As Microsoft.VisualBasic.Compatibility.VB6.TextBoxArray
     Friend WithEvents ctlImagePreview As Atalasoft.Imaging.WinControls.WorkspaceViewer
-    Friend WithEvents ctlFolderBrowse As plasmatech.scpax.AxDorraFenShFolderBrowseDlg
+    Friend WithEvents ctlFolderBrowse As AxEvreVan.AxDorraFenShFolderBrowseDlg
     Friend WithEvents btnWebAdvanced As System.Windows.Forms.Button
     Public WithEvents btnWatermarkFont As System.Windows.Forms.Button
     Public WithEvents lblWatermarkFont As System.Windows.Forms.Label

@@ -3,7 +3,7 @@ Option Explicit On
 
 Imports VB = Microsoft.VisualBasic
 Imports System.IO
-Imports plasmatech.scpax
+Imports AxEvreVan
 Imports RalroMex.DP
 Imports RalroMex.Submissions
 
@@ -70,7 +70,7 @@ Partial Friend Class frmSubmission
         Dim lResponse As Integer
 
 
-        ctlFolderBrowse.BaseFolder.CSIDL = plasmatech.scpax.interop.TPTxCSIDL.CSIDL_DESKTOP
+        ctlFolderBrowse.BaseFolder.CSIDL = EvreVan.TPTxCSIDL.csidlDesktop
         ctlFolderBrowse.Title = "Select folder to create Submission:"
 
         ' Any error from the browse dialog, including Cancel, jumps to ErrHandler and leaves the

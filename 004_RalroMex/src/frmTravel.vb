@@ -142,7 +142,7 @@ Friend Class frmTravel
 				imgFolder = txtNotebookFolder
 		End Select
 		With dlgFolderLocation
-			.BaseFolder.CSIDL = EvreVan.TPTxCSIDL.Desktop
+			.BaseFolder.CSIDL = EvreVan.TPTxCSIDL.csidlDesktop
 			' The browser starts at the current text only if that folder still exists.
 			If System.IO.Directory.Exists(imgFolder.Text) Then .SelectedFolder.PathName = imgFolder.Text
 			.CtlShow()

@@ -77,7 +77,7 @@ Namespace dpUtil
                 dpLog("Refresh FC: " & Multi & " with location: " & Location, "", True)
                 Select Case Multi
                     Case "True"
-                        fMain.ctlDirTree.BaseFolder.CSIDL = plasmatech.scpax.interop.TPTxCSIDL.xcsidlDrives
+                        fMain.ctlDirTree.BaseFolder.CSIDL = EvreVan.TPTxCSIDL.csidlDrives
                         If Files.DirectoryValid(Location) Then
                             Try
                                 fMain.ctlDirTree.SelectedFolder.PathName = Location
@@ -97,7 +97,7 @@ Namespace dpUtil
                         End If
 
                     Case Else
-                        fMain.ctlDirTree.BaseFolder.CSIDL = plasmatech.scpax.interop.TPTxCSIDL.xcsidlDesktop
+                        fMain.ctlDirTree.BaseFolder.CSIDL = EvreVan.TPTxCSIDL.csidlDesktop
                         If Files.DirectoryValid(Location) Then
                             Try
                                 fMain.ctlDirTree.SelectedFolder.PathName = Location
