@@ -73,8 +73,7 @@ Module PSUtil
                 If bScriptingFailed Then Return Nothing
                 If bPSInit = False OrElse m_PSApp Is Nothing Then
                     Try
-                        Dim t As Type = Type.GetTypeFromProgID(sPSObject)
-                        Dim PSObj As Object = Activator.CreateInstance(t)
+                        Dim PSObj As Object = CreateObject(sPSObject)
                         m_PSApp = CType(PSObj, Photoshop.Application)
                         bPSInit = True
                         Return m_PSApp
@@ -91,8 +90,7 @@ Module PSUtil
                         Return m_PSApp
                     Catch exN As Exception
                         Try
-                            Dim t2 As Type = Type.GetTypeFromProgID(sPSObject)
-                            Dim PSObj2 As Object = Activator.CreateInstance(t2)
+                            Dim PSObj2 As Object = CreateObject(sPSObject)
                             m_PSApp = CType(PSObj2, Photoshop.Application)
                             Return m_PSApp
                         Catch ex As Exception
