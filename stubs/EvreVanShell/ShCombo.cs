@@ -31,6 +31,7 @@ namespace EvreVanShell
             foreach (string d in ShFolder.Drives()) Items.Add(new Entry { CSIDL = TPTxCSIDL.csidlNone, Path = d });
             Items.Add(new Entry { CSIDL = TPTxCSIDL.csidlPersonal, Path = ShFolder.PathOf(TPTxCSIDL.csidlPersonal) });
             selectedFolder.Changed += delegate { if (!selecting) Show(selectedFolder.CSIDL, selectedFolder.PathName); };
+            SelectedIndex = 0; // the desktop, as the tree and the dialog start
         }
 
         void IEventSource.Advise(object sink) { sinks.Add((IPTxShComboEvents)sink); }
