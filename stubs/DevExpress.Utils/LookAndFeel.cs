@@ -1,0 +1,19 @@
+// Stand-in for DevExpress.LookAndFeel: the application-wide look-and-feel component. The style is kept;
+// the stand-in controls draw with the plain Windows Forms look whatever it is.
+using System;
+using System.ComponentModel;
+
+namespace DevExpress.LookAndFeel {
+	public enum LookAndFeelStyle {Flat, UltraFlat, Style3D, Office2003}
+
+	public class UserLookAndFeel {
+		public LookAndFeelStyle Style = LookAndFeelStyle.Flat;
+	}
+
+	public class DefaultLookAndFeel : Component {
+		readonly UserLookAndFeel lookAndFeel = new UserLookAndFeel();
+		public DefaultLookAndFeel() {}
+		public DefaultLookAndFeel(IContainer container) {container.Add(this);}
+		public UserLookAndFeel LookAndFeel {get {return lookAndFeel;}}
+	}
+}

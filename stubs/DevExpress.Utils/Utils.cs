@@ -1,0 +1,139 @@
+// Stand-in for DevExpress.Utils: the wait dialog (a small form with its caption), the appearance and
+// view-style value holders that the designer code fills in, and the alignment/format enums.
+using System;
+using System.Collections;
+using System.Drawing;
+using System.Drawing.Drawing2D;
+using System.Windows.Forms;
+
+namespace DevExpress.Utils {
+	public enum HorzAlignment {Default, Near, Center, Far}
+	public enum VertAlignment {Default, Top, Center, Bottom}
+	[Flags]
+	public enum StyleOptions {
+		StyleEnabled = 1, UseBackColor = 2, UseDrawFocusRect = 4, UseFont = 8, UseForeColor = 16, UseHorzAlignment = 32,
+		UseImage = 64, UseVertAlignment = 128, UseWordWrap = 256
+	}
+	public enum FormatType {None, Numeric, DateTime, Custom}
+
+	/// <summary>How a value is shown as text: the format kind and its format string.</summary>
+	public class FormatInfo {
+		public FormatType FormatType = FormatType.None;
+		public string FormatString = "";
+		public string Format(object value) {
+			if (value == null) return "";
+			if (FormatString != "" && value is IFormattable) return ((IFormattable)value).ToString(FormatString, null);
+			return value.ToString();
+		}
+	}
+
+	public class AppearanceOptions {
+		public bool UseBackColor;
+		public bool UseForeColor;
+		public bool UseFont;
+	}
+
+	/// <summary>Colours and font of a part of a control; Changed tells the owner to repaint.</summary>
+	public class AppearanceObject {
+		Color backColor = Color.Empty, foreColor = Color.Empty;
+		Font font;
+		public readonly AppearanceOptions Options = new AppearanceOptions();
+		public event EventHandler Changed;
+		public Color BackColor {get {return backColor;} set {backColor = value; Options.UseBackColor = true; OnChanged();}}
+		public Color ForeColor {get {return foreColor;} set {foreColor = value; Options.UseForeColor = true; OnChanged();}}
+		public Font Font {get {return font;} set {font = value; Options.UseFont = true; OnChanged();}}
+		void OnChanged() {if (Changed != null) Changed(this, EventArgs.Empty);}
+	}
+
+	/// <summary>
+	/// A named style: font and colours. The designer code passes its values positionally
+	/// (name, parent, Font, ..., StyleOptions, flags, HorzAlignment, VertAlignment, image, back colour, fore colour[, ...]);
+	/// the font, the first colour (back) and the second colour (fore) are kept.
+	/// </summary>
+	public class ViewStyle {
+		public string StyleName = "";
+		public Font Font;
+		public Color BackColor = Color.Empty;
+		public Color ForeColor = Color.Empty;
+		public HorzAlignment HAlignment;
+		public VertAlignment VAlignment;
+		public ViewStyle(params object[] values) {
+			if (values.Length > 0 && values[0] is string) StyleName = (string)values[0];
+			int colours = 0;
+			foreach (object v in values) {
+				if (v is Font && Font == null) Font = (Font)v;
+				else if (v is HorzAlignment) HAlignment = (HorzAlignment)v;
+				else if (v is VertAlignment) VAlignment = (VertAlignment)v;
+				else if (v is Color) {
+					if (colours == 0) BackColor = (Color)v; else if (colours == 1) ForeColor = (Color)v;
+					colours++;
+				}
+			}
+		}
+		/// <summary>Gives a control this style's font and colours.</summary>
+		public void ApplyTo(Control c) {
+			if (Font != null) c.Font = Font;
+			if (!BackColor.IsEmpty && BackColor.A == 255) c.BackColor = BackColor;
+			if (!ForeColor.IsEmpty) c.ForeColor = ForeColor;
+		}
+	}
+	/// <summary>A style with a gradient: the third colour and the gradient mode are kept too.</summary>
+	public class ViewStyleEx : ViewStyle {
+		public Color BackColor2 = Color.Empty;
+		public LinearGradientMode GradientMode;
+		public ViewStyleEx(params object[] values) : base(values) {
+			int colours = 0;
+			foreach (object v in values) {
+				if (v is Color && colours++ == 2) BackColor2 = (Color)v;
+				else if (v is LinearGradientMode) GradientMode = (LinearGradientMode)v;
+			}
+		}
+	}
+	/// <summary>The styles of a control by name; AddReplace(name, style) or AddReplace(element, styleName) to point an element at a named style.</summary>
+	public class ViewStyleCollection {
+		readonly Hashtable styles = new Hashtable(StringComparer.OrdinalIgnoreCase);
+		public event EventHandler Changed;
+		public void AddReplace(string name, ViewStyle style) {styles[name] = style; OnChanged();}
+		public void AddReplace(string element, string styleName) {styles[element] = styleName; OnChanged();}
+		/// <summary>The style for a name or element, following an element's pointer to its named style.</summary>
+		public ViewStyle this[string name] {
+			get {
+				object o = styles[name];
+				if (o is string) o = styles[(string)o];
+				return o as ViewStyle;
+			}
+		}
+		/// <summary>The name of the style an element points at (or the element itself).</summary>
+		internal string StyleNameOf(string element) {return styles[element] as string ?? element;}
+		void OnChanged() {if (Changed != null) Changed(this, EventArgs.Empty);}
+	}
+
+	/// <summary>A small borderless-looking form that shows a caption while the caller works.</summary>
+	public class WaitDialogForm : Form {
+		readonly Label label;
+		public WaitDialogForm(string caption) : this(caption, "Loading...", new Size(260, 50)) {}
+		public WaitDialogForm(string caption, string title, Size size) {
+			Text = title;
+			FormBorderStyle = FormBorderStyle.FixedToolWindow;
+			StartPosition = FormStartPosition.CenterScreen;
+			ShowInTaskbar = false;
+			TopMost = true;
+			ControlBox = false;
+			ClientSize = size;
+			label = new Label();
+			label.Dock = DockStyle.Fill;
+			label.TextAlign = ContentAlignment.MiddleCenter;
+			label.Text = caption;
+			Controls.Add(label);
+		}
+		public void SetCaption(string caption) {
+			label.Text = caption;
+			if (Visible) Refresh();
+		}
+		public new void Show() {
+			base.Show();
+			// The caller goes on working on this thread, so the dialog is painted now.
+			Refresh();
+		}
+	}
+}

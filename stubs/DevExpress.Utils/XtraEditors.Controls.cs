@@ -1,0 +1,68 @@
+// Stand-in for DevExpress.XtraEditors.Controls: editor buttons, look-up columns, the editors' event
+// arguments and the style enums the designers set.
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using DevExpress.Utils;
+
+namespace DevExpress.XtraEditors.Controls {
+	public enum BorderStyles {Default, NoBorder, Simple, Flat, HotFlat, UltraFlat, Style3D, Office2003}
+	public enum CheckStyles {Standard, Radio}
+	public enum TextEditStyles {Standard, DisableTextEditor, HideTextEditor}
+	public enum ButtonPredefines {Glyph, Close, Right, Left, Up, Down, OK, Plus, Minus, Combo, Delete, Ellipsis, DropDown}
+
+	/// <summary>A button of a button editor; Kind decides what it shows.</summary>
+	public class EditorButton {
+		public ButtonPredefines Kind;
+		public EditorButton() : this(ButtonPredefines.Ellipsis) {}
+		public EditorButton(ButtonPredefines kind) {Kind = kind;}
+		/// <summary>The text shown on the button for its kind.</summary>
+		public string Text {
+			get {
+				switch (Kind) {
+					case ButtonPredefines.Close: case ButtonPredefines.Delete: return "x";
+					case ButtonPredefines.Right: return ">";
+					case ButtonPredefines.Left: return "<";
+					case ButtonPredefines.Combo: case ButtonPredefines.DropDown: case ButtonPredefines.Down: return "v";
+					case ButtonPredefines.Up: return "^";
+					case ButtonPredefines.Plus: return "+";
+					case ButtonPredefines.Minus: return "-";
+					case ButtonPredefines.OK: return "OK";
+					default: return "...";
+				}
+			}
+		}
+	}
+	public class EditorButtonCollection : List<EditorButton> {
+		public event EventHandler Changed;
+		public new void AddRange(IEnumerable<EditorButton> buttons) {base.AddRange(buttons); if (Changed != null) Changed(this, EventArgs.Empty);}
+	}
+
+	public class ButtonPressedEventArgs : EventArgs {
+		readonly EditorButton button;
+		public ButtonPressedEventArgs(EditorButton button) {this.button = button;}
+		public EditorButton Button {get {return button;}}
+	}
+	public delegate void ButtonPressedEventHandler(object sender, ButtonPressedEventArgs e);
+
+	/// <summary>Raised when the user enters text that no row of a look-up's list shows.</summary>
+	public class ProcessNewValueEventArgs : EventArgs {
+		public object DisplayValue;
+		public bool Handled;
+		public ProcessNewValueEventArgs(object displayValue) {DisplayValue = displayValue;}
+	}
+	public delegate void ProcessNewValueEventHandler(object sender, ProcessNewValueEventArgs e);
+
+	/// <summary>A column of a look-up's list: the field it shows, its width and caption.</summary>
+	public class LookUpColumnInfo {
+		public string FieldName = "";
+		public string Caption = "";
+		public int Width;
+		public string FormatString = "";
+		public FormatType FormatType = FormatType.None;
+		public LookUpColumnInfo() {}
+		public LookUpColumnInfo(string fieldName) {FieldName = fieldName; Caption = fieldName;}
+		public LookUpColumnInfo(string fieldName, int width, string caption) {FieldName = fieldName; Width = width; Caption = caption;}
+	}
+	public class LookUpColumnInfoCollection : List<LookUpColumnInfo> {}
+}

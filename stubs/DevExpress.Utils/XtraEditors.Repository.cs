@@ -1,0 +1,189 @@
+// Stand-in for DevExpress.XtraEditors.Repository: the editors' Properties objects. Each carries what the
+// designer code sets (caption, check style, buttons, items, look-up data source, ...) and tells the editors
+// that use it when it changes; CreateEditor makes the matching editor control (for bar edit items and grids).
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.ComponentModel;
+using System.Windows.Forms;
+using DevExpress.Utils;
+using DevExpress.XtraEditors.Controls;
+
+namespace DevExpress.XtraEditors.Repository {
+	public class RepositoryItem : Component, ISupportInitialize {
+		int lockCount;
+		bool? enabled;
+		bool readOnly;
+		ViewStyle style;
+		public string Name = "";
+		public bool AllowFocused = true;
+		public bool AutoHeight = true;
+		public BorderStyles BorderStyle = BorderStyles.Default;
+		/// <summary>Raised after a change, once the designer's BeginInit/EndInit or BeginUpdate/EndUpdate is over.</summary>
+		public event EventHandler PropertiesChanged;
+		public bool Enabled {get {return enabled ?? true;} set {enabled = value; OnPropertiesChanged();}}
+		public bool ReadOnly {get {return readOnly;} set {readOnly = value; OnPropertiesChanged();}}
+		public ViewStyle Style {get {return style;} set {style = value; OnPropertiesChanged();}}
+		public void BeginInit() {lockCount++;}
+		public void EndInit() {EndUpdate();}
+		public void BeginUpdate() {lockCount++;}
+		public void EndUpdate() {if (lockCount > 0) lockCount--; OnPropertiesChanged();}
+		protected void OnPropertiesChanged() {
+			if (lockCount == 0 && PropertiesChanged != null) PropertiesChanged(this, EventArgs.Empty);
+		}
+		/// <summary>A new editor control that uses these properties.</summary>
+		public virtual Control CreateEditor() {return new TextEdit(this as RepositoryItemTextEdit ?? new RepositoryItemTextEdit());}
+		/// <summary>Applies what every editor shares: enabled state and style.</summary>
+		internal void ApplyCommon(Control c) {
+			if (enabled.HasValue) c.Enabled = enabled.Value;
+			if (style != null) style.ApplyTo(c);
+		}
+	}
+
+	public class RepositoryItemTextEdit : RepositoryItem {
+		public override Control CreateEditor() {return new TextEdit(this);}
+	}
+
+	public class RepositoryItemButtonEdit : RepositoryItemTextEdit {
+		readonly EditorButtonCollection buttons = new EditorButtonCollection();
+		public RepositoryItemButtonEdit() {buttons.Changed += delegate {OnPropertiesChanged();};}
+		public EditorButtonCollection Buttons {get {return buttons;}}
+		public override Control CreateEditor() {return new ButtonEdit(this);}
+	}
+
+	public class RepositoryItemCheckEdit : RepositoryItem {
+		string caption = "";
+		CheckStyles checkStyle;
+		int radioGroupIndex = -1;
+		public bool AllowGrayed;
+		public string Caption {get {return caption;} set {caption = value; OnPropertiesChanged();}}
+		public CheckStyles CheckStyle {get {return checkStyle;} set {checkStyle = value; OnPropertiesChanged();}}
+		/// <summary>Radio-style check edits with the same index in the same container exclude each other.</summary>
+		public int RadioGroupIndex {get {return radioGroupIndex;} set {radioGroupIndex = value; OnPropertiesChanged();}}
+		public override Control CreateEditor() {return new CheckEdit(this);}
+	}
+
+	public class RepositoryItemColorEdit : RepositoryItemButtonEdit {
+		public bool StoreColorAsInteger;
+		public readonly FormatInfo EditFormat = new FormatInfo();
+		public override Control CreateEditor() {return new ColorEdit(this);}
+	}
+
+	public class ComboBoxItemCollection : ArrayList {
+		public event EventHandler Changed;
+		public override int Add(object value) {int i = base.Add(value); OnChanged(); return i;}
+		public override void AddRange(ICollection c) {base.AddRange(c); OnChanged();}
+		public override void Clear() {base.Clear(); OnChanged();}
+		public override void RemoveAt(int index) {base.RemoveAt(index); OnChanged();}
+		void OnChanged() {if (Changed != null) Changed(this, EventArgs.Empty);}
+	}
+
+	public class RepositoryItemComboBox : RepositoryItemButtonEdit {
+		readonly ComboBoxItemCollection items = new ComboBoxItemCollection();
+		public RepositoryItemComboBox() {items.Changed += delegate {OnPropertiesChanged();};}
+		public ComboBoxItemCollection Items {get {return items;}}
+		public override Control CreateEditor() {return new ComboBoxEdit(this);}
+	}
+
+	public class RepositoryItemDateEdit : RepositoryItemButtonEdit {
+		public override Control CreateEditor() {return new DateEdit(this);}
+	}
+
+	public class RepositoryItemProgressBar : RepositoryItem {
+		public int Minimum = 0;
+		public int Maximum = 100;
+		public override Control CreateEditor() {return new ProgressBarControl(this);}
+	}
+
+	/// <summary>
+	/// A look-up: a list of rows from DataSource, shown by DisplayMember, whose edit value is ValueMember.
+	/// Any IList, IListSource or plain collection (copied into a list) can be the data source.
+	/// </summary>
+	public class RepositoryItemLookUpEdit : RepositoryItemButtonEdit {
+		object dataSource;
+		string displayMember = "", valueMember = "", nullText = "";
+		int popupWidth;
+		readonly LookUpColumnInfoCollection columns = new LookUpColumnInfoCollection();
+		public TextEditStyles TextEditStyle = TextEditStyles.Standard;
+		public object DataSource {get {return dataSource;} set {dataSource = value; OnPropertiesChanged();}}
+		public string DisplayMember {get {return displayMember;} set {displayMember = value ?? ""; OnPropertiesChanged();}}
+		public string ValueMember {get {return valueMember;} set {valueMember = value ?? ""; OnPropertiesChanged();}}
+		public string NullText {get {return nullText;} set {nullText = value ?? ""; OnPropertiesChanged();}}
+		public int PopupWidth {get {return popupWidth;} set {popupWidth = value; OnPropertiesChanged();}}
+		public LookUpColumnInfoCollection Columns {get {return columns;}}
+		public override Control CreateEditor() {return new LookUpEdit(this);}
+
+		/// <summary>The rows of the data source as a list.</summary>
+		public IList GetRows() {
+			object ds = dataSource;
+			if (ds is IListSource) ds = ((IListSource)ds).GetList();
+			if (ds is IList) return (IList)ds;
+			if (ds is IEnumerable) {
+				ArrayList rows = new ArrayList();
+				foreach (object o in (IEnumerable)ds) rows.Add(o);
+				return rows;
+			}
+			return new ArrayList();
+		}
+		/// <summary>The value of a row's field (the row itself when field is empty).</summary>
+		public static object GetFieldValue(object row, string field) {
+			if (row == null || field == "") return row;
+			PropertyDescriptor pd = TypeDescriptor.GetProperties(row).Find(field, true);
+			return pd == null ? null : pd.GetValue(row);
+		}
+		/// <summary>One column for each property of the rows.</summary>
+		public void PopulateColumns() {
+			columns.Clear();
+			IList rows = GetRows();
+			PropertyDescriptorCollection props = rows is ITypedList ? ((ITypedList)rows).GetItemProperties(null)
+				: rows.Count > 0 ? TypeDescriptor.GetProperties(rows[0]) : PropertyDescriptorCollection.Empty;
+			foreach (PropertyDescriptor pd in props) columns.Add(new LookUpColumnInfo(pd.Name));
+		}
+		/// <summary>Widens the list to its longest display text.</summary>
+		public void BestFit() {
+			int width = popupWidth;
+			foreach (object row in GetRows()) {
+				object v = GetFieldValue(row, displayMember);
+				if (v != null) width = Math.Max(width, TextRenderer.MeasureText(v.ToString(), Control.DefaultFont).Width + 20);
+			}
+			PopupWidth = width;
+		}
+		/// <summary>The first row whose display field shows the given value, or null.</summary>
+		public object GetDataSourceRowByDisplayValue(object displayValue) {
+			if (displayValue == null) return null;
+			string s = displayValue.ToString();
+			foreach (object row in GetRows()) {
+				object v = GetFieldValue(row, displayMember);
+				if (v != null && v.ToString() == s) return row;
+			}
+			return null;
+		}
+	}
+
+	/// <summary>The repository items of a bar manager, grid or persistent repository.</summary>
+	public class RepositoryItemCollection : List<RepositoryItem> {
+		/// <summary>Adds a new repository item of the editor named (e.g. "ColorEdit", "TextEdit").</summary>
+		public RepositoryItem Add(string editorName) {
+			RepositoryItem item;
+			switch (editorName) {
+				case "ColorEdit": item = new RepositoryItemColorEdit(); break;
+				case "CheckEdit": item = new RepositoryItemCheckEdit(); break;
+				case "ButtonEdit": item = new RepositoryItemButtonEdit(); break;
+				case "ComboBoxEdit": item = new RepositoryItemComboBox(); break;
+				case "DateEdit": item = new RepositoryItemDateEdit(); break;
+				case "LookUpEdit": item = new RepositoryItemLookUpEdit(); break;
+				case "ProgressBarControl": item = new RepositoryItemProgressBar(); break;
+				default: item = new RepositoryItemTextEdit(); break;
+			}
+			Add(item);
+			return item;
+		}
+	}
+
+	public class PersistentRepository : Component {
+		readonly RepositoryItemCollection items = new RepositoryItemCollection();
+		public PersistentRepository() {}
+		public PersistentRepository(IContainer container) {container.Add(this);}
+		public RepositoryItemCollection Items {get {return items;}}
+	}
+}
