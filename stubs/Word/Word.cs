@@ -1,7 +1,9 @@
 // Stand-in for Word automation (ProgId "Word.Application"), used by dpOffice for the stock file list and the
 // delivery memo. A document is a list of paragraphs of plain text. A template is a plain text file, one
 // paragraph a line, in which <<Name>> marks the bookmark Name; filling a bookmark's range puts its text there.
-// SaveAs writes the document as a plain text file. Character and paragraph formatting are kept but not written.
+// SaveAs writes the document as a plain text file. A document made visible (Word left open for the user) is
+// saved as DocumentN.txt in ~/Documents (or home) and saved again on each change. Character and
+// paragraph formatting are kept but not written.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -65,10 +67,10 @@ namespace Microsoft.Office.Interop.Word
         {
             this.owner = owner;
             FullName = fullName;
-            ActiveWindow = new Window();
+            ActiveWindow = new Window(this);
             Paragraphs = new Paragraphs(this);
-            Bookmarks = new Bookmarks();
-            var lines = template == null ? new[] { "" } : File.ReadAllLines(template);
+            Bookmarks = new Bookmarks(this);
+            var lines = template == null ? new[] { "" } : File.ReadAllText(template).Split('\n').Select(l => l.TrimEnd('\r'));
             foreach (var line in lines)
             {
                 var p = Paragraphs.Add();
@@ -83,7 +85,7 @@ namespace Microsoft.Office.Interop.Word
         public Bookmarks Bookmarks { get; private set; }
 
         // The whole document; text inserted after it joins the last paragraph.
-        public Range Range() { return new Range(null, this); }
+        public Range Range() { return new Range(this, null); }
         public Range Content { get { return Range(); } }
 
         public void Activate() { }
@@ -92,8 +94,9 @@ namespace Microsoft.Office.Interop.Word
         {
             get
             {
-                var text = string.Join(Environment.NewLine, Paras.Select(p => p.Range.Text));
-                return Mark.Replace(text, m => Bookmarks.Exists(m.Groups[1].Value) ? Bookmarks[m.Groups[1].Value].Range.Text : m.Value);
+                var text = string.Join("\n", Paras.Select(p => p.Range.Text));
+                text = Mark.Replace(text, m => Bookmarks.Exists(m.Groups[1].Value) ? Bookmarks[m.Groups[1].Value].Range.Text : m.Value);
+                return Regex.Replace(text, "\r\n?|\n", Environment.NewLine);
             }
         }
 
@@ -103,7 +106,21 @@ namespace Microsoft.Office.Interop.Word
             Save();
         }
 
-        public void Save() { File.WriteAllText(FullName, Text + Environment.NewLine); }
+        public void Save() { File.WriteAllText(FullName, Text); }
+
+        // A visible document is kept saved; it gets a file the first time.
+        internal void Changed()
+        {
+            if (ActiveWindow == null || !ActiveWindow.Visible) return;
+            if (FullName == null)
+            {
+                var dir = Environment.GetFolderPath(Environment.SpecialFolder.Personal);
+                if (Directory.Exists(Path.Combine(dir, "Documents"))) dir = Path.Combine(dir, "Documents");
+                int n = 1;
+                while (File.Exists(FullName = Path.Combine(dir, "Document" + n + ".txt"))) n++;
+            }
+            Save();
+        }
 
         public void Close(object SaveChanges = null)
         {
@@ -114,8 +131,12 @@ namespace Microsoft.Office.Interop.Word
 
     public class Window
     {
-        public Window() { View = new View(); }
-        public bool Visible { get; set; }
+        readonly Document doc;
+        bool visible;
+
+        internal Window(Document doc) { this.doc = doc; View = new View(); }
+
+        public bool Visible { get { return visible; } set { visible = value; doc.Changed(); } }
         public View View { get; set; }
     }
 
@@ -137,8 +158,9 @@ namespace Microsoft.Office.Interop.Word
         // A new empty paragraph at the end of the document.
         public Paragraph Add(object Range = null)
         {
-            var p = new Paragraph();
+            var p = new Paragraph(doc);
             doc.Paras.Add(p);
+            doc.Changed();
             return p;
         }
 
@@ -147,7 +169,7 @@ namespace Microsoft.Office.Interop.Word
 
     public class Paragraph
     {
-        public Paragraph() { Range = new Range(new StringBuilder(), null); }
+        internal Paragraph(Document doc) { Range = new Range(doc, new StringBuilder()) { EndsParagraph = true }; }
         public Range Range { get; set; }
     }
 
@@ -155,7 +177,11 @@ namespace Microsoft.Office.Interop.Word
     {
         readonly Dictionary<string, Bookmark> marks = new Dictionary<string, Bookmark>(StringComparer.OrdinalIgnoreCase);
 
-        internal void Define(string name) { if (!marks.ContainsKey(name)) marks[name] = new Bookmark(name); }
+        readonly Document doc;
+
+        internal Bookmarks(Document doc) { this.doc = doc; }
+
+        internal void Define(string name) { if (!marks.ContainsKey(name)) marks[name] = new Bookmark(doc, name); }
 
         public int Count { get { return marks.Count; } }
         public bool Exists(string Name) { return marks.ContainsKey(Name); }
@@ -166,7 +192,7 @@ namespace Microsoft.Office.Interop.Word
 
     public class Bookmark
     {
-        internal Bookmark(string name) { Name = name; Range = new Range(new StringBuilder(), null); }
+        internal Bookmark(Document doc, string name) { Name = name; Range = new Range(doc, new StringBuilder()); }
         public string Name { get; private set; }
         public Range Range { get; private set; }
     }
@@ -176,8 +202,11 @@ namespace Microsoft.Office.Interop.Word
     {
         readonly StringBuilder text;
         readonly Document doc;
+        // A paragraph's range ends with its paragraph mark, so text inserted after it starts a new line.
+        internal bool EndsParagraph;
 
-        internal Range(StringBuilder text, Document doc)
+        // text is null for the whole document.
+        internal Range(Document doc, StringBuilder text)
         {
             this.text = text;
             this.doc = doc;
@@ -187,22 +216,24 @@ namespace Microsoft.Office.Interop.Word
 
         public string Text
         {
-            get { return doc != null ? doc.Text : text.ToString(); }
+            get { return text == null ? doc.Text : text.ToString(); }
             set
             {
-                if (doc != null) throw new NotSupportedException("Set the text of a paragraph or bookmark.");
+                if (text == null) throw new NotSupportedException("Set the text of a paragraph or bookmark.");
                 text.Clear().Append(value);
+                doc.Changed();
             }
         }
 
         public void InsertAfter(string Text)
         {
-            if (doc != null) doc.Paragraphs.Last.Range.InsertAfter(Text); else text.Append(Text);
+            if (text == null) { doc.Paragraphs.Last.Range.text.Append(Text); doc.Changed(); }
+            else { text.Append(EndsParagraph ? "\r" + Text : Text); doc.Changed(); }
         }
 
         public void InsertBefore(string Text)
         {
-            if (doc != null) doc.Paragraphs.First.Range.InsertBefore(Text); else text.Insert(0, Text);
+            if (text == null) doc.Paragraphs.First.Range.InsertBefore(Text); else { text.Insert(0, Text); doc.Changed(); }
         }
 
         public object Bold { get; set; }
