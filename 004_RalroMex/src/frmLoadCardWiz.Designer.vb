@@ -139,6 +139,7 @@ Partial Class frmLoadCardWiz
         Me.ctlFolders.ContainingControl = Me
         Me.ctlFolders.Location = New System.Drawing.Point(176, 136)
         Me.ctlFolders.Name = "ctlFolders"
+        Me.ctlFolders.CheckBoxes = True
         Me.ctlFolders.OcxState = CType(resources.GetObject("ctlFolders.OcxState"), System.Windows.Forms.AxHost.State)
         Me.ctlFolders.Size = New System.Drawing.Size(336, 112)
         Me.ctlFolders.TabIndex = 51
