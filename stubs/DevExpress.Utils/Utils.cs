@@ -57,6 +57,7 @@ namespace DevExpress.Utils {
 		public Color ForeColor = Color.Empty;
 		public HorzAlignment HAlignment;
 		public VertAlignment VAlignment;
+		public StyleOptions Options = StyleOptions.StyleEnabled;
 		public ViewStyle(params object[] values) {
 			if (values.Length > 0 && values[0] is string) StyleName = (string)values[0];
 			int colours = 0;
@@ -64,11 +65,20 @@ namespace DevExpress.Utils {
 				if (v is Font && Font == null) Font = (Font)v;
 				else if (v is HorzAlignment) HAlignment = (HorzAlignment)v;
 				else if (v is VertAlignment) VAlignment = (VertAlignment)v;
+				else if (v is StyleOptions) Options = (StyleOptions)v;
 				else if (v is Color) {
 					if (colours == 0) BackColor = (Color)v; else if (colours == 1) ForeColor = (Color)v;
 					colours++;
 				}
 			}
+		}
+		/// <summary>Paints text in a cell: the back colour, then the text in the style's font, colour and alignment.</summary>
+		public void DrawString(Graphics graphics, string text, Rectangle bounds) {
+			if (!BackColor.IsEmpty) using (Brush b = new SolidBrush(BackColor)) graphics.FillRectangle(b, bounds);
+			TextFormatFlags flags = TextFormatFlags.EndEllipsis | TextFormatFlags.SingleLine
+				| (HAlignment == HorzAlignment.Far ? TextFormatFlags.Right : HAlignment == HorzAlignment.Center ? TextFormatFlags.HorizontalCenter : TextFormatFlags.Left)
+				| (VAlignment == VertAlignment.Top ? TextFormatFlags.Top : VAlignment == VertAlignment.Bottom ? TextFormatFlags.Bottom : TextFormatFlags.VerticalCenter);
+			TextRenderer.DrawText(graphics, text ?? "", Font ?? Control.DefaultFont, bounds, ForeColor.IsEmpty ? SystemColors.ControlText : ForeColor, flags);
 		}
 		/// <summary>Gives a control this style's font and colours.</summary>
 		public void ApplyTo(Control c) {
@@ -95,12 +105,16 @@ namespace DevExpress.Utils {
 		public event EventHandler Changed;
 		public void AddReplace(string name, ViewStyle style) {styles[name] = style; OnChanged();}
 		public void AddReplace(string element, string styleName) {styles[element] = styleName; OnChanged();}
-		/// <summary>The style for a name or element, following an element's pointer to its named style.</summary>
+		/// <summary>The style for a name or element, following an element's pointer to its named style; a new one if there is none yet.</summary>
 		public ViewStyle this[string name] {
 			get {
-				object o = styles[name];
-				if (o is string) o = styles[(string)o];
-				return o as ViewStyle;
+				string styleName = StyleNameOf(name);
+				ViewStyle style = styles[styleName] as ViewStyle;
+				if (style == null) {
+					style = new ViewStyle(styleName);
+					styles[styleName] = style;
+				}
+				return style;
 			}
 		}
 		/// <summary>The name of the style an element points at (or the element itself).</summary>
