@@ -222,8 +222,12 @@ namespace ActiproSoftware.Wizard
             finish.Enabled = i >= 0 && i == Pages.Count - 1;
         }
 
+        // Buttons keep room for a line of their font, which Mono does not draw when it does not fit.
         void LayoutButtons()
         {
+            int h = Math.Max(23, Font.Height + 8);
+            foreach (var b in new[] { help, back, next, finish, cancel }) b.Height = h;
+            if (buttonBar.Height != h + 16) buttonBar.Height = h + 16;
             int x = buttonBar.Width - 8;
             foreach (var b in new[] { cancel, finish, next, back })
             {
