@@ -80,6 +80,7 @@ namespace DevExpress.XtraBars {
 		BarItemVisibility visibility = BarItemVisibility.Always;
 		BarShortcut itemShortcut;
 		internal readonly List<ToolStripItem> Views = new List<ToolStripItem>();
+		readonly Dictionary<ToolStripItem, ToolStripSeparator> groupSeparators = new Dictionary<ToolStripItem, ToolStripSeparator>();
 		public Guid CategoryGuid;
 		public int Id;
 		public string Name = "";
@@ -118,10 +119,15 @@ namespace DevExpress.XtraBars {
 			view.Click += delegate {OnViewClick(link);};
 			return Register(view, place);
 		}
+		/// <summary>The separator before a view that begins a group is shown and hidden with it.</summary>
+		internal void SetGroupSeparator(ToolStripItem view, ToolStripSeparator separator) {
+			groupSeparators[view] = separator;
+			separator.Visible = IsShown;
+		}
 		internal ToolStripItem Register(ToolStripItem view, ViewPlace place) {
 			view.Tag = place;
 			Views.Add(view);
-			view.Disposed += delegate {Views.Remove(view);};
+			view.Disposed += delegate {Views.Remove(view); groupSeparators.Remove(view);};
 			ApplyTo(view);
 			return view;
 		}
@@ -129,8 +135,9 @@ namespace DevExpress.XtraBars {
 		internal virtual void ApplyTo(ToolStripItem view) {
 			ViewPlace place = (ViewPlace)view.Tag;
 			view.Text = caption;
-			view.ToolTipText = hint != "" ? hint : description != "" ? description : caption.Replace("&", "");
-			view.Visible = IsShown;
+			view.AutoToolTip = false;
+			if (place == ViewPlace.ToolBar || place == ViewPlace.StatusBar) view.ToolTipText = hint != "" ? hint : description;
+			ApplyVisibility(view);
 			bool large = place != ViewPlace.Menu && this is BarLargeButtonItem;
 			Image image = large ? LargeImage : SmallImage;
 			if (!(view is ToolStripControlHost)) view.Image = image;
@@ -145,6 +152,11 @@ namespace DevExpress.XtraBars {
 			if (mi != null && itemShortcut != null && place == ViewPlace.Menu) {
 				try {mi.ShortcutKeys = itemShortcut.Key;} catch (Exception) {mi.ShortcutKeyDisplayString = new KeysConverter().ConvertToString(itemShortcut.Key);}
 			}
+		}
+		internal void ApplyVisibility(ToolStripItem view) {
+			view.Visible = IsShown;
+			ToolStripSeparator separator;
+			if (groupSeparators.TryGetValue(view, out separator)) separator.Visible = IsShown;
 		}
 		/// <summary>Brings every view up to date (on the thread that owns it).</summary>
 		internal void UpdateViews() {
@@ -217,11 +229,9 @@ namespace DevExpress.XtraBars {
 				split.ButtonClick += delegate {OnViewClick(link);};
 				view = split;
 			}
-			foreach (BarItemLink child in linksPersistInfo.CreateLinks()) {
-				if (child.Item == this) continue;
-				if (child.BeginGroup && view.DropDownItems.Count > 0) view.DropDownItems.Add(new ToolStripSeparator());
-				view.DropDownItems.Add(child.Item.CreateView(child, ViewPlace.Menu));
-			}
+			List<BarItemLink> children = linksPersistInfo.CreateLinks();
+			children.RemoveAll(delegate(BarItemLink child) {return child.Item == this;});
+			BarManager.AddLinks(view.DropDownItems, children, ViewPlace.Menu);
 			return Register(view, place);
 		}
 	}
@@ -344,7 +354,7 @@ namespace DevExpress.XtraBars {
 			return Register(new ToolStripControlHost(editor), place);
 		}
 		internal override void ApplyTo(ToolStripItem view) {
-			view.Visible = IsShown;
+			ApplyVisibility(view);
 			view.ToolTipText = Description;
 		}
 	}

@@ -139,8 +139,11 @@ namespace DevExpress.XtraBars {
 		/// <summary>Adds the views of links to a menu, tool bar or drop-down, with separators where groups begin.</summary>
 		internal static void AddLinks(ToolStripItemCollection target, List<BarItemLink> links, ViewPlace place) {
 			foreach (BarItemLink link in links) {
-				if (link.BeginGroup && target.Count > 0) target.Add(new ToolStripSeparator());
-				target.Add(link.Item.CreateView(link, place));
+				ToolStripSeparator separator = null;
+				if (link.BeginGroup && target.Count > 0) target.Add(separator = new ToolStripSeparator());
+				ToolStripItem view = link.Item.CreateView(link, place);
+				if (separator != null) link.Item.SetGroupSeparator(view, separator);
+				target.Add(view);
 			}
 		}
 
@@ -185,17 +188,16 @@ namespace DevExpress.XtraBars {
 			int index = style == BarDockStyle.Top ? 0 : style == BarDockStyle.Bottom ? 1 : style == BarDockStyle.Left ? 2 : style == BarDockStyle.Right ? 3 : 0;
 			return index < dockControls.Count ? dockControls[index] : null;
 		}
-		/// <summary>Makes each side as high (or wide) as the visible bars in it.</summary>
+		/// <summary>Makes each side as high (or wide) as the shown bars in it.</summary>
 		internal void SizeDockControls() {
+			int[] size = new int[4];
+			foreach (Bar bar in bars) {
+				if (bar.Strip == null || !bar.Visible || bar.Strip.Items.Count == 0) continue;
+				int side = dockControls.IndexOf(DockControlFor(bar.DockStyle));
+				if (side >= 0 && side < 4) size[side] += side < 2 ? bar.Strip.Height : bar.Strip.Width;
+			}
 			for (int i = 0; i < dockControls.Count && i < 4; i++) {
-				int size = 0;
-				foreach (Control c in dockControls[i].Controls) {
-					if (!((ToolStrip)c).Items.Count.Equals(0) && ((ToolStrip)c).Visible) {
-						Size pref = c.GetPreferredSize(Size.Empty);
-						size += i < 2 ? Math.Max(pref.Height, c.Height) : Math.Max(pref.Width, c.Width);
-					}
-				}
-				if (i < 2) dockControls[i].Height = size; else dockControls[i].Width = size;
+				if (i < 2) dockControls[i].Height = size[i]; else dockControls[i].Width = size[i];
 			}
 		}
 
@@ -215,13 +217,25 @@ namespace DevExpress.XtraBars {
 					case BarDockStyle.Top: w.Dock = DockStyle.Top; w.Height = w.DockedSize.Height; break;
 					case BarDockStyle.Bottom: w.Dock = DockStyle.Bottom; w.Height = w.DockedSize.Height; break;
 				}
-				// Inside the bars (which dock first, from the end of the list) and outside the filled client area.
-				int index = Form.Controls.Count - 1;
-				foreach (BarDockControl dc in dockControls)
-					if (dc.Parent == Form) index = Math.Min(index, Form.Controls.GetChildIndex(dc));
-				Form.Controls.SetChildIndex(w, index);
+				OrderDockedWindows();
 				w.Visible = w.DockWindowVisible;
 			}
+		}
+
+		/// <summary>
+		/// Puts the docked windows inside the bars and outside the rest of the form: the form docks its controls
+		/// from the end of its list, so the list ends with the windows from the highest dock row (innermost) to
+		/// row 0, then the bars' dock controls.
+		/// </summary>
+		void OrderDockedWindows() {
+			List<BarDockWindow> docked = DockWindows.FindAll(delegate(BarDockWindow w) {return w.Parent == Form;});
+			docked.Sort(delegate(BarDockWindow a, BarDockWindow b) {return a.DockRow != b.DockRow ? b.DockRow - a.DockRow : b.DockCol - a.DockCol;});
+			List<Control> sides = new List<Control>();
+			foreach (Control c in Form.Controls) if (c is BarDockControl && dockControls.Contains((BarDockControl)c)) sides.Add(c);
+			Form.SuspendLayout();
+			foreach (BarDockWindow w in docked) Form.Controls.SetChildIndex(w, Form.Controls.Count - 1);
+			foreach (Control c in sides) Form.Controls.SetChildIndex(c, Form.Controls.Count - 1);
+			Form.ResumeLayout();
 		}
 
 		/// <summary>Writes the bars' and dock windows' layout (visibility, side, row, size) as XML.</summary>
