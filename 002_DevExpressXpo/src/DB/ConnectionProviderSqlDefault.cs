@@ -8,7 +8,6 @@ using DevExpress.Xpo.Metadata;
 using DevExpress.Xpo.Helpers;
 using DevExpress.Xpo.DB.Helpers;
 using System.Text;
-using DevExpress.Data.Filtering;
 using System.Data.Common;
 
 namespace DevExpress.Xpo.DB{

@@ -50,7 +50,7 @@ namespace DevExpress.Xpo.Generators {
                 }
                 else
                     value = member.GetConst(value, targetMember);
-                ValueConverter converter = member.Converter;
+                DevExpress.Xpo.DB.ValueConverter converter = member.Converter;
                 if(converter != null)
                     value = converter.ConvertToStorageType(value);
                 return value;

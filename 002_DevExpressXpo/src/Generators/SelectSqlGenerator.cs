@@ -31,7 +31,7 @@ namespace DevExpress.Xpo.Generators {
             foreach(SortProperty sort in sorting) {
                 AssociationNode node = GetPropertyNode(sort.PropertyName, false, out member);
                 StringListHelper.AddFormat(pieces, "{0}.[{1}] {2}", node.Alias, FormatColumn(member.MappingField), 
-                    sort.Direction == DevExpress.Xpo.DB.SortingDirection.Ascending ? "asc" : "desc");
+                    sort.Direction == DevExpress.Xpo.SortingDirection.Ascending ? "asc" : "desc");
             }
             return StringListHelper.DelimitedText(pieces, ",");
         }

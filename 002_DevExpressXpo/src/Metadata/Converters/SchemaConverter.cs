@@ -5,7 +5,6 @@ using System.Xml;
 using System.Reflection;
 using System.Data;
 using System.Text;
-using DevExpress.Data.Filtering;
 using DevExpress.Xpo.Metadata;
 using DevExpress.Xpo.Metadata.Helpers;
 using DevExpress.Xpo.DB;

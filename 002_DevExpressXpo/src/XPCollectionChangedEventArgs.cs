@@ -1,0 +1,9 @@
+using System;
+
+namespace DevExpress.Xpo {
+	/// <summary>
+	/// Arguments of XPCollectionChangedEventHandler.
+	/// </summary>
+	public class XPCollectionChangedEventArgs : EventArgs {
+	}
+}
