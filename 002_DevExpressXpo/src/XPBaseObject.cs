@@ -1,5 +1,6 @@
 using System;
 using System.Collections;
+using DevExpress.Xpo.Helpers;
 using DevExpress.Xpo.Metadata;
 
 namespace DevExpress.Xpo {
@@ -58,7 +59,7 @@ namespace DevExpress.Xpo {
 		/// A persistent object's key, as a parameter stands for the object.
 		/// </summary>
 		public static object GetKeyValue(IXPSimpleObject theObject) {
-			return theObject.ClassInfo.KeyProperty.GetValue(theObject);
+			return ObjectCache.GetId(theObject);
 		}
 	}
 }

@@ -17,7 +17,7 @@ namespace DevExpress.Xpo.Tests {
 			return new SqlTypeMapping[] {
 				new SqlTypeMapping(typeof(LongString), "text"), new SqlTypeMapping(typeof(string), "varchar"),
 				new SqlTypeMapping(typeof(bool), "bit"), new SqlTypeMapping(typeof(int), "integer"), new SqlTypeMapping(typeof(Enum), "integer"),
-				new SqlTypeMapping(typeof(DateTime), "datetime"), new SqlTypeMapping(typeof(double), "float"),
+				new SqlTypeMapping(typeof(DateTime), "datetime"), new SqlTypeMapping(typeof(double), "float"), new SqlTypeMapping(typeof(float), "real"),
 			};
 		}
 		protected override string AddAppendedParameter(int number) { return "@p" + number; }
