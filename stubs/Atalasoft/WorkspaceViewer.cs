@@ -1,0 +1,242 @@
+// Stand-in for Atalasoft DotImage's WorkspaceViewer and Magnifier (Atalasoft.Imaging.WinControls) as RalroMex
+// calls them: a scrolling control that paints its image at the zoom asked (or fitted), reports the image pixel
+// under the mouse (MouseMovePixel) and shows a magnifier loupe while the left button is down.
+using System;
+using System.Drawing;
+using System.Drawing.Drawing2D;
+using System.Windows.Forms;
+using Atalasoft.Imaging.ColorManagement;
+using ImageCommand = Atalasoft.Imaging.ImageProcessing.ImageCommand;
+
+namespace Atalasoft.Imaging.WinControls
+{
+    public enum AutoZoomMode
+    {
+        None = 0,
+        BestFit = 1
+    }
+
+    public enum MouseToolType
+    {
+        None,
+        Magnifier
+    }
+
+    public enum AntialiasDisplayMode
+    {
+        None,
+        Antialias
+    }
+
+    public enum ScrollBarVisibility
+    {
+        Standard
+    }
+
+    /// <summary>The loupe: Size on screen, Zoom times the view's zoom.</summary>
+    public class Magnifier
+    {
+        public Size Size { get; set; } = new Size(100, 100);
+        public double Zoom { get; set; } = 2;
+        public Color BackColor { get; set; } = Color.White;
+        public Color BorderColor { get; set; } = Color.Black;
+        public int BorderWidth { get; set; } = 1;
+        public Image BackgroundImage { get; set; }
+    }
+
+    public class WorkspaceViewer : ScrollableControl
+    {
+        private AtalaImage image;
+        private double zoom = 1;
+        private AutoZoomMode autoZoom;
+        private bool centered;
+        private Point? loupeAt;
+
+        public WorkspaceViewer()
+        {
+            DoubleBuffered = true;
+            ResizeRedraw = true;
+            AutoScroll = true;
+        }
+
+        /// <summary>Raised on mouse moves over the image, with X and Y in image pixels.</summary>
+        public event MouseEventHandler MouseMovePixel;
+
+        public AtalaImage Image
+        {
+            get { return image; }
+            set { image = value; Relayout(); }
+        }
+
+        /// <summary>Screen pixels per image pixel; while AutoZoom fits the image, the fitted zoom.</summary>
+        public double Zoom
+        {
+            get { return autoZoom == AutoZoomMode.BestFit && HasImage ? Math.Min((double)ClientSize.Width / image.Width, (double)ClientSize.Height / image.Height) : zoom; }
+            set { zoom = value; Relayout(); }
+        }
+
+        public AutoZoomMode AutoZoom
+        {
+            get { return autoZoom; }
+            set { autoZoom = value; Relayout(); }
+        }
+
+        /// <summary>Centres an image smaller than the view.</summary>
+        public bool Centered
+        {
+            get { return centered; }
+            set { centered = value; Invalidate(); }
+        }
+
+        /// <summary>A rectangle of the image shown with a dashed frame; empty for none.</summary>
+        public Rectangle Selection { get; set; }
+
+        /// <summary>Setting a rectangle of the image zooms and scrolls the view to show it.</summary>
+        public Rectangle ZoomRectangle
+        {
+            get { return new Rectangle(ScrollPosition.X, ScrollPosition.Y, (int)(ClientSize.Width / Zoom), (int)(ClientSize.Height / Zoom)); }
+            set
+            {
+                if (value.Width <= 0 || value.Height <= 0) return;
+                autoZoom = AutoZoomMode.None;
+                Zoom = Math.Min((double)ClientSize.Width / value.Width, (double)ClientSize.Height / value.Height);
+                ScrollPosition = new Point((int)(value.X * zoom), (int)(value.Y * zoom));
+            }
+        }
+
+        public Point ScrollPosition
+        {
+            get { return new Point(-AutoScrollPosition.X, -AutoScrollPosition.Y); }
+            set { AutoScrollPosition = value; Invalidate(); }
+        }
+
+        public Size ScrollSize
+        {
+            get { return AutoScrollMinSize; }
+            set { AutoScrollMinSize = value; }
+        }
+
+        public Magnifier Magnifier { get; } = new Magnifier();
+        public MouseToolType MouseTool { get; set; }
+        public AntialiasDisplayMode AntialiasDisplay { get; set; } = AntialiasDisplayMode.Antialias;
+        public ScrollBarVisibility ScrollBarStyle { get; set; }
+        public bool SmoothScroll { get; set; }
+        public bool AutoDispose { get; set; }
+        public bool AutoUpdate { get; set; } = true;
+
+        // No colour-matching engine is here: the image is shown as it is, whatever these say.
+        public bool ColorManage { get; set; }
+        public ColorProfile DisplayProfile { get; set; }
+        public ColorProfile OutputProfile { get; set; }
+        public RenderingIntent RenderingIntent { get; set; }
+
+        public void ApplyCommand(ImageCommand command)
+        {
+            Image = command.ApplyToImage(image);
+        }
+
+        private bool HasImage
+        {
+            get { return image != null && image.ImageData != IntPtr.Zero && image.Width > 0; }
+        }
+
+        private void Relayout()
+        {
+            AutoScrollMinSize = autoZoom == AutoZoomMode.BestFit || !HasImage ? Size.Empty : new Size((int)(image.Width * zoom), (int)(image.Height * zoom));
+            Invalidate();
+        }
+
+        /// <summary>Where the image lies in client coordinates.</summary>
+        private RectangleF ImageBounds()
+        {
+            double z = Zoom;
+            float w = (float)(image.Width * z), h = (float)(image.Height * z);
+            float x = AutoScrollPosition.X, y = AutoScrollPosition.Y;
+            if (centered || autoZoom == AutoZoomMode.BestFit)
+            {
+                if (w < ClientSize.Width) x = (ClientSize.Width - w) / 2;
+                if (h < ClientSize.Height) y = (ClientSize.Height - h) / 2;
+            }
+            return new RectangleF(x, y, w, h);
+        }
+
+        private PointF ToImage(Point client)
+        {
+            RectangleF bounds = ImageBounds();
+            double z = Zoom;
+            return new PointF((float)((client.X - bounds.X) / z), (float)((client.Y - bounds.Y) / z));
+        }
+
+        protected override void OnPaint(PaintEventArgs e)
+        {
+            base.OnPaint(e);
+            if (!HasImage) return;
+            RectangleF bounds = ImageBounds();
+            Graphics g = e.Graphics;
+            g.InterpolationMode = AntialiasDisplay == AntialiasDisplayMode.None ? InterpolationMode.NearestNeighbor : InterpolationMode.HighQualityBicubic;
+            g.PixelOffsetMode = PixelOffsetMode.Half;
+            g.DrawImage(image.Bitmap, bounds, new RectangleF(0, 0, image.Width, image.Height), GraphicsUnit.Pixel);
+            if (!Selection.IsEmpty)
+            {
+                float z = (float)Zoom;
+                using (Pen dashed = new Pen(Color.Black) { DashStyle = DashStyle.Dash })
+                    g.DrawRectangle(dashed, bounds.X + Selection.X * z, bounds.Y + Selection.Y * z, Selection.Width * z, Selection.Height * z);
+            }
+            if (loupeAt.HasValue) PaintLoupe(g, loupeAt.Value);
+        }
+
+        private void PaintLoupe(Graphics g, Point at)
+        {
+            Size size = Magnifier.Size;
+            Rectangle loupe = new Rectangle(at.X - size.Width / 2, at.Y - size.Height / 2, size.Width, size.Height);
+            double scale = Zoom * Magnifier.Zoom;
+            PointF centre = ToImage(at);
+            float w = (float)(size.Width / scale), h = (float)(size.Height / scale);
+            using (SolidBrush back = new SolidBrush(Magnifier.BackColor)) g.FillRectangle(back, loupe);
+            g.InterpolationMode = InterpolationMode.NearestNeighbor;
+            g.DrawImage(image.Bitmap, loupe, new RectangleF(centre.X - w / 2, centre.Y - h / 2, w, h), GraphicsUnit.Pixel);
+            if (Magnifier.BorderWidth > 0)
+                using (Pen border = new Pen(Magnifier.BorderColor, Magnifier.BorderWidth)) g.DrawRectangle(border, loupe);
+        }
+
+        protected override void OnMouseDown(MouseEventArgs e)
+        {
+            if (MouseTool == MouseToolType.Magnifier && e.Button == MouseButtons.Left && HasImage)
+            {
+                loupeAt = e.Location;
+                Invalidate();
+            }
+            base.OnMouseDown(e);
+        }
+
+        protected override void OnMouseMove(MouseEventArgs e)
+        {
+            base.OnMouseMove(e);
+            if (!HasImage) return;
+            if (loupeAt.HasValue)
+            {
+                loupeAt = e.Location;
+                Invalidate();
+            }
+            PointF pixel = ToImage(e.Location);
+            if (pixel.X >= 0 && pixel.Y >= 0 && pixel.X < image.Width && pixel.Y < image.Height && MouseMovePixel != null)
+                MouseMovePixel(this, new MouseEventArgs(e.Button, e.Clicks, (int)pixel.X, (int)pixel.Y, e.Delta));
+        }
+
+        protected override void OnMouseUp(MouseEventArgs e)
+        {
+            if (loupeAt.HasValue)
+            {
+                loupeAt = null;
+                Invalidate();
+            }
+            base.OnMouseUp(e);
+        }
+
+        protected override void OnScroll(ScrollEventArgs se)
+        {
+            base.OnScroll(se);
+            Invalidate();
+        }
+    }
+}
