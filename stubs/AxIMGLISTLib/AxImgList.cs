@@ -206,7 +206,7 @@ namespace AxIMGLISTLib {
 		/// <summary>Sets a cell's thumbnail (a GDI bitmap handle, copied; the caller keeps it), caption and user data.
 		/// A zero handle leaves the cell without a thumbnail.</summary>
 		public void SetCell(short cell, int hBitmap, string caption, int userData) {
-			Bitmap copy = hBitmap != 0 ? FromHandle(hBitmap) : null;
+			Bitmap copy = BitmapHandle.ToBitmap(hBitmap);
 			lock (sync) {
 				if (cell < 0 || cell >= cells.Count) return;
 				Cell c = cells[cell];
@@ -245,7 +245,7 @@ namespace AxIMGLISTLib {
 		}
 		/// <summary>Registers glyph number index (a GDI bitmap handle, copied) with its tool tip and user data.</summary>
 		public void SetGlyph(short index, int hBitmap, string toolTip, short userData) {
-			Bitmap copy = hBitmap != 0 ? FromHandle(hBitmap) : null;
+			Bitmap copy = BitmapHandle.ToBitmap(hBitmap);
 			lock (sync) glyphs[index] = new Glyph { Image = copy, ToolTip = toolTip, UserData = userData };
 			Repaint();
 		}
@@ -266,9 +266,6 @@ namespace AxIMGLISTLib {
 				}
 			}
 			Repaint();
-		}
-		static Bitmap FromHandle(int hBitmap) {
-			using (Image img = Image.FromHbitmap(new IntPtr(hBitmap))) return new Bitmap(img);
 		}
 		#endregion
 
@@ -478,7 +475,7 @@ namespace AxIMGLISTLib {
 				}
 				string[] lines = c.Caption.Split(new[] { "\r\n", "\r", "\n" }, StringSplitOptions.None);
 				string text = string.Join("\n", lines, 0, Math.Min(lines.Length, (int)captionLines));
-				Color fore = back.GetBrightness() > 0.5 ? Color.Black : Color.White;
+				Color fore = back.R * 299 + back.G * 587 + back.B * 114 > 140000 ? Color.Black : Color.White;
 				TextRenderer.DrawText(g, text, font, cap, fore, TextFormatFlags.HorizontalCenter | TextFormatFlags.Top | TextFormatFlags.EndEllipsis);
 			}
 			if (c.Selected) {
