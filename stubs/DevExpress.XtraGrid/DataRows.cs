@@ -18,9 +18,9 @@ namespace DevExpress.XtraGrid {
 			return new PropertyDescriptorCollection(null);
 		}
 		/// <summary>Reads a field of a row: a property the list describes, else a dotted path ("IPTC.Caption") walked member by member.</summary>
-		public static object Value(IList list, object row, string field) {
+		public static object Value(PropertyDescriptorCollection properties, object row, string field) {
 			if(row == null || string.IsNullOrEmpty(field)) return null;
-			PropertyDescriptor pd = Properties(list).Find(field, true);
+			PropertyDescriptor pd = properties.Find(field, true);
 			if(pd != null) return pd.GetValue(row);
 			object value = row;
 			foreach(string part in field.Split('.')) {
@@ -33,6 +33,11 @@ namespace DevExpress.XtraGrid {
 		}
 		public static void SetValue(IList list, object row, string field, object value) {
 			PropertyDescriptor pd = Properties(list).Find(field, true);
+			int dot = field.LastIndexOf('.');
+			if(pd == null && dot > 0) {
+				row = Value(Properties(list), row, field.Substring(0, dot));
+				if(row != null) pd = TypeDescriptor.GetProperties(row).Find(field.Substring(dot + 1), true);
+			}
 			if(pd == null || pd.IsReadOnly) return;
 			if(value != null && value != DBNull.Value && !pd.PropertyType.IsInstanceOfType(value)) {
 				Type type = Nullable.GetUnderlyingType(pd.PropertyType) ?? pd.PropertyType;

@@ -5,6 +5,7 @@
 using System;
 using System.Collections;
 using System.Collections.Generic;
+using System.ComponentModel;
 using System.IO;
 using System.Text;
 using System.Xml;
@@ -95,10 +96,11 @@ namespace DevExpress.XtraGrid.Export {
 			string[] captions = columns.ConvertAll(c => c.Caption).ToArray();
 			List<string[]> rows = new List<string[]>();
 			IList list = view.GridControl == null ? null : view.GridControl.List;
+			PropertyDescriptorCollection properties = DataRows.Properties(list);
 			for(int handle = 0; list != null && handle < list.Count; handle++) {
 				if(!ExportAll && view.GridControl.CurrentRow != null && view.GridControl.RowHandle(view.GridControl.CurrentRow.Index) != handle) continue;
 				object row = list[handle];
-				rows.Add(columns.ConvertAll(c => DataRows.Text(DataRows.Value(list, row, c.FieldName))).ToArray());
+				rows.Add(columns.ConvertAll(c => DataRows.Text(DataRows.Value(properties, row, c.FieldName))).ToArray());
 			}
 			provider.Export(captions, rows);
 		}

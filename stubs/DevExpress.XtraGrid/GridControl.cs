@@ -75,7 +75,7 @@ namespace DevExpress.XtraGrid {
 			try {
 				foreach(DataGridViewRow row in Rows) {
 					if(!(row.Tag is int) || (int)row.Tag != rowHandle || list == null || rowHandle >= list.Count) continue;
-					foreach(DataGridViewColumn column in Columns) row.Cells[column.Index].Value = DataRows.Value(list, list[rowHandle], ((GridColumn)column.Tag).FieldName);
+					foreach(DataGridViewColumn column in Columns) row.Cells[column.Index].Value = DataRows.Value(DataRows.Properties(list), list[rowHandle], ((GridColumn)column.Tag).FieldName);
 				}
 			} finally {
 				building = false;
@@ -114,14 +114,15 @@ namespace DevExpress.XtraGrid {
 					if(column.Width > 0) gridColumn.Width = column.Width;
 					Columns.Add(gridColumn);
 				}
-				DevExpress.Utils.ViewStyle even = styles["EvenRow"], odd = styles["OddRow"];
-				if(even != null) RowsDefaultCellStyle.BackColor = even.BackColor;
-				if(odd != null) AlternatingRowsDefaultCellStyle.BackColor = odd.BackColor;
+				// Row handle 0 is an even row; the grid's alternating rows are the odd ones.
+				Color even = styles["EvenRow"].BackColor, odd = styles["OddRow"].BackColor;
+				if(!even.IsEmpty) RowsDefaultCellStyle.BackColor = even;
+				if(!odd.IsEmpty) AlternatingRowsDefaultCellStyle.BackColor = odd;
 				if(list == null || shown.Count == 0) return;
 				bool preview = mainView.ShowsPreview;
 				for(int i = 0; i < list.Count; i++) {
 					object[] values = new object[shown.Count];
-					for(int c = 0; c < shown.Count; c++) values[c] = DataRows.Value(list, list[i], shown[c].FieldName);
+					for(int c = 0; c < shown.Count; c++) values[c] = DataRows.Value(properties, list[i], shown[c].FieldName);
 					DataGridViewRow row = Rows[Rows.Add(values)];
 					row.Tag = i;
 					if(mainView.RowHeight > 0) row.Height = mainView.RowHeight;
@@ -158,7 +159,7 @@ namespace DevExpress.XtraGrid {
 			base.OnRowPostPaint(e);
 			DataGridViewRow row = Rows[e.RowIndex];
 			if(mainView == null || row.DividerHeight <= 0) return;
-			object text = DataRows.Value(List, mainView.GetRow(RowHandle(e.RowIndex)), mainView.PreviewFieldName);
+			object text = DataRows.Value(DataRows.Properties(List), mainView.GetRow(RowHandle(e.RowIndex)), mainView.PreviewFieldName);
 			Rectangle bounds = new Rectangle(e.RowBounds.Left + RowHeadersWidth, e.RowBounds.Bottom - row.DividerHeight, e.RowBounds.Width - RowHeadersWidth, row.DividerHeight);
 			e.Graphics.FillRectangle(SystemBrushes.Window, bounds);
 			bounds.Offset(8, 2);

@@ -29,7 +29,7 @@ namespace DevExpress.XtraPrinting {
 				if(text != null && !string.IsNullOrEmpty(text.Text)) {
 					using(Font font = BrickGraphics.WorldFont(text.Font))
 					using(Brush fore = new SolidBrush(text.ForeColor))
-						g.DrawString(text.Text, font, fore, r, text.StringFormat == null ? StringFormat.GenericDefault : text.StringFormat.Value);
+						DrawText(g, text.Text, font, fore, r, text.StringFormat == null ? StringFormat.GenericDefault : text.StringFormat.Value);
 				} else if(image != null && image.Image != null) {
 					g.DrawImage(image.Image, r);
 				} else if(line != null) {
@@ -42,6 +42,39 @@ namespace DevExpress.XtraPrinting {
 						if((brick.Sides & BorderSide.Right) != 0) g.DrawLine(pen, r.Right, r.Top, r.Right, r.Bottom);
 						if((brick.Sides & BorderSide.Bottom) != 0) g.DrawLine(pen, r.Left, r.Bottom, r.Right, r.Bottom);
 					}
+			}
+		}
+
+		/// <summary>
+		/// Wraps the text at word breaks to the rectangle's width and draws it line by line, aligned as the format says.
+		/// Mono's printer graphics draw nothing for text given a layout rectangle, so each line goes to a point.
+		/// </summary>
+		static void DrawText(Graphics g, string text, Font font, Brush brush, RectangleF r, StringFormat format) {
+			List<string> lines = new List<string>();
+			foreach(string paragraph in text.Replace("\r", "").Split('\n')) {
+				string line = "";
+				foreach(string word in paragraph.Split(' ')) {
+					string longer = line.Length == 0 ? word : line + " " + word;
+					// Widths measured on another graphics may differ by a few percent.
+					if(line.Length > 0 && g.MeasureString(longer, font).Width > r.Width * 1.1f) {
+						lines.Add(line);
+						line = word;
+					} else {
+						line = longer;
+					}
+				}
+				lines.Add(line);
+			}
+			float lineHeight = g.MeasureString("Wg", font).Height;
+			float y = r.Top;
+			if(format.LineAlignment == StringAlignment.Center) y += (r.Height - lines.Count * lineHeight) / 2;
+			else if(format.LineAlignment == StringAlignment.Far) y = r.Bottom - lines.Count * lineHeight;
+			foreach(string line in lines) {
+				if(y > r.Top && y + lineHeight > r.Bottom + 1) break;
+				float width = g.MeasureString(line, font).Width;
+				float x = format.Alignment == StringAlignment.Center ? r.Left + (r.Width - width) / 2 : format.Alignment == StringAlignment.Far ? r.Right - width : r.Left;
+				g.DrawString(line, font, brush, x, y);
+				y += lineHeight;
 			}
 		}
 

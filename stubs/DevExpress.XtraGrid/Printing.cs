@@ -106,11 +106,15 @@ namespace DevExpress.XtraPrinting {
 		internal List<KeyValuePair<Brick, RectangleF>> Items {get; private set;}
 	}
 
-	/// <summary>Paper and margins in hundredths of an inch (Letter unless changed).</summary>
+	/// <summary>Paper and margins in hundredths of an inch: the default printer's paper, else Letter.</summary>
 	public class XtraPageSettings {
 		public XtraPageSettings() {
 			PaperSize = new Size(850, 1100);
 			LeftMargin = RightMargin = TopMargin = BottomMargin = 100;
+			if(PrintingSystem.PrinterInstalled) {
+				System.Drawing.Printing.PaperSize paper = new PrinterSettings().DefaultPageSettings.PaperSize;
+				PaperSize = new Size(paper.Width, paper.Height);
+			}
 		}
 		public Size PaperSize {get; set;}
 		public bool Landscape {get; set;}
@@ -326,7 +330,7 @@ namespace DevExpress.XtraPrinting {
 				if(dialog.ShowDialog() == DialogResult.OK) document.Print();
 			}
 		}
-		static bool PrinterInstalled {
+		internal static bool PrinterInstalled {
 			get {
 				try {return PrinterSettings.InstalledPrinters.Count > 0;} catch(Exception) {return false;}
 			}
@@ -343,9 +347,16 @@ namespace DevExpress.XtraPrinting {
 			document.PrintPage += delegate(object sender, PrintPageEventArgs e) {
 				if(next < Pages.Count) {
 					if(BeforePagePaint != null) BeforePagePaint(this, new PageEventArgs(Pages[next]));
-					e.Graphics.PageUnit = GraphicsUnit.Document;
-					if(!document.PrintController.IsPreview) e.Graphics.TranslateTransform(-e.PageSettings.HardMarginX * 3f, -e.PageSettings.HardMarginY * 3f);
+					// Page units scaled down to document units: Mono places text right only in hundredths of an inch on
+					// its preview and only in points on its printers. The printer's graphics may serve the next page too.
+					bool preview = document.PrintController.IsPreview;
+					float perInch = preview ? 100f : 72f;
+					System.Drawing.Drawing2D.GraphicsState state = e.Graphics.Save();
+					e.Graphics.PageUnit = preview ? GraphicsUnit.Display : GraphicsUnit.Point;
+					if(!preview) e.Graphics.TranslateTransform(-e.PageSettings.HardMarginX * perInch / 100f, -e.PageSettings.HardMarginY * perInch / 100f);
+					e.Graphics.ScaleTransform(perInch / 300f, perInch / 300f);
 					PageRenderer.Draw(e.Graphics, Pages[next]);
+					e.Graphics.Restore(state);
 				}
 				next++;
 				e.HasMorePages = next < Pages.Count;

@@ -124,7 +124,7 @@ namespace DevExpress.XtraReports.UI {
 		/// <summary>A field of the row being printed.</summary>
 		public object GetCurrentColumnValue(string columnName) {
 			if(rows == null || currentRow < 0 || currentRow >= rows.Count) return null;
-			return DevExpress.XtraGrid.DataRows.Value(rows, rows[currentRow], columnName);
+			return DevExpress.XtraGrid.DataRows.Value(DevExpress.XtraGrid.DataRows.Properties(rows), rows[currentRow], columnName);
 		}
 		/// <summary>Lays the report out on pages, one detail band per row of the data source.</summary>
 		public void CreateDocument() {
@@ -165,7 +165,7 @@ namespace DevExpress.XtraReports.UI {
 				foreach(XRBinding binding in control.DataBindings) {
 					if(binding.PropertyName != "Text") continue;
 					IList list = DevExpress.XtraGrid.DataRows.List(binding.DataSource) ?? rows;
-					object value = list == null || currentRow < 0 || currentRow >= list.Count ? null : DevExpress.XtraGrid.DataRows.Value(list, list[currentRow], binding.DataMember);
+					object value = list == null || currentRow < 0 || currentRow >= list.Count ? null : DevExpress.XtraGrid.DataRows.Value(DevExpress.XtraGrid.DataRows.Properties(list), list[currentRow], binding.DataMember);
 					control.Text = string.IsNullOrEmpty(binding.FormatString) ? DevExpress.XtraGrid.DataRows.Text(value) : string.Format(binding.FormatString, value);
 				}
 				control.OnBeforePrint();

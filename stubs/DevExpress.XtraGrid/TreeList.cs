@@ -199,20 +199,21 @@ namespace DevExpress.XtraTreeList {
 				nodesByKey.Clear();
 				IList list = DataRows.List(dataSource);
 				if(list == null) return;
+				PropertyDescriptorCollection props = DataRows.Properties(list);
 				List<TreeListColumn> shown = columns.Visible();
 				TreeListColumn checkColumn = shown.Find(c => c.ColumnEdit is RepositoryItemCheckEdit);
 				if(checkColumn != null) shown.Remove(checkColumn);
-				CheckBoxes = checkColumn != null;
+				if(CheckBoxes != (checkColumn != null)) CheckBoxes = checkColumn != null;
 				TreeListNode[] nodes = new TreeListNode[list.Count];
 				for(int i = 0; i < list.Count; i++) {
 					object row = list[i];
 					TreeListNode node = new TreeListNode();
 					node.Id = i;
-					node.Key = keyFieldName.Length > 0 ? DataRows.Value(list, row, keyFieldName) : i;
+					node.Key = keyFieldName.Length > 0 ? DataRows.Value(props, row, keyFieldName) : i;
 					List<string> texts = new List<string>();
-					foreach(TreeListColumn column in shown) texts.Add(DataRows.Text(DataRows.Value(list, row, column.FieldName)));
+					foreach(TreeListColumn column in shown) texts.Add(DataRows.Text(DataRows.Value(props, row, column.FieldName)));
 					node.Text = texts.Count > 0 ? string.Join("  ", texts.ToArray()) : DataRows.Text(node.Key);
-					if(checkColumn != null) node.Checked = DataRows.Value(list, row, checkColumn.FieldName) as bool? == true;
+					if(checkColumn != null) node.Checked = DataRows.Value(props, row, checkColumn.FieldName) as bool? == true;
 					TreeListNode before;
 					if(node.Key != null && old.TryGetValue(node.Key, out before)) node.Tag = before.Tag;
 					if(node.Key != null && !nodesByKey.ContainsKey(node.Key)) nodesByKey.Add(node.Key, node);
@@ -220,7 +221,7 @@ namespace DevExpress.XtraTreeList {
 				}
 				TreeListNode[] parents = new TreeListNode[nodes.Length];
 				for(int i = 0; i < nodes.Length; i++) {
-					object parentKey = parentFieldName.Length > 0 ? DataRows.Value(list, list[i], parentFieldName) : null;
+					object parentKey = parentFieldName.Length > 0 ? DataRows.Value(props, list[i], parentFieldName) : null;
 					TreeListNode parent;
 					if(parentKey != null && !object.Equals(parentKey, RootValue) && nodesByKey.TryGetValue(parentKey, out parent) && parent != nodes[i])
 						parents[i] = parent;
@@ -236,7 +237,8 @@ namespace DevExpress.XtraTreeList {
 				TreeListColumn sortColumn = columns.SortColumn();
 				List<TreeListNode> ordered = new List<TreeListNode>(nodes);
 				if(sortColumn != null) {
-					Comparison<TreeListNode> byValue = (a, b) => DataRows.Compare(DataRows.Value(list, list[a.Id], sortColumn.FieldName), DataRows.Value(list, list[b.Id], sortColumn.FieldName));
+					object[] sortValues = Array.ConvertAll(nodes, n => DataRows.Value(props, list[n.Id], sortColumn.FieldName));
+					Comparison<TreeListNode> byValue = (a, b) => DataRows.Compare(sortValues[a.Id], sortValues[b.Id]);
 					ordered.Sort((a, b) => {
 						int result = sortColumn.SortOrder == SortOrder.Descending ? byValue(b, a) : byValue(a, b);
 						return result != 0 ? result : a.Id.CompareTo(b.Id);
