@@ -111,6 +111,8 @@ namespace DevExpress.XtraBars {
 		}
 		internal virtual Image LargeImage {get {return largeGlyph ?? SmallImage;}}
 
+		/// <summary>An item shown before the link's view (a caption), or null.</summary>
+		internal virtual ToolStripItem CreateCaptionView(ViewPlace place) {return null;}
 		/// <summary>Makes the Windows Forms item that shows this link.</summary>
 		internal virtual ToolStripItem CreateView(BarItemLink link, ViewPlace place) {
 			ToolStripItem view;
@@ -325,6 +327,7 @@ namespace DevExpress.XtraBars {
 	public class BarEditItem : BarItem {
 		RepositoryItem edit;
 		object editValue;
+		readonly Dictionary<ToolStripItem, IEditValueControl> editors = new Dictionary<ToolStripItem, IEditValueControl>();
 		bool pushing;
 		public event EventHandler EditValueChanged;
 		public RepositoryItem Edit {get {return edit;} set {edit = value; if (Manager != null) Manager.RebuildBars();}}
@@ -335,10 +338,7 @@ namespace DevExpress.XtraBars {
 				editValue = value;
 				pushing = true;
 				try {
-					foreach (ToolStripItem view in Views) {
-						ToolStripControlHost host = view as ToolStripControlHost;
-						if (host != null && host.Control is IEditValueControl) ((IEditValueControl)host.Control).EditValue = value;
-					}
+					foreach (IEditValueControl ev in editors.Values) ev.EditValue = value;
 				} finally {pushing = false;}
 				if (EditValueChanged != null) EditValueChanged(this, EventArgs.Empty);
 			}
@@ -351,10 +351,18 @@ namespace DevExpress.XtraBars {
 				if (editValue != null) ev.EditValue = editValue;
 				ev.EditValueChanged += delegate {if (!pushing) EditValue = ev.EditValue;};
 			}
-			return Register(new ToolStripControlHost(editor), place);
+			ToolStripControlHost view = new ToolStripControlHost(editor);
+			if (ev != null) editors[view] = ev;
+			view.Disposed += delegate {editors.Remove(view);};
+			return Register(view, place);
+		}
+		/// <summary>The caption shown before the editor, unless the paint style is Standard.</summary>
+		internal override ToolStripItem CreateCaptionView(ViewPlace place) {
+			return Caption == "" || PaintStyle == BarItemPaintStyle.Standard ? null : Register(new ToolStripLabel(), place);
 		}
 		internal override void ApplyTo(ToolStripItem view) {
 			ApplyVisibility(view);
+			if (view is ToolStripLabel) view.Text = Caption;
 			view.ToolTipText = Description;
 		}
 	}

@@ -141,6 +141,8 @@ namespace DevExpress.XtraBars {
 			foreach (BarItemLink link in links) {
 				ToolStripSeparator separator = null;
 				if (link.BeginGroup && target.Count > 0) target.Add(separator = new ToolStripSeparator());
+				ToolStripItem caption = link.Item.CreateCaptionView(place);
+				if (caption != null) target.Add(caption);
 				ToolStripItem view = link.Item.CreateView(link, place);
 				if (separator != null) link.Item.SetGroupSeparator(view, separator);
 				target.Add(view);
@@ -182,6 +184,7 @@ namespace DevExpress.XtraBars {
 				side.Controls.Add(strip);
 			}
 			built = true;
+			foreach (BarDockControl side in dockControls) side.PerformLayout();
 			SizeDockControls();
 		}
 		BarDockControl DockControlFor(BarDockStyle style) {
@@ -198,6 +201,7 @@ namespace DevExpress.XtraBars {
 			}
 			for (int i = 0; i < dockControls.Count && i < 4; i++) {
 				if (i < 2) dockControls[i].Height = size[i]; else dockControls[i].Width = size[i];
+				dockControls[i].PerformLayout();
 			}
 		}
 
@@ -293,12 +297,16 @@ namespace DevExpress.XtraBars {
 			}
 		}
 		void ReadLayout(XmlDocument doc) {
+			bool moved = false;
 			foreach (XmlElement e in doc.DocumentElement.SelectNodes("Bar")) {
 				foreach (Bar bar in bars) {
 					if (bar.BarName != e.GetAttribute("Name")) continue;
-					bar.DockStyle = (BarDockStyle)Enum.Parse(typeof(BarDockStyle), e.GetAttribute("DockStyle"));
-					bar.DockRow = int.Parse(e.GetAttribute("DockRow"));
-					bar.DockCol = int.Parse(e.GetAttribute("DockCol"));
+					BarDockStyle style = (BarDockStyle)Enum.Parse(typeof(BarDockStyle), e.GetAttribute("DockStyle"));
+					int row = int.Parse(e.GetAttribute("DockRow")), col = int.Parse(e.GetAttribute("DockCol"));
+					moved |= style != bar.DockStyle || row != bar.DockRow || col != bar.DockCol;
+					bar.DockStyle = style;
+					bar.DockRow = row;
+					bar.DockCol = col;
 					bar.Visible = bool.Parse(e.GetAttribute("Visible"));
 				}
 			}
@@ -313,7 +321,7 @@ namespace DevExpress.XtraBars {
 					w.DockWindowVisible = bool.Parse(e.GetAttribute("Visible"));
 				}
 			}
-			if (built) RebuildBars();
+			if (built && moved) RebuildBars();
 			foreach (BarDockWindow w in DockWindows) PlaceDockWindow(w);
 		}
 	}

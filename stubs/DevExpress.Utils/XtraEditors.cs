@@ -64,12 +64,10 @@ namespace DevExpress.XtraEditors {
 			int width = 0;
 			foreach (EditorButton eb in Properties.Buttons) {
 				EditorButton pressed = eb;
-				Button b = new Button();
+				EditorButtonControl b = new EditorButtonControl();
 				b.Text = eb.Text;
 				b.Width = 20;
 				b.Dock = DockStyle.Right;
-				b.FlatStyle = FlatStyle.Flat;
-				b.TabStop = false;
 				b.Click += delegate {OnButtonClick(new ButtonPressedEventArgs(pressed));};
 				buttonPanel.Controls.Add(b);
 				width += b.Width;
@@ -78,6 +76,23 @@ namespace DevExpress.XtraEditors {
 		}
 		protected virtual void OnButtonClick(ButtonPressedEventArgs e) {
 			if (ButtonClick != null) ButtonClick(this, e);
+		}
+	}
+
+	/// <summary>A small push button drawn to fit inside a one-line editor.</summary>
+	sealed class EditorButtonControl : Control {
+		bool pressed;
+		public EditorButtonControl() {
+			BackColor = SystemColors.Control;
+			ForeColor = SystemColors.ControlText;
+			SetStyle(ControlStyles.Selectable, false);
+		}
+		protected override void OnMouseDown(MouseEventArgs e) {base.OnMouseDown(e); pressed = true; Invalidate();}
+		protected override void OnMouseUp(MouseEventArgs e) {base.OnMouseUp(e); pressed = false; Invalidate();}
+		protected override void OnPaint(PaintEventArgs e) {
+			ControlPaint.DrawButton(e.Graphics, ClientRectangle, pressed ? ButtonState.Pushed : ButtonState.Normal);
+			TextRenderer.DrawText(e.Graphics, Text, Font, ClientRectangle, ForeColor,
+				TextFormatFlags.HorizontalCenter | TextFormatFlags.VerticalCenter | TextFormatFlags.NoPadding | TextFormatFlags.SingleLine);
 		}
 	}
 
