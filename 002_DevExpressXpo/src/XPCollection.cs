@@ -241,7 +241,7 @@ namespace DevExpress.Xpo {
 		void IBindingList.RemoveSort() { throw new NotSupportedException(); }
 		/// <summary>
 		/// The DisplayableProperties paths, else every public member that is stored or is a
-		/// collection.
+		/// collection, unless it is marked invisible.
 		/// </summary>
 		PropertyDescriptorCollection ITypedList.GetItemProperties(PropertyDescriptor[] listAccessors) {
 			ArrayList descriptors = new ArrayList();
@@ -251,11 +251,15 @@ namespace DevExpress.Xpo {
 						descriptors.Add(new XPPropertyDescriptor(Session, objectClassInfo, path));
 				} else {
 					foreach(XPMemberInfo mi in objectClassInfo.Members)
-						if(mi.IsPublic && (mi.IsPersistent || mi.IsCollection))
+						if(mi.IsPublic && (mi.IsPersistent || mi.IsCollection) && !IsHidden(mi))
 							descriptors.Add(new XPPropertyDescriptor(Session, objectClassInfo, mi.Name));
 				}
 			}
 			return new XPPropertyDescriptorCollection(Session, objectClassInfo, (PropertyDescriptor[])descriptors.ToArray(typeof(PropertyDescriptor)));
+		}
+		static bool IsHidden(XPMemberInfo mi) {
+			MemberDesignTimeVisibilityAttribute visibility = (MemberDesignTimeVisibilityAttribute)mi.GetAttributeInfo(typeof(MemberDesignTimeVisibilityAttribute));
+			return visibility != null && !visibility.IsVisible;
 		}
 		string ITypedList.GetListName(PropertyDescriptor[] listAccessors) {
 			return objectClassInfo == null ? string.Empty : objectClassInfo.FullName;

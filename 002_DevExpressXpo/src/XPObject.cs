@@ -10,7 +10,7 @@ namespace DevExpress.Xpo {
 	public abstract class XPCustomObject : XPBaseObject, IXPObject {
 		XPDeletedObject gcRecord;
 		protected XPCustomObject(Session session) : base(session) {}
-		[Persistent]
+		[MemberDesignTimeVisibility(false)]
 		public XPDeletedObject GCRecord { get { return gcRecord; } set { gcRecord = value; } }
 		public bool IsDeleted { get { return gcRecord != null; } }
 	}

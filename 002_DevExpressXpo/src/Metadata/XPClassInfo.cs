@@ -70,7 +70,6 @@ namespace DevExpress.Xpo.Metadata {
 		}
 		public IEnumerable PersistentProperties { get { return new PersistentMemberEnumerator(Members); } }
 		public IEnumerable ObjectProperties { get { return new ObjectMemberEnumerator(Members); } }
-		public IEnumerable CollectionProperties { get { return new CollectionMemberEnumerator(Members); } }
 		/// <summary>
 		/// The topmost persistent class of the hierarchy: its table owns the key, and objects of the
 		/// whole hierarchy share one key space.
