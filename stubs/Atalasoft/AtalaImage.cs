@@ -122,6 +122,7 @@ namespace Atalasoft.Imaging
                 b.RotateFlip(direction == 0 ? RotateFlipType.RotateNoneFlipY : RotateFlipType.RotateNoneFlipX);
                 CopyFrom(b);
             }
+            OnChanged();
         }
 
         public void Dispose()
@@ -139,6 +140,14 @@ namespace Atalasoft.Imaging
         internal int BytesPerPixel { get { return format == PixelFormat.Pixel8bppGrayscale ? 1 : 4; } }
         internal int Channels { get { return format == PixelFormat.Pixel8bppGrayscale ? 1 : format == PixelFormat.Pixel24bppBgr ? 3 : 4; } }
         internal bool IsIndexed { get { return format == PixelFormat.Pixel1bppIndexed || format == PixelFormat.Pixel4bppIndexed; } }
+
+        /// <summary>Raised when the pixels change in place (a viewer showing the image repaints).</summary>
+        internal event EventHandler Changed;
+
+        internal void OnChanged()
+        {
+            Changed?.Invoke(this, EventArgs.Empty);
+        }
 
         internal byte[] ReadBytes()
         {

@@ -53,19 +53,18 @@ namespace Atalasoft.Imaging.Drawing
         private void Draw(Action<Graphics> draw)
         {
             if (image.BytesPerPixel > 1 && !image.IsIndexed)
-            {
                 using (Graphics g = image.GetGraphics()) draw(g);
-                return;
-            }
-            using (Bitmap copy = new Bitmap(image.Width, image.Height))
-            {
-                using (Graphics g = Graphics.FromImage(copy))
+            else
+                using (Bitmap copy = new Bitmap(image.Width, image.Height))
                 {
-                    g.DrawImage(image.Bitmap, 0, 0, image.Width, image.Height);
-                    draw(g);
+                    using (Graphics g = Graphics.FromImage(copy))
+                    {
+                        g.DrawImage(image.Bitmap, 0, 0, image.Width, image.Height);
+                        draw(g);
+                    }
+                    image.CopyFrom(copy);
                 }
-                image.CopyFrom(copy);
-            }
+            image.OnChanged();
         }
     }
 }

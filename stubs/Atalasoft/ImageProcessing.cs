@@ -44,6 +44,7 @@ namespace Atalasoft.Imaging.ImageProcessing
             byte[] bytes = image.ReadBytes();
             change(bytes, image.Stride, image.BytesPerPixel);
             image.WriteBytes(bytes);
+            image.OnChanged();
             return image;
         }
 

@@ -65,7 +65,13 @@ namespace Atalasoft.Imaging.WinControls
         public AtalaImage Image
         {
             get { return image; }
-            set { image = value; Relayout(); }
+            set
+            {
+                if (image != null) image.Changed -= ImageChanged;
+                image = value;
+                if (image != null) image.Changed += ImageChanged;
+                Relayout();
+            }
         }
 
         /// <summary>Screen pixels per image pixel; while AutoZoom fits the image, the fitted zoom.</summary>
@@ -122,6 +128,7 @@ namespace Atalasoft.Imaging.WinControls
         public ScrollBarVisibility ScrollBarStyle { get; set; }
         public bool SmoothScroll { get; set; }
         public bool AutoDispose { get; set; }
+        /// <summary>Repaints when the image's pixels change in place.</summary>
         public bool AutoUpdate { get; set; } = true;
 
         // No colour-matching engine is here: the image is shown as it is, whatever these say.
@@ -133,6 +140,11 @@ namespace Atalasoft.Imaging.WinControls
         public void ApplyCommand(ImageCommand command)
         {
             Image = command.ApplyToImage(image);
+        }
+
+        private void ImageChanged(object sender, EventArgs e)
+        {
+            if (AutoUpdate) Invalidate();
         }
 
         private bool HasImage
