@@ -1,7 +1,7 @@
 using DevExpress.Xpo.Metadata;
 using System;
 using System.Data;
-using System.Data.OleDb;
+using Jet.OleDb;
 using System.Collections;
 using System.Globalization;
 namespace DevExpress.Xpo.DB {
