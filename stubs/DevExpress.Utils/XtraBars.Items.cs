@@ -116,7 +116,8 @@ namespace DevExpress.XtraBars {
 		/// <summary>Makes the Windows Forms item that shows this link.</summary>
 		internal virtual ToolStripItem CreateView(BarItemLink link, ViewPlace place) {
 			ToolStripItem view;
-			if (place == ViewPlace.Menu || place == ViewPlace.MenuBar) view = new ToolStripMenuItem();
+			// On a bar (the menu bar too) a command is a button, which shows when it is down.
+			if (place == ViewPlace.Menu) view = new ToolStripMenuItem();
 			else view = new ToolStripButton();
 			view.Click += delegate {OnViewClick(link);};
 			return Register(view, place);
@@ -151,9 +152,8 @@ namespace DevExpress.XtraBars {
 				view.DisplayStyle = image == null ? ToolStripItemDisplayStyle.Text
 					: PaintStyle == BarItemPaintStyle.Standard && !large ? ToolStripItemDisplayStyle.Image : ToolStripItemDisplayStyle.ImageAndText;
 			ToolStripMenuItem mi = view as ToolStripMenuItem;
-			if (mi != null && itemShortcut != null && place == ViewPlace.Menu) {
-				try {mi.ShortcutKeys = itemShortcut.Key;} catch (Exception) {mi.ShortcutKeyDisplayString = new KeysConverter().ConvertToString(itemShortcut.Key);}
-			}
+			// The manager runs shortcuts itself (BarManager.PreFilterMessage); a menu only shows them.
+			if (mi != null && itemShortcut != null) mi.ShortcutKeyDisplayString = new KeysConverter().ConvertToString(itemShortcut.Key);
 		}
 		internal void ApplyVisibility(ToolStripItem view) {
 			view.Visible = IsShown;

@@ -104,14 +104,14 @@ namespace DevExpress.XtraBars {
 		}
 	}
 
-	public class BarManager : Component, ISupportInitialize {
+	public class BarManager : Component, ISupportInitialize, IMessageFilter {
 		readonly List<Bar> bars = new List<Bar>();
 		readonly List<BarItem> items = new List<BarItem>();
 		readonly List<BarManagerCategory> categories = new List<BarManagerCategory>();
 		readonly List<BarDockControl> dockControls = new List<BarDockControl>();
 		readonly RepositoryItemCollection repositoryItems = new RepositoryItemCollection();
 		internal readonly List<BarDockWindow> DockWindows = new List<BarDockWindow>();
-		bool initializing, built;
+		bool initializing, built, filtering;
 		public Control Form;
 		public Bar MainMenu;
 		public Bar StatusBar;
@@ -134,6 +134,34 @@ namespace DevExpress.XtraBars {
 			foreach (Bar bar in bars) bar.Manager = this;
 			RebuildBars();
 			foreach (BarDockWindow w in DockWindows.ToArray()) PlaceDockWindow(w);
+			if (Form != null && !filtering) {
+				filtering = true;
+				Application.AddMessageFilter(this);
+				Form.Disposed += delegate {Application.RemoveMessageFilter(this);};
+			}
+		}
+
+		/// <summary>
+		/// Runs the item whose ItemShortcut was pressed in this manager's form (the one with the focus). A key
+		/// without Ctrl or Alt (other than a function key) stays with a text box or combo box that has the focus.
+		/// </summary>
+		public bool PreFilterMessage(ref Message m) {
+			const int WM_KEYDOWN = 0x100, WM_SYSKEYDOWN = 0x104;
+			if (m.Msg != WM_KEYDOWN && m.Msg != WM_SYSKEYDOWN) return false;
+			Control target = Control.FromHandle(m.HWnd);
+			System.Windows.Forms.Form top = Form == null ? null : Form.FindForm();
+			if (target == null || top == null || target.FindForm() != top) return false;
+			Keys key = (Keys)(int)(long)m.WParam & Keys.KeyCode;
+			Keys keyData = key | Control.ModifierKeys;
+			bool functionKey = key >= Keys.F1 && key <= Keys.F24;
+			if ((Control.ModifierKeys & (Keys.Control | Keys.Alt)) == 0 && !functionKey && (target is TextBoxBase || target is ComboBox)) return false;
+			foreach (BarItem item in items) {
+				if (item.ItemShortcut != null && item.ItemShortcut.Key == keyData && item.IsShown) {
+					item.OnViewClick(null);
+					return true;
+				}
+			}
+			return false;
 		}
 
 		/// <summary>Adds the views of links to a menu, tool bar or drop-down, with separators where groups begin.</summary>
