@@ -39,6 +39,15 @@ namespace DevExpress.XtraGrid {
 				boundList = DataRows.List(value) as IBindingList;
 				if(boundList != null) boundList.ListChanged += OnListChanged;
 				focusedRowHandle = -1;
+				// A view without columns gets one for each field of the data source it is bound to.
+				if(mainView != null && mainView.Columns.Count == 0 && List != null) {
+					initializing++;
+					try {
+						mainView.PopulateColumns();
+					} finally {
+						initializing--;
+					}
+				}
 				RefreshData();
 			}
 		}
@@ -120,10 +129,12 @@ namespace DevExpress.XtraGrid {
 				if(!odd.IsEmpty) AlternatingRowsDefaultCellStyle.BackColor = odd;
 				if(list == null || shown.Count == 0) return;
 				bool preview = mainView.ShowsPreview;
+				DataGridViewRow[] rows = new DataGridViewRow[list.Count];
 				for(int i = 0; i < list.Count; i++) {
 					object[] values = new object[shown.Count];
 					for(int c = 0; c < shown.Count; c++) values[c] = DataRows.Value(properties, list[i], shown[c].FieldName);
-					DataGridViewRow row = Rows[Rows.Add(values)];
+					DataGridViewRow row = rows[i] = new DataGridViewRow();
+					row.CreateCells(this, values);
 					row.Tag = i;
 					if(mainView.RowHeight > 0) row.Height = mainView.RowHeight;
 					if(preview) {
@@ -131,6 +142,7 @@ namespace DevExpress.XtraGrid {
 						row.Height += row.DividerHeight;
 					}
 				}
+				Rows.AddRange(rows);
 			} finally {
 				building = false;
 			}
@@ -147,7 +159,10 @@ namespace DevExpress.XtraGrid {
 			style.Font = e.CellStyle.Font;
 			style.ForeColor = selected ? e.CellStyle.SelectionForeColor : e.CellStyle.ForeColor;
 			style.BackColor = selected ? e.CellStyle.SelectionBackColor : e.CellStyle.BackColor;
-			RowCellCustomDrawEventArgs args = new RowCellCustomDrawEventArgs(e.Graphics, e.CellBounds, e.Value, (GridColumn)Columns[e.ColumnIndex].Tag, RowHandle(e.RowIndex), style);
+			// The cell without the preview line under it.
+			Rectangle bounds = e.CellBounds;
+			bounds.Height -= Rows[e.RowIndex].DividerHeight;
+			RowCellCustomDrawEventArgs args = new RowCellCustomDrawEventArgs(e.Graphics, bounds, e.Value, (GridColumn)Columns[e.ColumnIndex].Tag, RowHandle(e.RowIndex), style);
 			e.PaintBackground(e.CellBounds, selected);
 			mainView.RaiseCustomDraw(args);
 			if(args.Handled) {

@@ -8,6 +8,7 @@ using System.Collections.Generic;
 using System.ComponentModel;
 using System.Drawing;
 using System.Drawing.Printing;
+using System.Linq;
 using System.Windows.Forms;
 
 namespace DevExpress.XtraPrinting {
@@ -267,9 +268,7 @@ namespace DevExpress.XtraPrinting {
 			XtraPageSettings settings = PageSettings;
 			float left = settings.LeftMargin * 3f, top = settings.TopMargin * 3f;
 			float width = settings.UsefulPageSize.Width * 3f, height = settings.UsefulPageSize.Height * 3f;
-			List<Brick> detail = Graph.Bricks.FindAll(b => b.Modifier == BrickModifier.Detail);
-			List<Brick> ordered = new List<Brick>(detail);
-			ordered.Sort((a, b) => a.Rect.Top != b.Rect.Top ? a.Rect.Top.CompareTo(b.Rect.Top) : detail.IndexOf(a).CompareTo(detail.IndexOf(b)));
+			IEnumerable<Brick> ordered = Graph.Bricks.Where(b => b.Modifier == BrickModifier.Detail).OrderBy(b => b.Rect.Top);
 			// A brick that would cross the foot of a page starts the next page, and what follows moves down with it.
 			float offset = 0;
 			AddPage();
@@ -326,7 +325,6 @@ namespace DevExpress.XtraPrinting {
 			using(PrintDialog dialog = new PrintDialog()) {
 				PrintDocument document = CreatePrintDocument();
 				dialog.Document = document;
-				dialog.UseEXDialog = true;
 				if(dialog.ShowDialog() == DialogResult.OK) document.Print();
 			}
 		}

@@ -167,7 +167,7 @@ namespace DevExpress.XtraTreeList {
 		}
 		/// <summary>Reads the data source again and redraws.</summary>
 		public override void Refresh() {
-			RefreshDataSource();
+			if(!building) RefreshDataSource();
 			base.Refresh();
 		}
 		void ISupportInitialize.BeginInit() {initializing++;}
