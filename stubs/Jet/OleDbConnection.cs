@@ -91,17 +91,17 @@ namespace Jet.OleDb {
 			using(SqliteCommand command = Inner.CreateCommand()) {
 				command.CommandText = sql;
 				using(IDataReader reader = command.ExecuteReader()) {
-				for(int i = 0; i < reader.FieldCount; i++)
-					result.Columns.Add(reader.GetName(i), reader.GetName(i).StartsWith("ORDINAL") ? typeof(long) : typeof(string));
-				object[] values = new object[reader.FieldCount];
-				while(reader.Read()) {
-					reader.GetValues(values);
-					bool match = true;
-					for(int i = 0; restrictions != null && i < restrictions.Length && i < keys.Length; i++)
-						if(restrictions[i] != null && keys[i] != null)
-							match &= string.Compare(Convert.ToString(values[result.Columns.IndexOf(keys[i])]), Convert.ToString(restrictions[i]), StringComparison.OrdinalIgnoreCase) == 0;
-					if(match) result.Rows.Add(values);
-				}
+					for(int i = 0; i < reader.FieldCount; i++)
+						result.Columns.Add(reader.GetName(i), reader.GetName(i).StartsWith("ORDINAL") ? typeof(long) : typeof(string));
+					object[] values = new object[reader.FieldCount];
+					while(reader.Read()) {
+						reader.GetValues(values);
+						bool match = true;
+						for(int i = 0; restrictions != null && i < restrictions.Length && i < keys.Length; i++)
+							if(restrictions[i] != null && keys[i] != null)
+								match &= string.Compare(Convert.ToString(values[result.Columns.IndexOf(keys[i])]), Convert.ToString(restrictions[i]), StringComparison.OrdinalIgnoreCase) == 0;
+						if(match) result.Rows.Add(values);
+					}
 				}
 			}
 			return result;
