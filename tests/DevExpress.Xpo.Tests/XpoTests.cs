@@ -114,6 +114,7 @@ namespace DevExpress.Xpo.Tests {
 			b.Keywords.Remove(b.Keywords[0]);
 			b.Save();
 			b.Delete();
+			b.Save(); // as clDB.DeleteFolder does: a deleted object is not saved again
 			s.PurgeDeletedObjects();
 			Assert.Null(s.FindObject(typeof(IPTCData), null, true));
 			s.Disconnect();
