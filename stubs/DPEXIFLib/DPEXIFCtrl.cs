@@ -1,7 +1,7 @@
 // Stand-in for DPEXIFLib.DPEXIFCtrl, the maker's EXIF/IPTC COM control. It reads a JPEG's or a
 // TIFF-based file's (TIFF, NEF) real EXIF structure and walks it tag by tag; reads, edits and
-// writes the JPEG's IPTC record (APP13) and ICC profile (APP2); changes a short tag in place
-// (orientation); SaveAs writes the file with the changes.
+// writes the IPTC record (a JPEG's APP13, a TIFF's tag 33723) and a JPEG's ICC profile (APP2);
+// changes a short tag in place (orientation); SaveAs writes the file with the changes.
 // IFD numbers: 0 image (IFD0), 1 thumbnail (IFD1), 2 EXIF, 3 interoperability, 4 GPS,
 // 5 maker note, 6 NEF raw sub-IFD, 7 Nikon maker-note preview, 8 NEF JPEG sub-IFD.
 // Byte order values (GetTagByteOrder, GetMakerNoteByteOrder, the order argument of
@@ -25,7 +25,7 @@ namespace DPEXIFLib {
 
 	public class DPEXIFCtrl {
 		class Entry {
-			public int Tag, Type, Count, ValueAt;
+			public int Tag, Type, Count, ValueAt, At;
 			public bool Motorola;
 		}
 		class Dataset {
@@ -43,6 +43,7 @@ namespace DPEXIFLib {
 
 		byte[] file;
 		bool isJpeg, isExif, mainMotorola, makerMotorola;
+		int tiffIfd0;   // a TIFF file's first IFD
 		int makerNoteOffset;
 		readonly List<Segment> segments = new List<Segment>();
 		int scanStart;
@@ -74,6 +75,7 @@ namespace DPEXIFLib {
 			}
 			if (IsTiffHeader(0)) {
 				ReadTiff(0);
+				tiffIfd0 = (int)U32(4, mainMotorola);
 				Entry e = Find(0, 33723);
 				if (e != null) iptc = ReadIim(e.ValueAt, Size(e));
 				e = Find(0, 34675);
@@ -192,7 +194,7 @@ namespace DPEXIFLib {
 			if (n == 0 || n > 1000 || at + 2 + n * 12 > file.Length) return 0;
 			for (int i = 0; i < n; i++) {
 				int p = at + 2 + i * 12;
-				Entry e = new Entry { Tag = U16(p, motorola), Type = U16(p + 2, motorola), Count = (int)Math.Min(int.MaxValue, U32(p + 4, motorola)), Motorola = motorola };
+				Entry e = new Entry { At = p, Tag = U16(p, motorola), Type = U16(p + 2, motorola), Count = (int)Math.Min(int.MaxValue, U32(p + 4, motorola)), Motorola = motorola };
 				long size = Size(e);
 				e.ValueAt = size <= 4 ? p + 8 : offsetBase + (int)U32(p + 8, motorola);
 				if (e.ValueAt < 0 || e.ValueAt + size > file.Length) e.Count = 0;
@@ -392,16 +394,16 @@ namespace DPEXIFLib {
 			iptcCursor = NextVisible(iptcCursor);
 			return iptcCursor >= 0 ? 1 : 0;
 		}
-		/// <summary>Gives a JPEG an (empty) IPTC record if it has none; nonzero when the file then has one.</summary>
+		/// <summary>Gives the file an (empty) IPTC record if it has none; nonzero when the file then has one.</summary>
 		public int IPTCCreate() {
-			if (!isJpeg) return 0;
+			if (file == null || (!isJpeg && !isExif)) return 0;
 			if (iptc == null) {
 				iptc = new List<Dataset> { new Dataset { Record = 2, Number = 0, Data = new byte[] { 0, 4 } } };
 				iptcChanged = true;
 			}
 			return 1;
 		}
-		byte[] PhotoshopSegment() {
+		byte[] IimBytes() {
 			MemoryStream iim = new MemoryStream();
 			foreach (Dataset d in iptc) {
 				iim.WriteByte(0x1C);
@@ -416,13 +418,17 @@ namespace DPEXIFLib {
 				}
 				iim.Write(d.Data, 0, d.Data.Length);
 			}
+			return iim.ToArray();
+		}
+		byte[] PhotoshopSegment() {
+			byte[] iim = IimBytes();
 			MemoryStream seg = new MemoryStream();
 			seg.Write(PhotoshopId, 0, PhotoshopId.Length);
 			if (photoshopResources != null) seg.Write(photoshopResources, 0, photoshopResources.Length);
 			seg.Write(Encoding.ASCII.GetBytes("8BIM"), 0, 4);
 			seg.Write(new byte[] { 0x04, 0x04, 0, 0 }, 0, 4);
-			seg.Write(BigEndian((int)iim.Length), 0, 4);
-			iim.WriteTo(seg);
+			seg.Write(BigEndian(iim.Length), 0, 4);
+			seg.Write(iim, 0, iim.Length);
 			if ((iim.Length & 1) != 0) seg.WriteByte(0);
 			return seg.ToArray();
 		}
@@ -462,8 +468,8 @@ namespace DPEXIFLib {
 					output = JpegWithChanges();
 					if (output == null) return 0;
 				} else {
-					if (iptcChanged || iccChanged) return 0;
-					output = file;
+					if (iccChanged) return 0;
+					output = iptcChanged ? TiffWithIptc() : file;
 				}
 				File.WriteAllBytes(fileName, output);
 				return 1;
@@ -491,6 +497,50 @@ namespace DPEXIFLib {
 			if (!iccDone || !iptcDone) return null;
 			o.Write(file, scanStart, file.Length - scanStart);
 			return o.ToArray();
+		}
+		/// <summary>A TIFF keeps its IPTC record in IFD0 tag 33723: the new record is added at the end of the
+		/// file, and the tag is pointed at it (IFD0 is written anew at the end when it lacks the tag).</summary>
+		byte[] TiffWithIptc() {
+			MemoryStream o = new MemoryStream();
+			o.Write(file, 0, file.Length);
+			if ((o.Length & 1) != 0) o.WriteByte(0);
+			byte[] iim = IimBytes();
+			int dataAt = (int)o.Length;
+			o.Write(iim, 0, iim.Length);
+			if ((o.Length & 1) != 0) o.WriteByte(0);
+			bool m = mainMotorola;
+			byte[] entry = new byte[12];
+			Put16(entry, 0, 33723, m);
+			Put16(entry, 2, 7, m);
+			Put32(entry, 4, iim.Length, m);
+			Put32(entry, 8, dataAt, m);
+			byte[] output;
+			Entry old = Find(0, 33723) ?? (ifds.ContainsKey(0) ? ifds[0].Find(e => e.Tag == 33723) : null);
+			if (old != null) {
+				output = o.ToArray();
+				Array.Copy(entry, 0, output, old.At, 12);
+				return output;
+			}
+			int n = U16(tiffIfd0, m), ifdAt = (int)o.Length;
+			List<byte[]> entries = new List<byte[]>();
+			for (int i = 0; i < n; i++) entries.Add(Slice(tiffIfd0 + 2 + 12 * i, 12));
+			entries.Add(entry);
+			entries.Sort((a, b) => (m ? (a[0] << 8) | a[1] : a[0] | (a[1] << 8)).CompareTo(m ? (b[0] << 8) | b[1] : b[0] | (b[1] << 8)));
+			byte[] count = new byte[2];
+			Put16(count, 0, entries.Count, m);
+			o.Write(count, 0, 2);
+			foreach (byte[] e in entries) o.Write(e, 0, 12);
+			o.Write(file, tiffIfd0 + 2 + 12 * n, 4);
+			output = o.ToArray();
+			Put32(output, 4, ifdAt, m);
+			return output;
+		}
+		static void Put16(byte[] b, int at, int v, bool motorola) {
+			b[at] = (byte)(motorola ? v >> 8 : v);
+			b[at + 1] = (byte)(motorola ? v : v >> 8);
+		}
+		static void Put32(byte[] b, int at, int v, bool motorola) {
+			for (int i = 0; i < 4; i++) b[at + i] = (byte)(v >> (motorola ? 24 - 8 * i : 8 * i));
 		}
 		bool WriteIcc(MemoryStream o) {
 			const int chunk = 65519 - 14;
