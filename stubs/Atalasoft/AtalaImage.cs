@@ -94,7 +94,16 @@ namespace Atalasoft.Imaging
 
         public Color GetPixelColor(int x, int y)
         {
-            return bmp.GetPixel(x, y);
+            if (IsIndexed) return bmp.GetPixel(x, y);
+            if (x < 0 || y < 0 || x >= Width || y >= Height) throw new ArgumentOutOfRangeException(x < 0 || x >= Width ? "x" : "y");
+            if (BytesPerPixel == 1)
+            {
+                byte level = Marshal.ReadByte(data, y * stride + x);
+                return Color.FromArgb(level, level, level);
+            }
+            Color c = Color.FromArgb(Marshal.ReadInt32(data, y * stride + x * 4));
+            if (format != PixelFormat.Pixel32bppBgra) return Color.FromArgb(255, c);
+            return c.A == 0 ? Color.Transparent : Color.FromArgb(c.A, c.R * 255 / c.A, c.G * 255 / c.A, c.B * 255 / c.A);
         }
 
         public AtalaImage GetChangedPixelFormat(PixelFormat pixelFormat)
@@ -172,13 +181,22 @@ namespace Atalasoft.Imaging
                     return Array.TrueForAll(b.Palette.Entries, c => c.R == c.G && c.G == c.B) ? PixelFormat.Pixel8bppGrayscale : PixelFormat.Pixel24bppBgr;
                 case GdiFormat.Format24bppRgb: return PixelFormat.Pixel24bppBgr;
                 case GdiFormat.Format32bppRgb: return PixelFormat.Pixel32bppBgr;
-                default: return Image.IsAlphaPixelFormat(b.PixelFormat) ? PixelFormat.Pixel32bppBgra : PixelFormat.Pixel24bppBgr;
+                default: return Image.IsAlphaPixelFormat(b.PixelFormat) && HasTransparency(b) ? PixelFormat.Pixel32bppBgra : PixelFormat.Pixel24bppBgr;
             }
         }
 
         internal static void KeepResolution(System.Drawing.Image from, Bitmap to)
         {
             if (from.HorizontalResolution > 0 && from.VerticalResolution > 0) to.SetResolution(from.HorizontalResolution, from.VerticalResolution);
+        }
+
+        // libgdiplus reads every PNG as 32-bit with alpha; only those with a pixel not opaque keep it.
+        private static bool HasTransparency(Bitmap b)
+        {
+            byte[] bgra = Bgra(b);
+            for (int i = 3; i < bgra.Length; i += 4)
+                if (bgra[i] != 255) return true;
+            return false;
         }
 
         /// <summary>A new image of the given format holding the pixels of source.</summary>
@@ -255,9 +273,11 @@ namespace Atalasoft.Imaging
 
         private void Allocate(int width, int height, PixelFormat pixelFormat)
         {
-            // Like libgdiplus itself, 24-bit images are kept with 4 bytes a pixel: it draws on no 24-bit buffer.
+            // Kept as libgdiplus keeps them, so that it draws on this buffer: 24-bit with 4 bytes a pixel,
+            // alpha premultiplied.
             GdiFormat gdi = pixelFormat == PixelFormat.Pixel8bppGrayscale ? GdiFormat.Format8bppIndexed
-                : pixelFormat == PixelFormat.Pixel24bppBgr ? GdiFormat.Format32bppRgb : (GdiFormat)pixelFormat;
+                : pixelFormat == PixelFormat.Pixel24bppBgr ? GdiFormat.Format32bppRgb
+                : pixelFormat == PixelFormat.Pixel32bppBgra ? GdiFormat.Format32bppPArgb : (GdiFormat)pixelFormat;
             if (pixelFormat == PixelFormat.Pixel32bppCmyk || pixelFormat == PixelFormat.Pixel16bppGrayscale || !Enum.IsDefined(typeof(PixelFormat), pixelFormat))
                 throw new NotSupportedException("Pixel format " + pixelFormat + " is not supported.");
             format = pixelFormat;
