@@ -177,7 +177,7 @@ Public Class clImage
     ''' Loads the image into ws: raw files through the workspace's raw path, all others through its
     ''' decoders; with bRotate the catalog rotation is applied. Returns 0 when loaded.
     ''' </summary>
-    Public Function LoadFile(ByVal ws As dpWorkspace, ByVal lCell As Integer, ByVal eSize As imgCode.imageType, ByRef displayInfo As imgCode.imgDisplayInfo, ByVal bRotate As Boolean, ByVal bDontCache As Boolean, ByRef sizeMeta As ImageMetaData, ByVal bThumbnail As Boolean) As Integer
+    Friend Function LoadFile(ByVal ws As dpWorkspace, ByVal lCell As Integer, ByVal eSize As imgCode.imageType, ByRef displayInfo As imgCode.imgDisplayInfo, ByVal bRotate As Boolean, ByVal bDontCache As Boolean, ByRef sizeMeta As ImageMetaData, ByVal bThumbnail As Boolean) As Integer
         Dim iRet As Integer
         If ws Is Nothing OrElse Not File.Exists(sFullPath) Then Return -301
         Try
@@ -208,7 +208,7 @@ Public Class clImage
         Return True
     End Function
 
-    Public Function SizeToFit(ByVal ws As dpWorkspace, ByVal lWidth As Integer, ByVal lHeight As Integer, ByVal bAdjust As Boolean, ByVal bUpscale As Boolean, ByVal eSize As imgCode.imageType) As Integer
+    Friend Function SizeToFit(ByVal ws As dpWorkspace, ByVal lWidth As Integer, ByVal lHeight As Integer, ByVal bAdjust As Boolean, ByVal bUpscale As Boolean, ByVal eSize As imgCode.imageType) As Integer
         Return CInt(imgCode.imgBitmapSizeToFit(ws, lWidth, lHeight, bAdjust, bUpscale, eSize, ""))
     End Function
 
@@ -229,7 +229,7 @@ Public Class clImage
     End Function
 
     ''' <summary>Puts the decoded raw bitmap into ws. True when the workspace then holds an image.</summary>
-    Public Function ProcessNEF(ByVal ws As dpWorkspace, ByVal lBitmap As Integer, ByVal eStruct As ImageMetaData, ByVal bNoDemosaic As Boolean, ByVal bThumbnail As Boolean, ByRef imageProfiles As imgCode.imgDisplayInfo, ByVal iPreview As imgCode.imageType) As Boolean
+    Friend Function ProcessNEF(ByVal ws As dpWorkspace, ByVal lBitmap As Integer, ByVal eStruct As ImageMetaData, ByVal bNoDemosaic As Boolean, ByVal bThumbnail As Boolean, ByRef imageProfiles As imgCode.imgDisplayInfo, ByVal iPreview As imgCode.imageType) As Boolean
         ws.LoadNEFBitmap(lBitmap)
         Return imgCode.imgIsValid(ws.Image)
     End Function
@@ -239,7 +239,7 @@ Public Class clImage
     ''' read from the file when the catalog has none. sData receives the value; sDefault is
     ''' returned when the tag is unknown.
     ''' </summary>
-    Public Function ReadTag(ByVal iTag As imgCode.eExifTag, ByRef sData As System.Text.StringBuilder, ByVal sDefault As String, ByVal bFile As Boolean) As Boolean
+    Friend Function ReadTag(ByVal iTag As imgCode.eExifTag, ByRef sData As System.Text.StringBuilder, ByVal sDefault As String, ByVal bFile As Boolean) As Boolean
         If Meta Is Nothing Then MetaLoad(DPDB.dbSession, False, True, False, True)
         Dim sValue As String = sDefault
         If Meta IsNot Nothing Then
@@ -258,7 +258,7 @@ Public Class clImage
     ''' location (kept in the record's user fields of the same numbers). With bSave the record is
     ''' saved.
     ''' </summary>
-    Public Function WriteTag(ByVal iTag As imgCode.eExifTag, ByVal lValue As Integer, ByVal sValue As String, ByVal bSave As Boolean, ByVal bFile As Boolean) As Boolean
+    Friend Function WriteTag(ByVal iTag As imgCode.eExifTag, ByVal lValue As Integer, ByVal sValue As String, ByVal bSave As Boolean, ByVal bFile As Boolean) As Boolean
         If Meta Is Nothing Then MetaLoad(DPDB.dbSession, False, True, False, True)
         If Meta Is Nothing Then Return False
         Select Case CInt(iTag)
@@ -421,7 +421,7 @@ Public Class clImage
     ''' with the watermark text, as JPEG at the settings' quality (or TIFF/PNG). Returns the path
     ''' written, or "" on failure.
     ''' </summary>
-    Public Function ProcessImage(ByVal sDest As String, ByVal pSettings As Submissions.DP_Submission_Settings, ByVal viewer As Object, ByVal fontWatermark As Font, ByVal fontColor As Object) As String
+    Friend Function ProcessImage(ByVal sDest As String, ByVal pSettings As Submissions.DP_Submission_Settings, ByVal viewer As Object, ByVal fontWatermark As Font, ByVal fontColor As Object) As String
         Dim ws As New dpWorkspace
         Dim displayInfo As imgCode.imgDisplayInfo = Nothing
         Try
