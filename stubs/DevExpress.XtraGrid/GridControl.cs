@@ -162,12 +162,33 @@ namespace DevExpress.XtraGrid {
 			// The cell without the preview line under it.
 			Rectangle bounds = e.CellBounds;
 			bounds.Height -= Rows[e.RowIndex].DividerHeight;
-			RowCellCustomDrawEventArgs args = new RowCellCustomDrawEventArgs(e.Graphics, bounds, e.Value, (GridColumn)Columns[e.ColumnIndex].Tag, RowHandle(e.RowIndex), style);
+			object value = Rows[e.RowIndex].Cells[e.ColumnIndex].Value;
+			RowCellCustomDrawEventArgs args = new RowCellCustomDrawEventArgs(e.Graphics, bounds, value, (GridColumn)Columns[e.ColumnIndex].Tag, RowHandle(e.RowIndex), style);
 			e.PaintBackground(e.CellBounds, selected);
 			mainView.RaiseCustomDraw(args);
+			if(!args.Handled && args.Column.ColumnEdit is RepositoryItemColorEdit && value is int) {
+				// A colour column shows the colour it holds.
+				Rectangle swatch = Rectangle.Inflate(bounds, -4, -4);
+				using(Brush brush = new SolidBrush(Color.FromArgb((int)value))) e.Graphics.FillRectangle(brush, swatch);
+				e.Graphics.DrawRectangle(Pens.Black, swatch);
+				args.Handled = true;
+			}
 			if(args.Handled) {
 				e.Paint(e.CellBounds, DataGridViewPaintParts.Border);
 				e.Handled = true;
+			}
+		}
+		/// <summary>A double click on a colour cell picks its colour in a colour dialog.</summary>
+		protected override void OnCellDoubleClick(DataGridViewCellEventArgs e) {
+			base.OnCellDoubleClick(e);
+			if(e.RowIndex < 0 || e.ColumnIndex < 0 || Columns[e.ColumnIndex].ReadOnly) return;
+			RepositoryItemColorEdit edit = ((GridColumn)Columns[e.ColumnIndex].Tag).ColumnEdit as RepositoryItemColorEdit;
+			DataGridViewCell cell = Rows[e.RowIndex].Cells[e.ColumnIndex];
+			if(edit == null) return;
+			using(ColorDialog dialog = new ColorDialog()) {
+				if(cell.Value is int) dialog.Color = Color.FromArgb((int)cell.Value);
+				else if(cell.Value is Color) dialog.Color = (Color)cell.Value;
+				if(dialog.ShowDialog(this) == DialogResult.OK) cell.Value = edit.StoreColorAsInteger ? (object)dialog.Color.ToArgb() : dialog.Color;
 			}
 		}
 		protected override void OnRowPostPaint(DataGridViewRowPostPaintEventArgs e) {
