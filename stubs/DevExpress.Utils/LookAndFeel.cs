@@ -4,10 +4,10 @@ using System;
 using System.ComponentModel;
 
 namespace DevExpress.LookAndFeel {
-	public enum LookAndFeelStyle {Flat, UltraFlat, Style3D, Office2003}
+	public enum LookAndFeelStyle {Style3D, Office2003}
 
 	public class UserLookAndFeel {
-		public LookAndFeelStyle Style = LookAndFeelStyle.Flat;
+		public LookAndFeelStyle Style = LookAndFeelStyle.Style3D;
 	}
 
 	public class DefaultLookAndFeel : Component {

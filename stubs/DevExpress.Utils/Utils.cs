@@ -10,39 +10,24 @@ namespace DevExpress.Utils {
 	public enum HorzAlignment {Default, Near, Center, Far}
 	public enum VertAlignment {Default, Top, Center, Bottom}
 	[Flags]
-	public enum StyleOptions {
-		StyleEnabled = 1, UseBackColor = 2, UseDrawFocusRect = 4, UseFont = 8, UseForeColor = 16, UseHorzAlignment = 32,
-		UseImage = 64, UseVertAlignment = 128, UseWordWrap = 256
-	}
-	public enum FormatType {None, Numeric, DateTime, Custom}
+	public enum StyleOptions {StyleEnabled = 1, UseBackColor = 2, UseDrawFocusRect = 4, UseFont = 8, UseForeColor = 16, UseImage = 64}
+	public enum FormatType {None, Numeric}
 
-	/// <summary>How a value is shown as text: the format kind and its format string.</summary>
+	/// <summary>How a value is shown as text.</summary>
 	public class FormatInfo {
 		public FormatType FormatType = FormatType.None;
-		public string FormatString = "";
-		public string Format(object value) {
-			if (value == null) return "";
-			if (FormatString != "" && value is IFormattable) return ((IFormattable)value).ToString(FormatString, null);
-			return value.ToString();
-		}
 	}
 
 	public class AppearanceOptions {
 		public bool UseBackColor;
-		public bool UseForeColor;
-		public bool UseFont;
 	}
 
-	/// <summary>Colours and font of a part of a control; Changed tells the owner to repaint.</summary>
+	/// <summary>The back colour of a part of a control; Changed tells the owner to repaint.</summary>
 	public class AppearanceObject {
-		Color backColor = Color.Empty, foreColor = Color.Empty;
-		Font font;
+		Color backColor = Color.Empty;
 		public readonly AppearanceOptions Options = new AppearanceOptions();
-		public event EventHandler Changed;
-		public Color BackColor {get {return backColor;} set {backColor = value; Options.UseBackColor = true; OnChanged();}}
-		public Color ForeColor {get {return foreColor;} set {foreColor = value; Options.UseForeColor = true; OnChanged();}}
-		public Font Font {get {return font;} set {font = value; Options.UseFont = true; OnChanged();}}
-		void OnChanged() {if (Changed != null) Changed(this, EventArgs.Empty);}
+		internal event EventHandler Changed;
+		public Color BackColor {get {return backColor;} set {backColor = value; Options.UseBackColor = true; if (Changed != null) Changed(this, EventArgs.Empty);}}
 	}
 
 	/// <summary>
@@ -51,12 +36,12 @@ namespace DevExpress.Utils {
 	/// the font, the first colour (back) and the second colour (fore) are kept.
 	/// </summary>
 	public class ViewStyle {
-		public string StyleName = "";
+		internal string StyleName = "";
 		public Font Font;
 		public Color BackColor = Color.Empty;
 		public Color ForeColor = Color.Empty;
-		public HorzAlignment HAlignment;
-		public VertAlignment VAlignment;
+		internal HorzAlignment HAlignment;
+		internal VertAlignment VAlignment;
 		public StyleOptions Options = StyleOptions.StyleEnabled;
 		public ViewStyle(params object[] values) {
 			if (values.Length > 0 && values[0] is string) StyleName = (string)values[0];
@@ -81,7 +66,7 @@ namespace DevExpress.Utils {
 			TextRenderer.DrawText(graphics, text ?? "", Font ?? Control.DefaultFont, bounds, ForeColor.IsEmpty ? SystemColors.ControlText : ForeColor, flags);
 		}
 		/// <summary>Gives a control this style's font and colours.</summary>
-		public void ApplyTo(Control c) {
+		internal void ApplyTo(Control c) {
 			if (Font != null) c.Font = Font;
 			if (!BackColor.IsEmpty && BackColor.A == 255) c.BackColor = BackColor;
 			if (!ForeColor.IsEmpty) c.ForeColor = ForeColor;
@@ -89,8 +74,8 @@ namespace DevExpress.Utils {
 	}
 	/// <summary>A style with a gradient: the third colour and the gradient mode are kept too.</summary>
 	public class ViewStyleEx : ViewStyle {
-		public Color BackColor2 = Color.Empty;
-		public LinearGradientMode GradientMode;
+		internal Color BackColor2 = Color.Empty;
+		internal LinearGradientMode GradientMode;
 		public ViewStyleEx(params object[] values) : base(values) {
 			int colours = 0;
 			foreach (object v in values) {
@@ -102,7 +87,7 @@ namespace DevExpress.Utils {
 	/// <summary>The styles of a control by name; AddReplace(name, style) or AddReplace(element, styleName) to point an element at a named style.</summary>
 	public class ViewStyleCollection {
 		readonly Hashtable styles = new Hashtable(StringComparer.OrdinalIgnoreCase);
-		public event EventHandler Changed;
+		internal event EventHandler Changed;
 		public void AddReplace(string name, ViewStyle style) {styles[name] = style; OnChanged();}
 		public void AddReplace(string element, string styleName) {styles[element] = styleName; OnChanged();}
 		/// <summary>The style for a name or element, following an element's pointer to its named style; a new one if there is none yet.</summary>

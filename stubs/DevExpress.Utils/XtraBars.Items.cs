@@ -12,26 +12,23 @@ using DevExpress.XtraEditors;
 using DevExpress.XtraEditors.Repository;
 
 namespace DevExpress.XtraBars {
-	public enum BarButtonStyle {Default, Check, DropDown}
-	public enum BarItemPaintStyle {Standard, Caption, CaptionInMenu, CaptionGlyph}
-	public enum BarItemVisibility {Always, Never, OnlyInCustomizing, OnlyInRuntime}
-	public enum BarItemBorderStyle {None, Raised, Lowered, Single}
-	public enum BarStaticItemSize {None, Content, Spring}
-	[Flags]
-	public enum BarLinkUserDefines {None = 0, Caption = 1, Glyph = 2, PaintStyle = 4, Width = 8}
+	public enum BarButtonStyle {Default, Check}
+	public enum BarItemPaintStyle {Standard, Caption, CaptionGlyph}
+	public enum BarItemVisibility {Always, Never, OnlyInCustomizing}
+	public enum BarItemBorderStyle {None, Raised}
+	public enum BarStaticItemSize {None, Spring}
+	public enum BarLinkUserDefines {None}
 
 	/// <summary>The keys that run an item.</summary>
 	public class BarShortcut {
-		public readonly Keys Key;
+		internal readonly Keys Key;
 		public BarShortcut(Keys key) {Key = key;}
 	}
 
 	public class ItemClickEventArgs : EventArgs {
 		readonly BarItem item;
-		readonly BarItemLink link;
-		public ItemClickEventArgs(BarItem item, BarItemLink link) {this.item = item; this.link = link;}
+		public ItemClickEventArgs(BarItem item) {this.item = item;}
 		public BarItem Item {get {return item;}}
-		public BarItemLink Link {get {return link;}}
 	}
 	public delegate void ItemClickEventHandler(object sender, ItemClickEventArgs e);
 
@@ -90,7 +87,7 @@ namespace DevExpress.XtraBars {
 		public event ItemClickEventHandler ItemPress;
 
 		/// <summary>The manager whose Items hold this item (set when the manager ends its init).</summary>
-		public BarManager Manager {get; internal set;}
+		internal BarManager Manager;
 		public string Caption {get {return caption;} set {caption = value ?? ""; UpdateViews();}}
 		public string Hint {get {return hint;} set {hint = value ?? ""; UpdateViews();}}
 		public string Description {get {return description;} set {description = value ?? ""; UpdateViews();}}
@@ -100,7 +97,7 @@ namespace DevExpress.XtraBars {
 		public BarItemVisibility Visibility {get {return visibility;} set {visibility = value; UpdateViews();}}
 		public BarShortcut ItemShortcut {get {return itemShortcut;} set {itemShortcut = value; UpdateViews();}}
 
-		internal bool IsShown {get {return visibility == BarItemVisibility.Always || visibility == BarItemVisibility.OnlyInRuntime;}}
+		internal bool IsShown {get {return visibility == BarItemVisibility.Always;}}
 
 		internal Image SmallImage {
 			get {
@@ -114,12 +111,12 @@ namespace DevExpress.XtraBars {
 		/// <summary>An item shown before the link's view (a caption), or null.</summary>
 		internal virtual ToolStripItem CreateCaptionView(ViewPlace place) {return null;}
 		/// <summary>Makes the Windows Forms item that shows this link.</summary>
-		internal virtual ToolStripItem CreateView(BarItemLink link, ViewPlace place) {
+		internal virtual ToolStripItem CreateView(ViewPlace place) {
 			ToolStripItem view;
 			// On a bar (the menu bar too) a command is a button, which shows when it is down.
 			if (place == ViewPlace.Menu) view = new ToolStripMenuItem();
 			else view = new ToolStripButton();
-			view.Click += delegate {OnViewClick(link);};
+			view.Click += delegate {OnViewClick();};
 			return Register(view, place);
 		}
 		/// <summary>The separator before a view that begins a group is shown and hidden with it.</summary>
@@ -169,14 +166,12 @@ namespace DevExpress.XtraBars {
 				else ApplyTo(view);
 			}
 		}
-		internal virtual void OnViewClick(BarItemLink link) {
-			RaiseItemPress(link);
-			RaiseItemClick(link);
+		internal virtual void OnViewClick() {
+			RaiseItemPress();
+			RaiseItemClick();
 		}
-		internal void RaiseItemPress(BarItemLink link) {if (ItemPress != null) ItemPress(this, new ItemClickEventArgs(this, link));}
-		internal void RaiseItemClick(BarItemLink link) {if (ItemClick != null) ItemClick(this, new ItemClickEventArgs(this, link));}
-		/// <summary>Runs the item as a click on it would.</summary>
-		public void PerformClick() {OnViewClick(null);}
+		internal void RaiseItemPress() {if (ItemPress != null) ItemPress(this, new ItemClickEventArgs(this));}
+		internal void RaiseItemClick() {if (ItemClick != null) ItemClick(this, new ItemClickEventArgs(this));}
 	}
 
 	/// <summary>A command button; with ButtonStyle Check it stays down, and GroupIndex makes a radio group.</summary>
@@ -198,7 +193,7 @@ namespace DevExpress.XtraBars {
 					}
 				}
 				UpdateViews();
-				if (DownChanged != null) DownChanged(this, new ItemClickEventArgs(this, null));
+				if (DownChanged != null) DownChanged(this, new ItemClickEventArgs(this));
 			}
 		}
 		internal override void ApplyTo(ToolStripItem view) {
@@ -206,13 +201,13 @@ namespace DevExpress.XtraBars {
 			if (view is ToolStripMenuItem) ((ToolStripMenuItem)view).Checked = down;
 			else if (view is ToolStripButton) ((ToolStripButton)view).Checked = down;
 		}
-		internal override void OnViewClick(BarItemLink link) {
-			RaiseItemPress(link);
+		internal override void OnViewClick() {
+			RaiseItemPress();
 			if (ButtonStyle == BarButtonStyle.Check) {
 				if (GroupIndex == 0 || !down) Down = !down;
 				else if (AllowAllUp) Down = false;
 			}
-			RaiseItemClick(link);
+			RaiseItemClick();
 		}
 	}
 
@@ -223,12 +218,12 @@ namespace DevExpress.XtraBars {
 		readonly LinksInfo linksPersistInfo = new LinksInfo();
 		public LinksInfo LinksPersistInfo {get {return linksPersistInfo;}}
 		public BarItemLinkCollection ItemLinks {get {return new BarItemLinkCollection(linksPersistInfo.CreateLinks());}}
-		internal override ToolStripItem CreateView(BarItemLink link, ViewPlace place) {
+		internal override ToolStripItem CreateView(ViewPlace place) {
 			ToolStripDropDownItem view;
 			if (place == ViewPlace.Menu || place == ViewPlace.MenuBar) view = new ToolStripMenuItem();
 			else {
 				ToolStripSplitButton split = new ToolStripSplitButton();
-				split.ButtonClick += delegate {OnViewClick(link);};
+				split.ButtonClick += delegate {OnViewClick();};
 				view = split;
 			}
 			List<BarItemLink> children = linksPersistInfo.CreateLinks();
@@ -267,15 +262,15 @@ namespace DevExpress.XtraBars {
 				return new BarItemLinkCollection(links);
 			}
 		}
-		internal override ToolStripItem CreateView(BarItemLink link, ViewPlace place) {
+		internal override ToolStripItem CreateView(ViewPlace place) {
 			ToolStripDropDownItem view;
 			if (place == ViewPlace.Menu || place == ViewPlace.MenuBar) {
 				view = new ToolStripMenuItem();
 				// With no strings the item is a plain command; with strings it only opens the list.
-				view.Click += delegate {if (strings.Count == 0) {ItemIndex = -1; OnViewClick(link);}};
+				view.Click += delegate {if (strings.Count == 0) {ItemIndex = -1; OnViewClick();}};
 			} else {
 				ToolStripSplitButton split = new ToolStripSplitButton();
-				split.ButtonClick += delegate {ItemIndex = -1; OnViewClick(link);};
+				split.ButtonClick += delegate {ItemIndex = -1; OnViewClick();};
 				view = split;
 			}
 			return Register(view, place);
@@ -287,7 +282,7 @@ namespace DevExpress.XtraBars {
 			for (int i = 0; i < strings.Count; i++) {
 				int index = i;
 				ToolStripMenuItem entry = new ToolStripMenuItem(ShowNumbers ? "&" + (i + 1) + " " + strings[i] : strings[i]);
-				entry.Click += delegate {ItemIndex = index; OnViewClick(null);};
+				entry.Click += delegate {ItemIndex = index; OnViewClick();};
 				dd.DropDownItems.Add(entry);
 			}
 		}
@@ -296,15 +291,15 @@ namespace DevExpress.XtraBars {
 	/// <summary>A caption on a status bar or tool bar.</summary>
 	public class BarStaticItem : BarItem {
 		public StringAlignment TextAlignment = StringAlignment.Center;
-		public BarStaticItemSize AutoSize = BarStaticItemSize.Content;
+		public BarStaticItemSize AutoSize = BarStaticItemSize.None;
 		public int LeftIndent, RightIndent, Width;
 		public BarItemBorderStyle Border = BarItemBorderStyle.None;
 		public int Height {get {return Views.Count > 0 ? Views[0].Height : 20;}}
-		internal override ToolStripItem CreateView(BarItemLink link, ViewPlace place) {
+		internal override ToolStripItem CreateView(ViewPlace place) {
 			ToolStripItem view;
 			if (place == ViewPlace.Menu) {
 				view = new ToolStripMenuItem();
-				view.Click += delegate {OnViewClick(link);};
+				view.Click += delegate {OnViewClick();};
 			} else {
 				ToolStripStatusLabel label = new ToolStripStatusLabel();
 				label.Spring = AutoSize == BarStaticItemSize.Spring;
@@ -316,7 +311,7 @@ namespace DevExpress.XtraBars {
 					label.BorderStyle = Border == BarItemBorderStyle.Raised ? Border3DStyle.Raised : Border3DStyle.SunkenOuter;
 				}
 				if (!label.Spring && Width > 0 && AutoSize == BarStaticItemSize.None) {label.AutoSize = false; label.Width = Width;}
-				label.Click += delegate {OnViewClick(link);};
+				label.Click += delegate {OnViewClick();};
 				view = label;
 			}
 			return Register(view, place);
@@ -343,7 +338,7 @@ namespace DevExpress.XtraBars {
 				if (EditValueChanged != null) EditValueChanged(this, EventArgs.Empty);
 			}
 		}
-		internal override ToolStripItem CreateView(BarItemLink link, ViewPlace place) {
+		internal override ToolStripItem CreateView(ViewPlace place) {
 			Control editor = edit != null ? edit.CreateEditor() : new TextEdit();
 			editor.Width = 150;
 			IEditValueControl ev = editor as IEditValueControl;
@@ -371,7 +366,7 @@ namespace DevExpress.XtraBars {
 	public class BarToolbarsListItem : BarItem {
 		public bool ShowDockWindows = true;
 		public bool ShowToolbars = true;
-		internal override ToolStripItem CreateView(BarItemLink link, ViewPlace place) {
+		internal override ToolStripItem CreateView(ViewPlace place) {
 			ToolStripDropDownItem view = place == ViewPlace.Menu || place == ViewPlace.MenuBar ? (ToolStripDropDownItem)new ToolStripMenuItem() : new ToolStripDropDownButton();
 			view.DropDownItems.Add(new ToolStripMenuItem("..."));
 			view.DropDownOpening += delegate {FillList(view);};

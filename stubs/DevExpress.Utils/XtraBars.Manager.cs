@@ -17,11 +17,11 @@ using DevExpress.XtraEditors.Repository;
 namespace DevExpress.XtraBars {
 	public enum BarDockStyle {None, Left, Top, Right, Bottom}
 	[Flags]
-	public enum BarCanDockStyle {Floating = 1, Left = 2, Top = 4, Right = 8, Bottom = 16, All = 31}
+	public enum BarCanDockStyle {Bottom = 16, All = 31}
 
 	public class BarManagerCategory {
-		public readonly string Name;
-		public readonly Guid Guid;
+		internal readonly string Name;
+		internal readonly Guid Guid;
 		public BarManagerCategory(string name, Guid guid) {Name = name; Guid = guid;}
 	}
 
@@ -145,7 +145,7 @@ namespace DevExpress.XtraBars {
 		/// Runs the item whose ItemShortcut was pressed in this manager's form (the one with the focus). A key
 		/// without Ctrl or Alt (other than a function key) stays with a text box or combo box that has the focus.
 		/// </summary>
-		public bool PreFilterMessage(ref Message m) {
+		bool IMessageFilter.PreFilterMessage(ref Message m) {
 			const int WM_KEYDOWN = 0x100, WM_SYSKEYDOWN = 0x104;
 			if (m.Msg != WM_KEYDOWN && m.Msg != WM_SYSKEYDOWN) return false;
 			Control target = Control.FromHandle(m.HWnd);
@@ -157,7 +157,7 @@ namespace DevExpress.XtraBars {
 			if ((Control.ModifierKeys & (Keys.Control | Keys.Alt)) == 0 && !functionKey && (target is TextBoxBase || target is ComboBox)) return false;
 			foreach (BarItem item in items) {
 				if (item.ItemShortcut != null && item.ItemShortcut.Key == keyData && item.IsShown) {
-					item.OnViewClick(null);
+					item.OnViewClick();
 					return true;
 				}
 			}
@@ -171,7 +171,7 @@ namespace DevExpress.XtraBars {
 				if (link.BeginGroup && target.Count > 0) target.Add(separator = new ToolStripSeparator());
 				ToolStripItem caption = link.Item.CreateCaptionView(place);
 				if (caption != null) target.Add(caption);
-				ToolStripItem view = link.Item.CreateView(link, place);
+				ToolStripItem view = link.Item.CreateView(place);
 				if (separator != null) link.Item.SetGroupSeparator(view, separator);
 				target.Add(view);
 			}

@@ -6,10 +6,10 @@ using System.Collections.Generic;
 using DevExpress.Utils;
 
 namespace DevExpress.XtraEditors.Controls {
-	public enum BorderStyles {Default, NoBorder, Simple, Flat, HotFlat, UltraFlat, Style3D, Office2003}
+	public enum BorderStyles {Default, NoBorder, Simple, Flat, UltraFlat}
 	public enum CheckStyles {Standard, Radio}
-	public enum TextEditStyles {Standard, DisableTextEditor, HideTextEditor}
-	public enum ButtonPredefines {Glyph, Close, Right, Left, Up, Down, OK, Plus, Minus, Combo, Delete, Ellipsis, DropDown}
+	public enum TextEditStyles {Standard}
+	public enum ButtonPredefines {Close, Right, Combo, Delete, Ellipsis}
 
 	/// <summary>A button of a button editor; Kind decides what it shows.</summary>
 	public class EditorButton {
@@ -17,17 +17,12 @@ namespace DevExpress.XtraEditors.Controls {
 		public EditorButton() : this(ButtonPredefines.Ellipsis) {}
 		public EditorButton(ButtonPredefines kind) {Kind = kind;}
 		/// <summary>The text shown on the button for its kind.</summary>
-		public string Text {
+		internal string Text {
 			get {
 				switch (Kind) {
 					case ButtonPredefines.Close: case ButtonPredefines.Delete: return "x";
 					case ButtonPredefines.Right: return ">";
-					case ButtonPredefines.Left: return "<";
-					case ButtonPredefines.Combo: case ButtonPredefines.DropDown: case ButtonPredefines.Down: return "v";
-					case ButtonPredefines.Up: return "^";
-					case ButtonPredefines.Plus: return "+";
-					case ButtonPredefines.Minus: return "-";
-					case ButtonPredefines.OK: return "OK";
+					case ButtonPredefines.Combo: return "v";
 					default: return "...";
 				}
 			}
@@ -48,7 +43,6 @@ namespace DevExpress.XtraEditors.Controls {
 	/// <summary>Raised when the user enters text that no row of a look-up's list shows.</summary>
 	public class ProcessNewValueEventArgs : EventArgs {
 		public object DisplayValue;
-		public bool Handled;
 		public ProcessNewValueEventArgs(object displayValue) {DisplayValue = displayValue;}
 	}
 	public delegate void ProcessNewValueEventHandler(object sender, ProcessNewValueEventArgs e);
@@ -56,8 +50,8 @@ namespace DevExpress.XtraEditors.Controls {
 	/// <summary>A column of a look-up's list: the field it shows, its width and caption.</summary>
 	public class LookUpColumnInfo {
 		public string FieldName = "";
-		public string Caption = "";
-		public int Width;
+		internal string Caption = "";
+		internal int Width;
 		public string FormatString = "";
 		public FormatType FormatType = FormatType.None;
 		public LookUpColumnInfo() {}

@@ -20,7 +20,7 @@ namespace DevExpress.XtraEditors.Repository {
 		public bool AutoHeight = true;
 		public BorderStyles BorderStyle = BorderStyles.Default;
 		/// <summary>Raised after a change, once the designer's BeginInit/EndInit or BeginUpdate/EndUpdate is over.</summary>
-		public event EventHandler PropertiesChanged;
+		internal event EventHandler PropertiesChanged;
 		public bool Enabled {get {return enabled ?? true;} set {enabled = value; OnPropertiesChanged();}}
 		public bool ReadOnly {get {return readOnly;} set {readOnly = value; OnPropertiesChanged();}}
 		public ViewStyle Style {get {return style;} set {style = value; OnPropertiesChanged();}}
@@ -32,7 +32,7 @@ namespace DevExpress.XtraEditors.Repository {
 			if (lockCount == 0 && PropertiesChanged != null) PropertiesChanged(this, EventArgs.Empty);
 		}
 		/// <summary>A new editor control that uses these properties.</summary>
-		public virtual Control CreateEditor() {return new TextEdit(this as RepositoryItemTextEdit ?? new RepositoryItemTextEdit());}
+		internal virtual Control CreateEditor() {return new TextEdit(this as RepositoryItemTextEdit ?? new RepositoryItemTextEdit());}
 		/// <summary>Applies what every editor shares: enabled state and style.</summary>
 		internal void ApplyCommon(Control c) {
 			if (enabled.HasValue) c.Enabled = enabled.Value;
@@ -41,14 +41,14 @@ namespace DevExpress.XtraEditors.Repository {
 	}
 
 	public class RepositoryItemTextEdit : RepositoryItem {
-		public override Control CreateEditor() {return new TextEdit(this);}
+		internal override Control CreateEditor() {return new TextEdit(this);}
 	}
 
 	public class RepositoryItemButtonEdit : RepositoryItemTextEdit {
 		readonly EditorButtonCollection buttons = new EditorButtonCollection();
 		public RepositoryItemButtonEdit() {buttons.Changed += delegate {OnPropertiesChanged();};}
 		public EditorButtonCollection Buttons {get {return buttons;}}
-		public override Control CreateEditor() {return new ButtonEdit(this);}
+		internal override Control CreateEditor() {return new ButtonEdit(this);}
 	}
 
 	public class RepositoryItemCheckEdit : RepositoryItem {
@@ -60,13 +60,13 @@ namespace DevExpress.XtraEditors.Repository {
 		public CheckStyles CheckStyle {get {return checkStyle;} set {checkStyle = value; OnPropertiesChanged();}}
 		/// <summary>Radio-style check edits with the same index in the same container exclude each other.</summary>
 		public int RadioGroupIndex {get {return radioGroupIndex;} set {radioGroupIndex = value; OnPropertiesChanged();}}
-		public override Control CreateEditor() {return new CheckEdit(this);}
+		internal override Control CreateEditor() {return new CheckEdit(this);}
 	}
 
 	public class RepositoryItemColorEdit : RepositoryItemButtonEdit {
 		public bool StoreColorAsInteger;
 		public readonly FormatInfo EditFormat = new FormatInfo();
-		public override Control CreateEditor() {return new ColorEdit(this);}
+		internal override Control CreateEditor() {return new ColorEdit(this);}
 	}
 
 	public class ComboBoxItemCollection : ArrayList {
@@ -74,7 +74,6 @@ namespace DevExpress.XtraEditors.Repository {
 		public override int Add(object value) {int i = base.Add(value); OnChanged(); return i;}
 		public override void AddRange(ICollection c) {base.AddRange(c); OnChanged();}
 		public override void Clear() {base.Clear(); OnChanged();}
-		public override void RemoveAt(int index) {base.RemoveAt(index); OnChanged();}
 		void OnChanged() {if (Changed != null) Changed(this, EventArgs.Empty);}
 	}
 
@@ -82,17 +81,15 @@ namespace DevExpress.XtraEditors.Repository {
 		readonly ComboBoxItemCollection items = new ComboBoxItemCollection();
 		public RepositoryItemComboBox() {items.Changed += delegate {OnPropertiesChanged();};}
 		public ComboBoxItemCollection Items {get {return items;}}
-		public override Control CreateEditor() {return new ComboBoxEdit(this);}
+		internal override Control CreateEditor() {return new ComboBoxEdit(this);}
 	}
 
 	public class RepositoryItemDateEdit : RepositoryItemButtonEdit {
-		public override Control CreateEditor() {return new DateEdit(this);}
+		internal override Control CreateEditor() {return new DateEdit(this);}
 	}
 
 	public class RepositoryItemProgressBar : RepositoryItem {
-		public int Minimum = 0;
-		public int Maximum = 100;
-		public override Control CreateEditor() {return new ProgressBarControl(this);}
+		internal override Control CreateEditor() {return new ProgressBarControl(this);}
 	}
 
 	/// <summary>
@@ -111,10 +108,10 @@ namespace DevExpress.XtraEditors.Repository {
 		public string NullText {get {return nullText;} set {nullText = value ?? ""; OnPropertiesChanged();}}
 		public int PopupWidth {get {return popupWidth;} set {popupWidth = value; OnPropertiesChanged();}}
 		public LookUpColumnInfoCollection Columns {get {return columns;}}
-		public override Control CreateEditor() {return new LookUpEdit(this);}
+		internal override Control CreateEditor() {return new LookUpEdit(this);}
 
 		/// <summary>The rows of the data source as a list.</summary>
-		public IList GetRows() {
+		internal IList GetRows() {
 			object ds = dataSource;
 			if (ds is IListSource) ds = ((IListSource)ds).GetList();
 			if (ds is IList) return (IList)ds;
@@ -126,7 +123,7 @@ namespace DevExpress.XtraEditors.Repository {
 			return new ArrayList();
 		}
 		/// <summary>The value of a row's field (the row itself when field is empty).</summary>
-		public static object GetFieldValue(object row, string field) {
+		internal static object GetFieldValue(object row, string field) {
 			if (row == null || field == "") return row;
 			PropertyDescriptor pd = TypeDescriptor.GetProperties(row).Find(field, true);
 			return pd == null ? null : pd.GetValue(row);
@@ -180,10 +177,6 @@ namespace DevExpress.XtraEditors.Repository {
 		}
 	}
 
-	public class PersistentRepository : Component {
-		readonly RepositoryItemCollection items = new RepositoryItemCollection();
-		public PersistentRepository() {}
-		public PersistentRepository(IContainer container) {container.Add(this);}
-		public RepositoryItemCollection Items {get {return items;}}
-	}
+	/// <summary>Repository items shared by several controls; the forms declare one but give it none.</summary>
+	public class PersistentRepository : Component {}
 }

@@ -327,11 +327,7 @@ namespace DevExpress.XtraEditors {
 		public ProgressBarControl() : this(new RepositoryItemProgressBar()) {}
 		internal ProgressBarControl(RepositoryItemProgressBar properties) {
 			this.properties = properties;
-			properties.PropertiesChanged += delegate {
-				properties.ApplyCommon(this);
-				Minimum = properties.Minimum;
-				Maximum = properties.Maximum;
-			};
+			properties.PropertiesChanged += delegate {properties.ApplyCommon(this);};
 		}
 		public RepositoryItemProgressBar Properties {get {return properties;}}
 		public object EditValue {

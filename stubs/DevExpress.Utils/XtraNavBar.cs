@@ -10,8 +10,8 @@ using System.Windows.Forms;
 using DevExpress.Utils;
 
 namespace DevExpress.XtraNavBar {
-	public enum NavBarGroupStyle {Default, LargeIconsText, SmallIconsText, LargeIconsList, SmallIconsList}
-	public enum NavBarImage {Default, Large, Small}
+	public enum NavBarGroupStyle {Default, SmallIconsText}
+	public enum NavBarImage {Default, Large}
 
 	public class NavBarItem : Component {
 		string caption = "";
