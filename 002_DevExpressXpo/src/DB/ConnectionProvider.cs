@@ -72,8 +72,9 @@ namespace DevExpress.Xpo.DB {
 			return result;
 		}
 		/// <summary>
-		/// The tables of the classes, their stored base classes and every class they refer to,
-		/// each once, the first class's own table first.
+		/// The tables of the classes, their stored base classes, every class they refer to and the
+		/// tables of their collections (the link table of a many-to-many one), each once, the first
+		/// class's own table first, so that a query can join or sub-select any of them.
 		/// </summary>
 		ArrayList GetTables(ICollection classInfos) {
 			ArrayList tables = new ArrayList();
@@ -90,6 +91,9 @@ namespace DevExpress.Xpo.DB {
 				tables.Add(GetTable(ci));
 				foreach(XPMemberInfo mi in ci.ObjectProperties)
 					CollectTables(mi.ReferenceType, tables, names);
+				foreach(XPMemberInfo mi in ci.OwnMembers)
+					if(mi.IsCollection)
+						CollectTables(mi.IsManyToMany ? mi.IntermediateClass : mi.CollectionElementType, tables, names);
 			}
 		}
 		/// <summary>
