@@ -122,16 +122,21 @@ namespace DevExpress.Utils {
 			label = new Label();
 			label.Dock = DockStyle.Fill;
 			label.TextAlign = ContentAlignment.MiddleCenter;
+			label.UseMnemonic = false;
 			label.Text = caption;
 			Controls.Add(label);
 		}
 		public void SetCaption(string caption) {
 			label.Text = caption;
-			if (Visible) Refresh();
+			if (Visible) Paint();
 		}
 		public new void Show() {
 			base.Show();
-			// The caller goes on working on this thread, so the dialog is painted now.
+			Paint();
+		}
+		/// <summary>The caller goes on working on this thread, so the dialog's pending window events are handled now (under Mono a shown window appears only then).</summary>
+		void Paint() {
+			Application.DoEvents();
 			Refresh();
 		}
 	}
