@@ -126,6 +126,7 @@ namespace DevExpress.Utils {
 			label.Text = caption;
 			Controls.Add(label);
 		}
+		public string Caption { get { return label.Text; } set { SetCaption(value); } }
 		public void SetCaption(string caption) {
 			label.Text = caption;
 			if (Visible) Paint();

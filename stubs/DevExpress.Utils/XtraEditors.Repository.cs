@@ -122,11 +122,13 @@ namespace DevExpress.XtraEditors.Repository {
 			}
 			return new ArrayList();
 		}
-		/// <summary>The value of a row's field (the row itself when field is empty).</summary>
+		/// <summary>The value of a row's property or public field (the row itself when field is empty).</summary>
 		internal static object GetFieldValue(object row, string field) {
 			if (row == null || field == "") return row;
 			PropertyDescriptor pd = TypeDescriptor.GetProperties(row).Find(field, true);
-			return pd == null ? null : pd.GetValue(row);
+			if (pd != null) return pd.GetValue(row);
+			System.Reflection.FieldInfo fi = row.GetType().GetField(field, System.Reflection.BindingFlags.Public | System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.IgnoreCase);
+			return fi == null ? null : fi.GetValue(row);
 		}
 		/// <summary>One column for each property of the rows.</summary>
 		public void PopulateColumns() {

@@ -221,6 +221,7 @@ namespace DevExpress.XtraEditors {
 		public DateEdit() : this(new RepositoryItemDateEdit()) {}
 		internal DateEdit(RepositoryItemDateEdit properties) {
 			this.properties = properties;
+			Format = DateTimePickerFormat.Short;
 			properties.PropertiesChanged += delegate {properties.ApplyCommon(this);};
 		}
 		public RepositoryItemDateEdit Properties {get {return properties;}}
