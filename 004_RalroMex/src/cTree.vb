@@ -769,8 +769,8 @@ Public Class cTree
                         Dim cSource As imageDB.Keyword
                         Dim cUpdateNode As DevExpress.XtraTreeList.Nodes.TreeListNode
                         obj = DirectCast(mCollection.Object(aNode.Id), imageDB.Keyword)
-                        Dim dObj As DataObject
-                        dObj = CType(drgevent.Data, DataObject)
+                        Dim dObj As Windows.Forms.DataObject
+                        dObj = CType(drgevent.Data, Windows.Forms.DataObject)
                         cUpdateNode = CType(dObj.GetData(GetType(DevExpress.XtraTreeList.Nodes.TreeListNode)), DevExpress.XtraTreeList.Nodes.TreeListNode)
                         cSource = DirectCast(mCollection.Object(cUpdateNode.Id), imageDB.Keyword)
                         ' The dragged keyword moves under the target entry's KeywordName and is

@@ -432,7 +432,7 @@ Public Class clImage
             If lMaxH <= 0 Then lMaxH = pSettings.lResize
             If lMaxW > 0 AndAlso lMaxH > 0 AndAlso (lWidth > lMaxW OrElse lHeight > lMaxH) Then
                 Dim fScale As Double = Math.Min(lMaxW / lWidth, lMaxH / lHeight)
-                ws.ApplyCommand(New ImageProcessing.Transforms.ResampleCommand(New Size(CInt(Math.Max(1, lWidth * fScale)), CInt(Math.Max(1, lHeight * fScale))), ImageProcessing.ResampleMethod.BiCubic))
+                ws.ApplyCommand(New ImageProcessing.ResampleCommand(New Size(CInt(Math.Max(1, lWidth * fScale)), CInt(Math.Max(1, lHeight * fScale))), ImageProcessing.ResampleMethod.BiCubic))
             End If
             If pSettings.lSharpenAmount > 0 Then ws.SharpenNormal(imgCode.imageType.dp_image_full)
             Dim lQuality As Integer = pSettings.lQuality

@@ -201,7 +201,7 @@ Public Class dpWorkspace
 
                         ' This falls back to System.Drawing when the codec throws. On success
                         ' execution leaves the Try blocks and the function returns 0.
-                        Dim tBitmap As New Drawing.Bitmap(sFileName)
+                        Dim tBitmap As New System.Drawing.Bitmap(sFileName)
                         Me.Image = Atalasoft.Imaging.AtalaImage.FromBitmap(tBitmap)
 
                     Catch Bitty As Exception

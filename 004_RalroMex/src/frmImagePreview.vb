@@ -625,11 +625,11 @@ Friend Class frmImagePreview
 
         ' Queue the following image in the background, so the next step can use the wait in
         ' previewDisplayImage.
-        If Not nextImage Is Nothing Then
-            strFile = nextImage.sFullPath
+        If Not nextImg Is Nothing Then
+            strFile = nextImg.sFullPath
             If strFile <> "" AndAlso cCacheImageName <> strFile Then
                 If Me Is resCode.fMain.fImagePreview Then Background.backgroundCreateLoadImageThread(cCacheImageName, strFile)
-                nextImage = Nothing
+                nextImg = Nothing
             End If
         End If
 

@@ -615,7 +615,7 @@ Partial Class frmMain
             Next
 
             'Clear the histogram area, solid white
-            e.Graphics.FillRectangle(New SolidBrush(Drawing.Color.White), sender.ClientRectangle)
+            e.Graphics.FillRectangle(New SolidBrush(System.Drawing.Color.White), sender.ClientRectangle)
 
             ' Dividing gives a Double, which is rounded to the nearest Integer with ties going to
             ' the even value. For example, 256 bins in 300 pixels gives 1.17, which becomes 1, and
@@ -634,12 +634,12 @@ Partial Class frmMain
                 lineTop = New Point((i * cSpacing), (sender.ClientSize.Height - ((iData(i) / maxVal) * sender.ClientSize.Height)))
 
                 ' The pen width equals the bar spacing, so neighbouring bars touch.
-                e.Graphics.DrawLine(New Pen(Drawing.Color.Black, cSpacing), lineBottom, lineTop)
+                e.Graphics.DrawLine(New Pen(System.Drawing.Color.Black, cSpacing), lineBottom, lineTop)
 
             Next
 
         Else
-            e.Graphics.FillRectangle(New SolidBrush(Drawing.Color.White), sender.ClientRectangle)
+            e.Graphics.FillRectangle(New SolidBrush(System.Drawing.Color.White), sender.ClientRectangle)
         End If
 
     End Sub
