@@ -39,6 +39,11 @@ namespace DevExpress.XtraBars {
 			caption.ForeColor = SystemColors.ActiveCaptionText;
 			Controls.Add(caption);
 		}
+		/// <summary>Keeps the caption docked first, above what the designer code adds.</summary>
+		protected override void OnControlAdded(ControlEventArgs e) {
+			base.OnControlAdded(e);
+			if (e.Control != caption) caption.SendToBack();
+		}
 		public BarManager Manager {
 			get {return manager;}
 			set {
