@@ -16,6 +16,8 @@ namespace DevExpress.XtraBars {
 		string dockCaption = "";
 		TabControl tabs;
 		Form floatForm;
+		/// <summary>The bar the user drags to resize the docked window; the manager docks it just inside the window.</summary>
+		internal readonly Splitter Splitter = new Splitter();
 		int selectedInnerWindowIndex;
 		internal BarDockWindow TabHost;
 		public BarDockStyle DockStyle = BarDockStyle.None;
@@ -38,6 +40,10 @@ namespace DevExpress.XtraBars {
 			caption.BackColor = SystemColors.ActiveCaption;
 			caption.ForeColor = SystemColors.ActiveCaptionText;
 			Controls.Add(caption);
+			Splitter.SplitterMoved += delegate {
+				if (Dock == System.Windows.Forms.DockStyle.Left || Dock == System.Windows.Forms.DockStyle.Right) DockedSize = new Size(Width, DockedSize.Height);
+				else DockedSize = new Size(DockedSize.Width, Height);
+			};
 		}
 		/// <summary>Keeps the caption docked first, above what the designer code adds.</summary>
 		protected override void OnControlAdded(ControlEventArgs e) {
@@ -71,7 +77,7 @@ namespace DevExpress.XtraBars {
 				if (TabHost != null && TabHost != this) {TabHost.DockWindowVisible = value; return;}
 				dockWindowVisible = value;
 				if (floatForm != null && Parent == floatForm) {if (value) floatForm.Show(); else floatForm.Hide();}
-				else if (Parent != null) Visible = value;
+				else if (Parent != null) Visible = Splitter.Visible = value;
 			}
 		}
 		public void ShowDockWindow() {
@@ -127,6 +133,7 @@ namespace DevExpress.XtraBars {
 			floatForm.Owner = form as Form;
 			caption.Visible = false;
 			Dock = System.Windows.Forms.DockStyle.Fill;
+			if (Splitter.Parent != null) Splitter.Parent.Controls.Remove(Splitter);
 			if (Parent != floatForm) floatForm.Controls.Add(this);
 			Visible = true;
 			if (dockWindowVisible) floatForm.Show(); else floatForm.Hide();

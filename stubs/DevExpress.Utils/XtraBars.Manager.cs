@@ -243,21 +243,23 @@ namespace DevExpress.XtraBars {
 			} else {
 				w.Unfloat();
 				if (w.Parent != Form) Form.Controls.Add(w);
+				if (w.Splitter.Parent != Form) Form.Controls.Add(w.Splitter);
 				switch (w.DockStyle) {
 					case BarDockStyle.Left: w.Dock = DockStyle.Left; w.Width = w.DockedSize.Width; break;
 					case BarDockStyle.Right: w.Dock = DockStyle.Right; w.Width = w.DockedSize.Width; break;
 					case BarDockStyle.Top: w.Dock = DockStyle.Top; w.Height = w.DockedSize.Height; break;
 					case BarDockStyle.Bottom: w.Dock = DockStyle.Bottom; w.Height = w.DockedSize.Height; break;
 				}
+				w.Splitter.Dock = w.Dock;
 				OrderDockedWindows();
-				w.Visible = w.DockWindowVisible;
+				w.Visible = w.Splitter.Visible = w.DockWindowVisible;
 			}
 		}
 
 		/// <summary>
 		/// Puts the docked windows inside the bars and outside the rest of the form: the form docks its controls
 		/// from the end of its list, so the list ends with the windows from the highest dock row (innermost) to
-		/// row 0, then the bars' dock controls.
+		/// row 0 (each after its splitter, which so docks just inside it), then the bars' dock controls.
 		/// </summary>
 		void OrderDockedWindows() {
 			List<BarDockWindow> docked = DockWindows.FindAll(delegate(BarDockWindow w) {return w.Parent == Form;});
@@ -265,7 +267,10 @@ namespace DevExpress.XtraBars {
 			List<Control> sides = new List<Control>();
 			foreach (Control c in Form.Controls) if (c is BarDockControl && dockControls.Contains((BarDockControl)c)) sides.Add(c);
 			Form.SuspendLayout();
-			foreach (BarDockWindow w in docked) Form.Controls.SetChildIndex(w, Form.Controls.Count - 1);
+			foreach (BarDockWindow w in docked) {
+				Form.Controls.SetChildIndex(w.Splitter, Form.Controls.Count - 1);
+				Form.Controls.SetChildIndex(w, Form.Controls.Count - 1);
+			}
 			foreach (Control c in sides) Form.Controls.SetChildIndex(c, Form.Controls.Count - 1);
 			Form.ResumeLayout();
 		}
