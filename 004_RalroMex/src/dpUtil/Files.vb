@@ -120,7 +120,7 @@ Namespace dpUtil
 
         ''' <summary>
         ''' The image is written to a temp file in the target's own folder first. The original is
-        ''' deleted only after SaveAs reports 0. Using the same folder keeps the final Move on one
+        ''' deleted only after SaveAs reports success (nonzero). Using the same folder keeps the final Move on one
         ''' volume.
         ''' </summary>
         Friend Shared Function SafeSave(ByVal cExif As DPEXIFLib.DPEXIFCtrl, ByVal SaveFileName As String) As Boolean
@@ -133,7 +133,7 @@ Namespace dpUtil
                 sTmp = dpTempFile(dpExt(SaveFileName), System.IO.Path.GetDirectoryName(SaveFileName))
 
                 vRet = cExif.SaveAs(sTmp)
-                bErr = vRet <> 0
+                bErr = vRet = 0
                 ' Close runs whether or not the save worked, and before the original is touched.
                 cExif.Close()
 
@@ -144,8 +144,9 @@ Namespace dpUtil
                 ' From here until the Move finishes, the saved image exists only under sTmp.
                 System.IO.File.Delete(SaveFileName)
 
-                If vRet = 0 Then
+                If vRet <> 0 Then
                     System.IO.File.Move(sTmp, SaveFileName)
+                    Return True
                 End If
             Catch ex As Exception
                 dpEx(ex, "Error in Safe Save", False)
