@@ -200,11 +200,14 @@ Public Class clImage
         Return imgCode.imgLoadPreview(ws, Me)
     End Function
 
-    ''' <summary>Turns the picture in ws by the rotation kept in the catalog (or in tMeta).</summary>
+    ''' <summary>
+    ''' Turns the picture in ws by the rotation kept in the catalog (or in tMeta), the way
+    ''' clImgView.RotateSelected turns a preview: a stored +90 is a turn of -90.
+    ''' </summary>
     Public Function RotateBitmap(ByVal ws As dpWorkspace, ByVal bRotate As Boolean, ByVal tMeta As ImageMetaData, ByVal bPreview As Boolean) As Boolean
         If tMeta Is Nothing Then tMeta = Meta
         If Not bRotate OrElse tMeta Is Nothing OrElse tMeta.Rotation Mod 360 = 0 Then Return False
-        ws.Rotate(tMeta.Rotation)
+        ws.Rotate((360 - tMeta.Rotation Mod 360) Mod 360)
         Return True
     End Function
 
