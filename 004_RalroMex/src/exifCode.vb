@@ -299,7 +299,7 @@ Partial Public Module exifCode
                     End If
                 End If
                 ' File dates and size are recorded whether or not the file held EXIF.
-                fInfo = New FileInfo(tmpImage.Meta.FullPath)
+                fInfo = New FileInfo(tmpImage.sFullPath)
                 tmpImage.Meta.FileModifiedUTC = fInfo.LastWriteTimeUtc
                 tmpImage.Meta.FileCreated = fInfo.CreationTime
                 Try
