@@ -96,14 +96,12 @@ namespace DevExpress.XtraEditors {
 		}
 	}
 
-	/// <summary>Shows a colour; its buttons open the colour dialog.</summary>
+	/// <summary>Shows a colour; a click on it or on one of its buttons opens the colour dialog.</summary>
 	public class ColorEdit : ButtonEdit {
 		Color color = Color.Empty;
 		public ColorEdit() : this(new RepositoryItemColorEdit()) {}
 		internal ColorEdit(RepositoryItemColorEdit properties) : base(properties) {
 			ReadOnly = true;
-			if (properties.Buttons.Count == 0) properties.Buttons.Add(new EditorButton(ButtonPredefines.Combo));
-			ApplyProperties();
 		}
 		public new RepositoryItemColorEdit Properties {get {return (RepositoryItemColorEdit)base.Properties;}}
 		public Color Color {
@@ -124,11 +122,18 @@ namespace DevExpress.XtraEditors {
 				else Color = Color.FromName(value.ToString());
 			}
 		}
-		protected override void OnButtonClick(ButtonPressedEventArgs e) {
+		void PickColor() {
 			using (ColorDialog dlg = new ColorDialog()) {
 				dlg.Color = color;
 				if (dlg.ShowDialog(FindForm()) == DialogResult.OK) Color = dlg.Color;
 			}
+		}
+		protected override void OnClick(EventArgs e) {
+			base.OnClick(e);
+			PickColor();
+		}
+		protected override void OnButtonClick(ButtonPressedEventArgs e) {
+			PickColor();
 			base.OnButtonClick(e);
 		}
 	}
