@@ -20,12 +20,13 @@ namespace DevExpress.XtraBars {
 		internal readonly Splitter Splitter = new Splitter();
 		int selectedInnerWindowIndex;
 		internal BarDockWindow TabHost;
-		public BarDockStyle DockStyle = BarDockStyle.None;
+		public BarDockStyle DockStyle {get; set;} = BarDockStyle.None;
 		public BarCanDockStyle CanDockStyle = BarCanDockStyle.All;
-		public int DockCol, DockRow;
-		public Size DockedSize = new Size(200, 200);
-		public Size FloatSize = new Size(300, 300);
-		public Point FloatLocation;
+		public int DockCol {get; set;}
+		public int DockRow {get; set;}
+		public Size DockedSize {get; set;} = new Size(200, 200);
+		public Size FloatSize {get; set;} = new Size(300, 300);
+		public Point FloatLocation {get; set;}
 		public Color DockedBorderColor;
 		public BarItemBorderStyle DockedBorderStyle;
 		public Guid GroupId;

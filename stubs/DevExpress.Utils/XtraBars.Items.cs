@@ -238,11 +238,9 @@ namespace DevExpress.XtraBars {
 		readonly List<string> list = new List<string>();
 		internal event EventHandler Changed;
 		public int Count {get {return list.Count;}}
-		public string this[int index] {get {return list[index];} set {list[index] = value; OnChanged();}}
+		public string this[int index] {get {return list[index];}}
 		public int Add(string s) {list.Add(s); OnChanged(); return list.Count - 1;}
 		public void AddRange(object[] items) {foreach (object o in items) list.Add(Convert.ToString(o)); OnChanged();}
-		public void Clear() {list.Clear(); OnChanged();}
-		public void RemoveAt(int index) {list.RemoveAt(index); OnChanged();}
 		public IEnumerator GetEnumerator() {return list.GetEnumerator();}
 		void OnChanged() {if (Changed != null) Changed(this, EventArgs.Empty);}
 	}

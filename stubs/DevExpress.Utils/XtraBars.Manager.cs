@@ -38,8 +38,10 @@ namespace DevExpress.XtraBars {
 		public readonly AppearanceObject Appearance = new AppearanceObject();
 		public string BarName = "";
 		public string Text = "";
-		public int DockCol, DockRow, Offset;
-		public BarDockStyle DockStyle = BarDockStyle.Top;
+		public int Offset;
+		public int DockCol {get; set;}
+		public int DockRow {get; set;}
+		public BarDockStyle DockStyle {get; set;} = BarDockStyle.Top;
 		public BarCanDockStyle CanDockStyle = BarCanDockStyle.All;
 		public Size FloatSize;
 		public Point FloatLocation;
