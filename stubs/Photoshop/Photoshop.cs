@@ -126,7 +126,9 @@ namespace Photoshop
             using (var img = Image.FromFile(path))
             {
                 bitmap = new Bitmap(img);
-                bitmap.SetResolution(img.HorizontalResolution, img.VerticalResolution);
+                // A file that gives no resolution opens at 72 pixels an inch.
+                if (img.HorizontalResolution > 0 && img.VerticalResolution > 0) bitmap.SetResolution(img.HorizontalResolution, img.VerticalResolution);
+                else bitmap.SetResolution(72, 72);
             }
         }
 
