@@ -99,7 +99,7 @@ Alias "GetPrivateProfileSectionNamesA" _
     Declare Function WritePrivateProfileString Lib "kernel32" _
   Alias "WritePrivateProfileStringA" _
   (ByVal lpApplicationName As String, _
-   ByVal lpKeyName As String, ByVal lpString As String, _
+   <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpKeyName As String, <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpString As String, _
    ByVal lpFileName As String) As Integer
 
     Declare Function SetWindowPos Lib "user32" _
