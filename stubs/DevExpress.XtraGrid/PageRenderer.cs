@@ -122,8 +122,9 @@ namespace DevExpress.XtraPrinting {
 			File.WriteAllText(filePath, html.ToString(), Encoding.UTF8);
 		}
 
+		static readonly object fontResolverLock = new object();
 		public static void WritePdf(PrintingSystem printingSystem, string filePath) {
-			lock(typeof(SystemFontResolver))
+			lock(fontResolverLock)
 				if(GlobalFontSettings.FontResolver == null) GlobalFontSettings.FontResolver = new SystemFontResolver();
 			using(PdfDocument document = new PdfDocument()) {
 				foreach(Page source in printingSystem.Pages) {

@@ -43,13 +43,7 @@ namespace DevExpress.XtraPrinting {
 		public BrickStringFormat() : this(new StringFormat()) {}
 		BrickStringFormat(StringFormat format) {this.format = format;}
 		internal StringFormat Value {get {return format;}}
-		public StringAlignment Alignment {get {return format.Alignment;}}
-		public StringAlignment LineAlignment {get {return format.LineAlignment;}}
-		public BrickStringFormat ChangeAlignment(StringAlignment alignment) {
-			StringFormat copy = (StringFormat)format.Clone();
-			copy.Alignment = alignment;
-			return new BrickStringFormat(copy);
-		}
+		internal StringAlignment Alignment {get {return format.Alignment;}}
 		public BrickStringFormat ChangeLineAlignment(StringAlignment lineAlignment) {
 			StringFormat copy = (StringFormat)format.Clone();
 			copy.LineAlignment = lineAlignment;
@@ -361,10 +355,10 @@ namespace DevExpress.XtraPrinting {
 			};
 			return document;
 		}
-		public void ExportToHtml(string filePath) {
+		internal void ExportToHtml(string filePath) {
 			PageRenderer.WriteHtml(this, filePath);
 		}
-		public void ExportToPdf(string filePath) {
+		internal void ExportToPdf(string filePath) {
 			PageRenderer.WritePdf(this, filePath);
 		}
 

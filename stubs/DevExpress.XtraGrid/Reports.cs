@@ -116,8 +116,8 @@ namespace DevExpress.XtraReports.UI {
 		}
 		public BandCollection Bands {get; private set;}
 		public object DataSource {get; set;}
-		readonly Font Font = new Font("Times New Roman", 9.75f);
-		public PrintingSystem PrintingSystem {get; private set;}
+		static readonly Font defaultFont = new Font("Times New Roman", 9.75f);
+		internal PrintingSystem PrintingSystem {get; private set;}
 		void ISupportInitialize.BeginInit() {}
 		void ISupportInitialize.EndInit() {}
 
@@ -169,7 +169,7 @@ namespace DevExpress.XtraReports.UI {
 					control.Text = string.IsNullOrEmpty(binding.FormatString) ? DevExpress.XtraGrid.DataRows.Text(value) : string.Format(binding.FormatString, value);
 				}
 				control.OnBeforePrint();
-				Brick brick = control.CreateBrick(Font);
+				Brick brick = control.CreateBrick(defaultFont);
 				RectangleF rect = new RectangleF((settings.LeftMargin + control.Location.X) * 3f, (settings.TopMargin + top + control.Location.Y) * 3f, control.Size.Width * 3f, control.Size.Height * 3f);
 				brick.Rect = rect;
 				page.Items.Add(new KeyValuePair<Brick, RectangleF>(brick, rect));
