@@ -407,7 +407,7 @@ Public Class clDB
                         deleteFolder = False
                         checkFolder = True
                         ThisFolder = LPath.GetDirectoryName(ImageMeta.FullPath)
-                        If Not Directory.Exists(ThisFolder) Then
+                        If Not Directory.Exists(Path.GetDirectoryName(ImageMeta.FullPath)) Then
                             checkFolder = False
                             Dim useraction As MsgBoxResult
                             ' When the shoot or submission root is online, a missing folder under

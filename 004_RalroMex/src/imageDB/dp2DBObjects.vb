@@ -160,8 +160,9 @@ Public Class ImageMetaData : Inherits XPBaseObject
         dIPTCData = New XPDelayedProperty()
         dUserData = New XPDelayedProperty()
 
-        ' FullPath is stored lower-cased while FileTitle keeps the file name's case.
-        FullPath = LCase(tImage.sFullPath)
+        ' FullPath keeps the path's case, which a case-sensitive file system needs; the catalog
+        ' compares it without regard to case.
+        FullPath = tImage.sFullPath
         FileTitle = Path.GetFileName(tImage.sFullPath)
 
     End Sub
