@@ -790,6 +790,7 @@ Public Class frmLoadCardWiz
                                                     'and write in to file
                                                     iResult = ei.IPTCInsertTag(exifCode.IPTC_CREDIT, sCredit)
                                                     iResult = ei.IPTCInsertTag(exifCode.IPTC_COPYRIGHT, sCopyright)
+                                                    If imageToMove.Meta.IPTC Is Nothing Then imageToMove.Meta.IPTC = New imageDB.IPTCData(DP.DPDB.dbSession)
                                                     imageToMove.Meta.IPTC.Credit = sCredit
                                                     imageToMove.Meta.IPTC.Copyright = sCopyright
 
