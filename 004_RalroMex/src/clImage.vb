@@ -25,8 +25,9 @@ Public Class clImage
     ''' <summary>"Yes" once the image is in the catalog, "No" when it is not, "" when unknown.</summary>
     Public Cataloged As String = ""
 
-    ' Sidecar extensions that travel with an image when it is moved, copied or deleted.
-    Private Shared ReadOnly SidecarExtensions() As String = {".thm", ".wav", ".xmp"}
+    ' Sidecar extensions that travel with an image when it is moved, copied or deleted; cameras
+    ' write them upper-case.
+    Private Shared ReadOnly SidecarExtensions() As String = {".thm", ".wav", ".xmp", ".THM", ".WAV", ".XMP"}
 
     ''' <summary>
     ''' Points the object at sPath. With bReset the catalog record is dropped, so the next
