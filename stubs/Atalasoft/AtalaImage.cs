@@ -65,9 +65,14 @@ namespace Atalasoft.Imaging
             return Create(bitmap, NativeFormat(bitmap));
         }
 
+        /// <summary>RalroMex passes GetHbitmap().ToInt32() handles; their full pointer is found as the light table finds it.</summary>
         public static AtalaImage FromHBitmap(IntPtr hBitmap)
         {
-            using (Bitmap b = System.Drawing.Image.FromHbitmap(hBitmap)) return FromBitmap(b);
+            using (Bitmap b = AxIMGLISTLib.BitmapHandle.ToBitmap(unchecked((int)hBitmap.ToInt64())))
+            {
+                if (b == null) throw new ArgumentException("Not a bitmap handle.", "hBitmap");
+                return FromBitmap(b);
+            }
         }
 
         public int Width { get { return bmp == null ? 0 : bmp.Width; } }
