@@ -53,7 +53,8 @@ Public Class clImage
             Meta.Priority = Value
             If bWrite Then
                 MetaSave()
-                WriteTag(imgCode.eExifTag.TAG_ACDSEE_RATING, Value, "", False, False)
+                ' The file keeps the priority as its IPTC urgency when Options save it as IPTC data.
+                If dpSettings_Renamed.bIPTCSync Then exifCode.IPTCSetUrgency(sFullPath, CShort(Value))
             End If
         End Set
     End Property
@@ -76,9 +77,11 @@ Public Class clImage
         End Get
     End Property
 
-    Public ReadOnly Property HasAudio() As Boolean
+    ''' <summary>The sound file recorded with the image, or "" when there is none.</summary>
+    Public ReadOnly Property HasAudio() As String
         Get
-            Return File.Exists(Path.ChangeExtension(sFullPath, ".wav"))
+            If File.Exists(Path.ChangeExtension(sFullPath, ".wav")) Then Return Path.ChangeExtension(sFullPath, ".wav")
+            Return ""
         End Get
     End Property
 
@@ -129,6 +132,9 @@ Public Class clImage
     ''' found, or the error of the file read.
     ''' </summary>
     Public Function MetaLoad(ByVal session As DevExpress.Xpo.Session, Optional ByVal bForce As Boolean = False, Optional ByVal bDB As Boolean = True, Optional ByVal bCatalog As Boolean = False, Optional ByVal bFile As Boolean = True) As Integer
+        ' The light-table thread and the window's cell requests load the same images at once: one
+        ' load at a time, so a new keyword of the files is created in the catalog once.
+        SyncLock MetaSaveLock
         Try
             If Meta IsNot Nothing AndAlso Not bForce Then Return 0
             If bDB Then
@@ -155,6 +161,7 @@ Public Class clImage
             dpEx(ex, "Loading image metadata: " & sFullPath, False)
             Return -10
         End Try
+        End SyncLock
     End Function
 
     Public Function MetaSave() As Integer
@@ -176,7 +183,8 @@ Public Class clImage
 
     ''' <summary>
     ''' Loads the image into ws: raw files through the workspace's raw path, all others through its
-    ''' decoders; with bRotate the catalog rotation is applied. Returns 0 when loaded.
+    ''' decoders; with bRotate the catalog rotation is applied; with bThumbnail the preview file is
+    ''' written from it. Returns 0 when loaded.
     ''' </summary>
     Friend Function LoadFile(ByVal ws As dpWorkspace, ByVal lCell As Integer, ByVal eSize As imgCode.imageType, ByRef displayInfo As imgCode.imgDisplayInfo, ByVal bRotate As Boolean, ByVal bDontCache As Boolean, ByRef sizeMeta As ImageMetaData, ByVal bThumbnail As Boolean) As Integer
         Dim iRet As Integer
@@ -189,6 +197,11 @@ Public Class clImage
                 iRet = ws.Load(sFullPath)
             End If
             If iRet = 0 AndAlso bRotate Then RotateBitmap(ws, True, sizeMeta, False)
+            ' A thumbnail load keeps the preview file that the light table and rotations use.
+            If iRet = 0 AndAlso bThumbnail Then
+                SizeToFit(ws, dpSettings_Renamed.iPreviewWidth, dpSettings_Renamed.iPreviewHeight, True, False, eSize)
+                ws.Save(imgCode.imgPreviewPath(sFullPath), New JpegEncoder(40))
+            End If
             Return iRet
         Catch ex As Exception
             dpEx(ex, "Loading image: " & sFullPath, False)
@@ -260,11 +273,11 @@ Public Class clImage
     ''' Writes one of the program's tags into the catalog record: 1 the priority, 2 the rotation in
     ''' degrees, 3 the archive marker, 4 the volume serial, 5 the volume name, 6 the original
     ''' location (kept in the record's user fields of the same numbers). With bSave the record is
-    ''' saved.
+    ''' saved. Returns 0 when written (the callers test for 0).
     ''' </summary>
-    Friend Function WriteTag(ByVal iTag As imgCode.eExifTag, ByVal lValue As Integer, ByVal sValue As String, ByVal bSave As Boolean, ByVal bFile As Boolean) As Boolean
+    Friend Function WriteTag(ByVal iTag As imgCode.eExifTag, ByVal lValue As Integer, ByVal sValue As String, ByVal bSave As Boolean, ByVal bFile As Boolean) As Integer
         If Meta Is Nothing Then MetaLoad(DPDB.dbSession, False, True, False, True)
-        If Meta Is Nothing Then Return False
+        If Meta Is Nothing Then Return -1
         Select Case CInt(iTag)
             Case imgCode.eExifTag.TAG_ACDSEE_RATING : Meta.Priority = lValue
             Case imgCode.eExifTag.TAG_SEMA_ROTATION : Meta.Rotation = lValue
@@ -272,8 +285,8 @@ Public Class clImage
                 If Meta.UserCustomData Is Nothing Then Meta.UserCustomData = New UserData(DPDB.dbSession)
                 CallByName(Meta.UserCustomData, "User" & CInt(iTag), CallType.Set, CStr(IIf(sValue <> "", sValue, CStr(lValue))))
         End Select
-        If bSave Then Return MetaSave() = 0
-        Return True
+        If bSave Then Return MetaSave()
+        Return 0
     End Function
 
     ''' <summary>
@@ -301,6 +314,7 @@ Public Class clImage
         If Meta Is Nothing Then MetaLoad(DPDB.dbSession, False, True, False, True)
         If Meta Is Nothing Then Return
         Me(bSave) = iPriority
+        If lDisplayIndex >= 0 AndAlso pubImages IsNot Nothing Then pubImages.PaintHighlight(lDisplayIndex, CStr(iPriority))
         If sKeyword <> "" Then Meta.AddKeywordByName(sKeyword, True, bSave)
     End Sub
 
@@ -370,7 +384,10 @@ Public Class clImage
             If sNewName = "" Then Return False
         End If
         If Path.GetExtension(sNewName) = "" Then sNewName = sNewName & Path.GetExtension(sFullPath)
-        Return MoveFile(Path.Combine(Path.GetDirectoryName(sFullPath), sNewName), False, True, "")
+        If Not MoveFile(Path.Combine(Path.GetDirectoryName(sFullPath), sNewName), False, True, "") Then Return False
+        ' The light table shows the new name.
+        If lDisplayIndex >= 0 AndAlso pubImages IsNot Nothing Then pubImages.SetCell(lDisplayIndex, Me, True)
+        Return True
     End Function
 
     ''' <summary>Deletes the file and its sidecars, to the recycle bin with bRecycle.</summary>
@@ -399,7 +416,7 @@ Public Class clImage
 
     ''' <summary>
     ''' After a delete: drops the cached preview and, with bCatalog, the catalog record. bView
-    ''' removes the image from the light table's collection under oKey.
+    ''' removes the image's cells from the light table and its entry oKey from the collection.
     ''' </summary>
     Public Function DeleteCleanup(ByVal oKey As Object, ByVal bCatalog As Boolean, ByVal bView As Boolean) As Integer
         Try
@@ -410,9 +427,7 @@ Public Class clImage
                 Meta = Nothing
                 Cataloged = "No"
             End If
-            If bView AndAlso oKey IsNot Nothing AndAlso imgCode.pubImages.ImgCollection.ContainsKey(oKey) Then
-                imgCode.pubImages.ImgCollection.Remove(oKey)
-            End If
+            If bView AndAlso oKey IsNot Nothing Then imgCode.imgDeleteAllDisplayed(sFullPath, oKey)
             Return 0
         Catch ex As Exception
             dpEx(ex, "Cleaning up after deleting: " & sFullPath, True)

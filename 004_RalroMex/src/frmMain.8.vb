@@ -35,12 +35,12 @@ Partial Public Class frmMain
             Select Case sTag
                 Case "Clockwise"
                     ' iNewOrient is used only to rotate the preview viewer, not the file.
-                    ' Clockwise pairs a file Rotate90 with a viewer angle of 270. The flip cases
+                    ' Clockwise pairs a file Rotate90 with a viewer angle of 90. The flip cases
                     ' leave it unset because the preview is flipped instead.
-                    iNewOrient = 270
+                    iNewOrient = 90
                     tTypeXfrm = JpegTransformType.Rotate90
                 Case "Counter-Clockwise"
-                    iNewOrient = 90
+                    iNewOrient = 270
                     tTypeXfrm = JpegTransformType.Rotate270
                 Case "180"
                     iNewOrient = 180

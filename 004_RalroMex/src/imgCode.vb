@@ -788,7 +788,7 @@ vbEx2:
                 Return ""
             End If
 
-            While Left(sSourceRoot, 1) = "\"
+            While Left(sSourceRoot, 1) = "\" OrElse Left(sSourceRoot, 1) = "/"
                 sSourceRoot = Right(sSourceRoot, Len(sSourceRoot) - 1)
             End While
 
