@@ -361,7 +361,7 @@ Module PSUtil
 
             Next
 
-            Return cErrorCount
+            Return Images.Count - cErrorCount
 
         End Function
 
