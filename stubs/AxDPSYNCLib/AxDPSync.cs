@@ -86,7 +86,8 @@ namespace AxDPSYNCLib {
 		}
 		void SyncFile(string from, string to, int action) {
 			FileInfo s = new FileInfo(from), d = new FileInfo(to);
-			if (d.Exists) {
+			// A source the handler has already taken (a sidecar moved with its image) is still notified.
+			if (d.Exists && s.Exists) {
 				if (d.Length == s.Length && d.LastWriteTimeUtc == s.LastWriteTimeUtc) return;
 				if (d.LastWriteTimeUtc >= s.LastWriteTimeUtc) {
 					string other = Raise(from, to, FileConflict);
