@@ -1,5 +1,6 @@
 using System;
 using System.Collections;
+using System.ComponentModel;
 using DevExpress.Xpo.Helpers;
 using DevExpress.Xpo.Metadata;
 
@@ -9,7 +10,7 @@ namespace DevExpress.Xpo {
 	/// is loading) gets AfterConstruction from this constructor.
 	/// </summary>
 	[NonPersistent, MemberDesignTimeVisibility(false)]
-	public abstract class XPBaseObject : IXPComplexObject {
+	public abstract class XPBaseObject : IXPComplexObject, ICustomTypeDescriptor {
 		Session session;
 		bool loading;
 		Hashtable collections;
@@ -61,5 +62,28 @@ namespace DevExpress.Xpo {
 		public static object GetKeyValue(IXPSimpleObject theObject) {
 			return ObjectCache.GetId(theObject);
 		}
+		/// <summary>
+		/// Bound on its own (DataBindings.Add("Text", obj, "Field")), an object shows its public
+		/// persistent members as properties beside its declared ones.
+		/// </summary>
+		PropertyDescriptorCollection ICustomTypeDescriptor.GetProperties(Attribute[] attributes) {
+			PropertyDescriptorCollection own = TypeDescriptor.GetProperties(this, attributes, true);
+			ArrayList descriptors = new ArrayList(own);
+			foreach(XPMemberInfo mi in ClassInfo.Members)
+				if(mi.IsPublic && mi.IsPersistent && own.Find(mi.Name, false) == null)
+					descriptors.Add(new XPPropertyDescriptor(session, ClassInfo, mi.Name));
+			return new PropertyDescriptorCollection((PropertyDescriptor[])descriptors.ToArray(typeof(PropertyDescriptor)));
+		}
+		PropertyDescriptorCollection ICustomTypeDescriptor.GetProperties() { return ((ICustomTypeDescriptor)this).GetProperties(null); }
+		AttributeCollection ICustomTypeDescriptor.GetAttributes() { return TypeDescriptor.GetAttributes(this, true); }
+		string ICustomTypeDescriptor.GetClassName() { return TypeDescriptor.GetClassName(this, true); }
+		string ICustomTypeDescriptor.GetComponentName() { return TypeDescriptor.GetComponentName(this, true); }
+		TypeConverter ICustomTypeDescriptor.GetConverter() { return TypeDescriptor.GetConverter(this, true); }
+		EventDescriptor ICustomTypeDescriptor.GetDefaultEvent() { return TypeDescriptor.GetDefaultEvent(this, true); }
+		PropertyDescriptor ICustomTypeDescriptor.GetDefaultProperty() { return TypeDescriptor.GetDefaultProperty(this, true); }
+		object ICustomTypeDescriptor.GetEditor(Type editorBaseType) { return TypeDescriptor.GetEditor(this, editorBaseType, true); }
+		EventDescriptorCollection ICustomTypeDescriptor.GetEvents() { return TypeDescriptor.GetEvents(this, true); }
+		EventDescriptorCollection ICustomTypeDescriptor.GetEvents(Attribute[] attributes) { return TypeDescriptor.GetEvents(this, attributes, true); }
+		object ICustomTypeDescriptor.GetPropertyOwner(PropertyDescriptor pd) { return this; }
 	}
 }

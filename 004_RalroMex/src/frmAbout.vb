@@ -26,12 +26,15 @@ Public Class frmAbout
     ''' </summary>
     Private Sub frmAbout_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         lblProduct.Text = dpLicense_Renamed.AppName
-        lblVersion.Text = "Version " & dpUtil.DPVersion()
+        lblVersion.Text = dpUtil.DPVersion()
         lblSerialNumber.Text = "SN#: " & dpLicense_Renamed.SN
-        If dpLicense_Renamed.UserName <> "" AndAlso dpLicense_Renamed.TimeLimit = 0 Then
+        ' Only a key that validated sets an edition (dpLicenseInfo); TimeLimit 0 then means unlimited.
+        If dpLicense_Renamed.Version = dpVersion.DP_VERSION_NONE Then
+            lblLicensee.Text = "(un-licensed evaluation copy)"
+        ElseIf dpLicense_Renamed.TimeLimit = 0 Then
             lblLicensee.Text = "Licensed to: " & dpLicense_Renamed.UserName
         Else
-            lblLicensee.Text = "(un-licensed evaluation copy)"
+            lblLicensee.Text = "Evaluation for: " & dpLicense_Renamed.UserName & "," & Str(dpLicense_Renamed.DaysLeft) & " days left"
         End If
     End Sub
 End Class

@@ -102,7 +102,17 @@ namespace DevExpress.XtraEditors.Repository {
 		int popupWidth;
 		readonly LookUpColumnInfoCollection columns = new LookUpColumnInfoCollection();
 		public TextEditStyles TextEditStyle = TextEditStyles.Standard;
-		public object DataSource {get {return dataSource;} set {dataSource = value; OnPropertiesChanged();}}
+		/// <summary>The rows; a bindable list's changes (a reloaded collection) refill the editor.</summary>
+		public object DataSource {
+			get {return dataSource;}
+			set {
+				if (dataSource is IBindingList) ((IBindingList)dataSource).ListChanged -= DataSourceListChanged;
+				dataSource = value;
+				if (dataSource is IBindingList) ((IBindingList)dataSource).ListChanged += DataSourceListChanged;
+				OnPropertiesChanged();
+			}
+		}
+		void DataSourceListChanged(object sender, ListChangedEventArgs e) {OnPropertiesChanged();}
 		public string DisplayMember {get {return displayMember;} set {displayMember = value ?? ""; OnPropertiesChanged();}}
 		public string ValueMember {get {return valueMember;} set {valueMember = value ?? ""; OnPropertiesChanged();}}
 		public string NullText {get {return nullText;} set {nullText = value ?? ""; OnPropertiesChanged();}}
