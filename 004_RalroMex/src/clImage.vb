@@ -17,7 +17,7 @@ Public Class clImage
     End Enum
 
     Public sFullPath As String
-    Public sTitle As String
+    Public Property sTitle As String
     Public lIndex As Integer
     Public lDisplayIndex As Integer = -1
     Public bHide As Boolean
