@@ -1,11 +1,14 @@
 // Stand-in for the Photoshop scripting object (ProgId "Photoshop.Application") that PS.vb drives to convert
 // images: it opens what System.Drawing reads, resizes and rotates the image, and saves it as JPEG or TIFF as
-// the save options say. ExecuteAction knows only the open event ("Opn " with the path under "null").
+// the save options say (libgdiplus writes TIFF uncompressed, so tiffcp of Debian's libtiff-tools packs LZW).
+// ExecuteAction knows only the open event ("Opn " with the path under "null").
 using System;
 using System.Collections.Generic;
+using System.Diagnostics;
 using System.Drawing;
 using System.Drawing.Drawing2D;
 using System.Drawing.Imaging;
+using System.IO;
 using System.Linq;
 using System.Runtime.InteropServices;
 using System.Windows.Forms;
@@ -206,6 +209,26 @@ namespace Photoshop
                 p.Param[0] = new EncoderParameter(System.Drawing.Imaging.Encoder.Compression,
                     (long)(tiff.ImageCompression == PsTiffEncodingType.psTiffLZW ? EncoderValue.CompressionLZW : EncoderValue.CompressionNone));
             bitmap.Save(path, codec, p);
+            if (tiff != null && tiff.ImageCompression == PsTiffEncodingType.psTiffLZW) PackLzw(path);
+        }
+
+        static void PackLzw(string path)
+        {
+            string packed = path + ".lzw";
+            ProcessStartInfo start = new ProcessStartInfo("tiffcp", "-c lzw \"" + path + "\" \"" + packed + "\"")
+            {
+                UseShellExecute = false,
+                RedirectStandardError = true,
+                CreateNoWindow = true
+            };
+            using (Process tiffcp = Process.Start(start))
+            {
+                string error = tiffcp.StandardError.ReadToEnd();
+                tiffcp.WaitForExit();
+                if (tiffcp.ExitCode != 0) throw new IOException("tiffcp failed on " + path + ": " + error);
+            }
+            File.Delete(path);
+            File.Move(packed, path);
         }
 
         public void Close(PsSaveOptions saving)
