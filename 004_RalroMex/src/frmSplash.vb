@@ -71,9 +71,9 @@ Public Class frmSplash
             Else
                 Me.lblLicenseTo.Text = "Unregistered Evaluation Copy"
             End If
-            ' A time limit of 0 means a full license. All three buttons are hidden, so only the
-            ' timer can close the form.
-            If dpLicense_Renamed.TimeLimit = 0 Then
+            ' A key that validated (it sets an edition) with a time limit of 0 means a full
+            ' license. All three buttons are hidden, so only the timer can close the form.
+            If dpLicense_Renamed.Version <> dpVersion.DP_VERSION_NONE AndAlso dpLicense_Renamed.TimeLimit = 0 Then
 
                 Me.lblDaysLeft.Text = "Licensed version."
                 Me.lblLicenseTo.Text = "Licensed to: " & dpLicense_Renamed.UserName

@@ -252,8 +252,10 @@ namespace ActiproSoftware.Wizard
                 right = Width - headerImage.Width - 4;
                 g.DrawImage(headerImage, right, Math.Max(0, (h - headerImage.Height) / 2));
             }
-            g.DrawString(current.PageCaption, PageCaptionFont, SystemBrushes.WindowText, new RectangleF(16, PageCaptionOffset, right - 16, h - PageCaptionOffset));
-            g.DrawString(current.PageDescription, Font, SystemBrushes.WindowText, new RectangleF(32, PageDescriptionOffset, right - 32, h - PageDescriptionOffset));
+            // The pages' texts write && for an ampersand, as a label's text does.
+            var format = new StringFormat { HotkeyPrefix = System.Drawing.Text.HotkeyPrefix.Hide };
+            g.DrawString(current.PageCaption, PageCaptionFont, SystemBrushes.WindowText, new RectangleF(16, PageCaptionOffset, right - 16, h - PageCaptionOffset), format);
+            g.DrawString(current.PageDescription, Font, SystemBrushes.WindowText, new RectangleF(32, PageDescriptionOffset, right - 32, h - PageDescriptionOffset), format);
         }
     }
 }

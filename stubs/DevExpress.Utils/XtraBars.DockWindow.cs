@@ -77,7 +77,7 @@ namespace DevExpress.XtraBars {
 			set {
 				if (TabHost != null && TabHost != this) {TabHost.DockWindowVisible = value; return;}
 				dockWindowVisible = value;
-				if (floatForm != null && Parent == floatForm) {if (value) floatForm.Show(); else floatForm.Hide();}
+				if (floatForm != null && Parent == floatForm) {floatForm.Owner = value ? manager.Form as Form : null; if (value) floatForm.Show(); else floatForm.Hide();}
 				else if (Parent != null) Visible = Splitter.Visible = value;
 			}
 		}
@@ -131,7 +131,9 @@ namespace DevExpress.XtraBars {
 			floatForm.Text = dockCaption;
 			floatForm.Location = FloatLocation;
 			floatForm.ClientSize = FloatSize;
-			floatForm.Owner = form as Form;
+			// Owned only while shown: under Mono a form left owned is finalized at End by laying out
+			// its owner over fonts already freed, which crashes the exit.
+			floatForm.Owner = dockWindowVisible ? form as Form : null;
 			caption.Visible = false;
 			Dock = System.Windows.Forms.DockStyle.Fill;
 			if (Splitter.Parent != null) Splitter.Parent.Controls.Remove(Splitter);
@@ -141,7 +143,7 @@ namespace DevExpress.XtraBars {
 		}
 		internal void Unfloat() {
 			caption.Visible = true;
-			if (floatForm != null && Parent == floatForm) {floatForm.Controls.Remove(this); floatForm.Hide();}
+			if (floatForm != null && Parent == floatForm) {floatForm.Controls.Remove(this); floatForm.Hide(); floatForm.Owner = null;}
 		}
 	}
 }
