@@ -75,6 +75,7 @@ Partial Public Class frmEvent
         Dim lo As DevExpress.XtraEditors.LookUpEdit
 
         lo = CType(sender, DevExpress.XtraEditors.LookUpEdit)
+        curCust = CType(lo.Properties.GetDataSourceRowByDisplayValue(lo.EditValue), imageDB.Customer)
     End Sub
 
     Private Sub btnCustomer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCustomer.Click
