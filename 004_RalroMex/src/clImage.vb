@@ -415,19 +415,19 @@ Public Class clImage
     End Function
 
     ''' <summary>
-    ''' After a delete: drops the cached preview and, with bCatalog, the catalog record. bView
-    ''' removes the image's cells from the light table and its entry oKey from the collection.
+    ''' After a delete: drops the image's cells from the light table and its entry oKey from the
+    ''' collection; with bView (the file is gone) its cached preview; with bCatalog the catalog record.
     ''' </summary>
     Public Function DeleteCleanup(ByVal oKey As Object, ByVal bCatalog As Boolean, ByVal bView As Boolean) As Integer
         Try
-            If File.Exists(imgCode.imgPreviewPath(sFullPath)) Then File.Delete(imgCode.imgPreviewPath(sFullPath))
+            If bView AndAlso File.Exists(imgCode.imgPreviewPath(sFullPath)) Then File.Delete(imgCode.imgPreviewPath(sFullPath))
             If bCatalog Then
                 If Meta Is Nothing Then MetaLoad(DPDB.dbSession, False, True, False, False)
                 If Meta IsNot Nothing Then Meta.CleanDelete(True)
                 Meta = Nothing
                 Cataloged = "No"
             End If
-            If bView AndAlso oKey IsNot Nothing Then imgCode.imgDeleteAllDisplayed(sFullPath, oKey)
+            If oKey IsNot Nothing Then imgCode.imgDeleteAllDisplayed(sFullPath, oKey)
             Return 0
         Catch ex As Exception
             dpEx(ex, "Cleaning up after deleting: " & sFullPath, True)

@@ -71,7 +71,7 @@ namespace DevExpress.XtraTreeList {
 		IBindingList boundList;
 		string keyFieldName = "", parentFieldName = "";
 		int initializing, updating;
-		bool pending, building, writing;
+		bool pending, building, writing, focusing;
 		readonly Dictionary<object, TreeListNode> nodesByKey = new Dictionary<object, TreeListNode>();
 		readonly TreeListColumnCollection columns;
 		readonly DevExpress.Utils.ViewStyleCollection styles = new DevExpress.Utils.ViewStyleCollection();
@@ -272,6 +272,40 @@ namespace DevExpress.XtraTreeList {
 				if(listNode != null) yield return listNode;
 				foreach(TreeListNode child in AllNodes(node.Nodes)) yield return child;
 			}
+		}
+		/// <summary>A node the user selects is focused through SetFocusedNode, which a subclass may override.</summary>
+		protected override void OnAfterSelect(TreeViewEventArgs e) {
+			base.OnAfterSelect(e);
+			if(building || focusing) return;
+			focusing = true;
+			try {
+				SetFocusedNode(e.Node as TreeListNode);
+			} finally {
+				focusing = false;
+			}
+		}
+		/// <summary>A node dragged with the left button travels as its TreeListNode.</summary>
+		protected override void OnItemDrag(ItemDragEventArgs e) {
+			base.OnItemDrag(e);
+			if(e.Button == MouseButtons.Left && e.Item is TreeListNode) DoDragDrop(e.Item, DragDropEffects.Move);
+		}
+		/// <summary>A node of this tree can be moved onto another of its nodes that is not inside it.</summary>
+		protected override void OnDragOver(DragEventArgs e) {
+			base.OnDragOver(e);
+			TreeListNode dragged = e.Data.GetData(typeof(TreeListNode)) as TreeListNode;
+			if(dragged != null && dragged.TreeView == this) e.Effect = DropTarget(dragged, e) != null ? DragDropEffects.Move : DragDropEffects.None;
+		}
+		/// <summary>Once the drop's handlers have changed the rows, the tree shows them again.</summary>
+		protected override void OnDragDrop(DragEventArgs e) {
+			base.OnDragDrop(e);
+			TreeListNode dragged = e.Data.GetData(typeof(TreeListNode)) as TreeListNode;
+			if(dragged != null && dragged.TreeView == this) BeginInvoke(new MethodInvoker(RefreshDataSource));
+		}
+		TreeNode DropTarget(TreeNode dragged, DragEventArgs e) {
+			TreeNode target = GetNodeAt(PointToClient(new Point(e.X, e.Y)));
+			for(TreeNode n = target; n != null; n = n.Parent)
+				if(n == dragged) return null;
+			return target;
 		}
 		protected override void OnAfterCheck(TreeViewEventArgs e) {
 			base.OnAfterCheck(e);
