@@ -211,6 +211,16 @@ namespace Atalasoft.Imaging.WinControls
                 using (Pen border = new Pen(Magnifier.BorderColor, Magnifier.BorderWidth)) g.DrawRectangle(border, loupe);
         }
 
+        /// <summary>The arrow keys are the viewer's own, so they reach KeyDown (and a form's KeyPreview).</summary>
+        protected override bool IsInputKey(Keys keyData)
+        {
+            switch (keyData & Keys.KeyCode)
+            {
+                case Keys.Left: case Keys.Right: case Keys.Up: case Keys.Down: return true;
+            }
+            return base.IsInputKey(keyData);
+        }
+
         protected override void OnMouseDown(MouseEventArgs e)
         {
             if (MouseTool == MouseToolType.Magnifier && e.Button == MouseButtons.Left && HasImage)
