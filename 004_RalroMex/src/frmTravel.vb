@@ -378,7 +378,7 @@ Err_Handler:
 				If bRenameOnConflict Then
 					' dpMakeName picks a new name in the destination folder for the incoming file.
 					Dim lName As String = dpMakeName(System.IO.Path.GetDirectoryName(eventArgs.pDest), System.IO.Path.GetFileName(eventArgs.pDest))
-					If lAction = SyncEvent.FILE_MOVE Then
+					If chkCopyReturn.CheckState = System.Windows.Forms.CheckState.Unchecked Then
 						lDoIt1 = lImg.MoveFile(lName, False, True, "")
 					Else
 						lDoIt1 = lImg.MoveFile(lName, True, True, "")
