@@ -328,8 +328,9 @@ Public Class clImage
     End Function
 
     ''' <summary>
-    ''' Moves (or with bCopy copies) the file to sDest with its sidecars; with bCatalog the catalog
-    ''' record follows the file (a copy gets a record of its own). True when the file arrived.
+    ''' Moves (or with bCopy copies) the file to sDest with its sidecars; a loaded catalog record
+    ''' follows a moved file, and with bCatalog the record is looked up first and a copy gets a
+    ''' record of its own. True when the file arrived.
     ''' </summary>
     Public Function MoveFile(ByVal sDest As String, ByVal bCopy As Boolean, ByVal bCatalog As Boolean, ByVal sNote As String) As Boolean
         Try
@@ -349,7 +350,7 @@ Public Class clImage
                     cCopy.MetaLoad(DPDB.dbSession, False, False, True, True)
                 End If
             Else
-                If Meta IsNot Nothing Then Meta.MoveTo(LCase(sDest), bCatalog)
+                If Meta IsNot Nothing Then Meta.MoveTo(LCase(sDest), True)
                 Init(sDest, False)
             End If
             Return True
