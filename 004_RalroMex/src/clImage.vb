@@ -350,7 +350,7 @@ Public Class clImage
                     cCopy.MetaLoad(DPDB.dbSession, False, False, True, True)
                 End If
             Else
-                If Meta IsNot Nothing Then Meta.MoveTo(LCase(sDest), True)
+                If Meta IsNot Nothing Then Meta.MoveTo(sDest, True)
                 Init(sDest, False)
             End If
             Return True
