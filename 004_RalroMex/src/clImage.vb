@@ -41,7 +41,7 @@ Public Class clImage
 
     ''' <summary>
     ''' The priority of the image (the light-table rating). Setting it with bWrite True also saves
-    ''' the catalog record and writes the rating tag into the file.
+    ''' the catalog record and, with IPTC sync on, writes it into the file's IPTC urgency.
     ''' </summary>
     Default Public Property Priority(ByVal bWrite As Boolean) As Integer
         Get
@@ -80,7 +80,9 @@ Public Class clImage
     ''' <summary>The sound file recorded with the image, or "" when there is none.</summary>
     Public ReadOnly Property HasAudio() As String
         Get
-            If File.Exists(Path.ChangeExtension(sFullPath, ".wav")) Then Return Path.ChangeExtension(sFullPath, ".wav")
+            For Each sExt As String In {".wav", ".WAV"}
+                If File.Exists(Path.ChangeExtension(sFullPath, sExt)) Then Return Path.ChangeExtension(sFullPath, sExt)
+            Next
             Return ""
         End Get
     End Property
