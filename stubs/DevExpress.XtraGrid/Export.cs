@@ -88,7 +88,7 @@ namespace DevExpress.XtraGrid.Export {
 			this.view = view;
 			this.provider = provider;
 		}
-		/// <summary>True exports every row of the view, false only the focused row.</summary>
+		/// <summary>RalroMex always exports every row of the view.</summary>
 		public bool ExportAll {get; set;}
 		public void ExportTo(bool createExportFile) {
 			if(provider == null) throw new ArgumentNullException("provider");
@@ -98,7 +98,6 @@ namespace DevExpress.XtraGrid.Export {
 			IList list = view.GridControl == null ? null : view.GridControl.List;
 			PropertyDescriptorCollection properties = DataRows.Properties(list);
 			for(int handle = 0; list != null && handle < list.Count; handle++) {
-				if(!ExportAll && view.GridControl.CurrentRow != null && view.GridControl.RowHandle(view.GridControl.CurrentRow.Index) != handle) continue;
 				object row = list[handle];
 				rows.Add(columns.ConvertAll(c => DataRows.Text(DataRows.Value(properties, row, c.FieldName))).ToArray());
 			}

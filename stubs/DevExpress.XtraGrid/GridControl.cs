@@ -120,7 +120,6 @@ namespace DevExpress.XtraGrid {
 					gridColumn.ReadOnly = (column.Options & (ColumnOptions.ReadOnly | ColumnOptions.NonEditable)) != 0 || pd == null || pd.IsReadOnly;
 					gridColumn.SortMode = (column.Options & ColumnOptions.CanSorted) != 0 ? DataGridViewColumnSortMode.Automatic : DataGridViewColumnSortMode.NotSortable;
 					gridColumn.Resizable = (column.Options & ColumnOptions.CanResized) != 0 ? DataGridViewTriState.True : DataGridViewTriState.False;
-					if(column.Width > 0) gridColumn.Width = column.Width;
 					Columns.Add(gridColumn);
 				}
 				// Row handle 0 is an even row; the grid's alternating rows are the odd ones.
@@ -163,7 +162,7 @@ namespace DevExpress.XtraGrid {
 			Rectangle bounds = e.CellBounds;
 			bounds.Height -= Rows[e.RowIndex].DividerHeight;
 			object value = Rows[e.RowIndex].Cells[e.ColumnIndex].Value;
-			RowCellCustomDrawEventArgs args = new RowCellCustomDrawEventArgs(e.Graphics, bounds, value, (GridColumn)Columns[e.ColumnIndex].Tag, RowHandle(e.RowIndex), style);
+			RowCellCustomDrawEventArgs args = new RowCellCustomDrawEventArgs(e.Graphics, bounds, value, (GridColumn)Columns[e.ColumnIndex].Tag, style);
 			e.PaintBackground(e.CellBounds, selected);
 			mainView.RaiseCustomDraw(args);
 			if(!args.Handled && args.Column.ColumnEdit is RepositoryItemColorEdit && value is int) {
@@ -205,9 +204,8 @@ namespace DevExpress.XtraGrid {
 			base.OnCurrentCellChanged(e);
 			int handle = CurrentCell == null ? -1 : RowHandle(CurrentCell.RowIndex);
 			if(building || handle == focusedRowHandle) return;
-			int previous = focusedRowHandle;
 			focusedRowHandle = handle;
-			if(mainView != null) mainView.RaiseFocusedRowChanged(new FocusedRowChangedEventArgs(previous, handle));
+			if(mainView != null) mainView.RaiseFocusedRowChanged(new FocusedRowChangedEventArgs(handle));
 		}
 		protected override void OnCurrentCellDirtyStateChanged(EventArgs e) {
 			base.OnCurrentCellDirtyStateChanged(e);
@@ -229,7 +227,7 @@ namespace DevExpress.XtraGrid {
 			} finally {
 				writing = false;
 			}
-			mainView.RaiseCellValueChanged(new CellValueChangedEventArgs(handle, column, value));
+			mainView.RaiseCellValueChanged(new CellValueChangedEventArgs(handle));
 		}
 		protected override void OnDataError(bool displayErrorDialogIfNoHandler, DataGridViewDataErrorEventArgs e) {
 			e.ThrowException = false;
@@ -249,7 +247,6 @@ namespace DevExpress.XtraGrid.Columns {
 	[Flags]
 	public enum ColumnOptions {
 		None = 0,
-		CanMoved = 0x1,
 		CanResized = 0x2,
 		CanSorted = 0x4,
 		CanFiltered = 0x8,
@@ -258,12 +255,11 @@ namespace DevExpress.XtraGrid.Columns {
 	}
 	public class GridColumn {
 		string caption;
-		int visibleIndex = -1, width;
-		ColumnOptions options = ColumnOptions.CanMoved | ColumnOptions.CanResized | ColumnOptions.CanSorted | ColumnOptions.CanFiltered;
+		int visibleIndex = -1;
+		ColumnOptions options = ColumnOptions.CanResized | ColumnOptions.CanSorted | ColumnOptions.CanFiltered;
 		RepositoryItem columnEdit;
 		internal BaseView View {get; set;}
 		internal DevExpress.XtraGrid.Views.BandedGrid.GridBand OwnerBand {get; set;}
-		public GridColumn() {}
 		internal GridColumn(string fieldName) {FieldName = fieldName;}
 		public string FieldName {get; set;}
 		public string Caption {
@@ -278,10 +274,6 @@ namespace DevExpress.XtraGrid.Columns {
 		public ColumnOptions Options {
 			get {return options;}
 			set {options = value; Changed();}
-		}
-		public int Width {
-			get {return width;}
-			set {width = value; Changed();}
 		}
 		public RepositoryItem ColumnEdit {
 			get {return columnEdit;}
@@ -311,7 +303,6 @@ namespace DevExpress.XtraGrid.Columns {
 			view.LayoutChanged();
 		}
 		public int Count {get {return list.Count;}}
-		public GridColumn this[int index] {get {return list[index];}}
 		public GridColumn this[string fieldName] {get {return list.Find(c => c.FieldName == fieldName);}}
 		public IEnumerator GetEnumerator() {return list.GetEnumerator();}
 	}

@@ -12,42 +12,34 @@ using DevExpress.XtraGrid.Export;
 
 namespace DevExpress.XtraGrid.Views.Base {
 	public class RowCellCustomDrawEventArgs : EventArgs {
-		public RowCellCustomDrawEventArgs(Graphics graphics, Rectangle bounds, object cellValue, GridColumn column, int rowHandle, DevExpress.Utils.ViewStyle style) {
+		public RowCellCustomDrawEventArgs(Graphics graphics, Rectangle bounds, object cellValue, GridColumn column, DevExpress.Utils.ViewStyle style) {
 			Graphics = graphics;
 			Bounds = bounds;
 			CellValue = cellValue;
 			Column = column;
-			RowHandle = rowHandle;
 			Style = style;
 		}
 		public Graphics Graphics {get; private set;}
 		public Rectangle Bounds {get; private set;}
 		public object CellValue {get; private set;}
 		public GridColumn Column {get; private set;}
-		public int RowHandle {get; private set;}
 		public DevExpress.Utils.ViewStyle Style {get; private set;}
 		/// <summary>True when the handler has drawn the cell, so the grid draws no text of its own.</summary>
 		public bool Handled {get; set;}
 	}
 	public delegate void RowCellCustomDrawEventHandler(object sender, RowCellCustomDrawEventArgs e);
 	public class FocusedRowChangedEventArgs : EventArgs {
-		public FocusedRowChangedEventArgs(int prevFocusedRowHandle, int focusedRowHandle) {
-			PrevFocusedRowHandle = prevFocusedRowHandle;
+		public FocusedRowChangedEventArgs(int focusedRowHandle) {
 			FocusedRowHandle = focusedRowHandle;
 		}
-		public int PrevFocusedRowHandle {get; private set;}
 		public int FocusedRowHandle {get; private set;}
 	}
 	public delegate void FocusedRowChangedEventHandler(object sender, FocusedRowChangedEventArgs e);
 	public class CellValueChangedEventArgs : EventArgs {
-		public CellValueChangedEventArgs(int rowHandle, GridColumn column, object value) {
+		public CellValueChangedEventArgs(int rowHandle) {
 			RowHandle = rowHandle;
-			Column = column;
-			Value = value;
 		}
 		public int RowHandle {get; private set;}
-		public GridColumn Column {get; private set;}
-		public object Value {get; private set;}
 	}
 	public delegate void CellValueChangedEventHandler(object sender, CellValueChangedEventArgs e);
 
@@ -187,7 +179,6 @@ namespace DevExpress.XtraGrid.Views.Base {
 namespace DevExpress.XtraGrid.Views.Grid {
 	using DevExpress.XtraGrid.Views.Base;
 	public class GridView : BaseView {
-		public GridView() {}
 		public event RowCellCustomDrawEventHandler CustomDrawCell;
 		internal override void RaiseCustomDraw(RowCellCustomDrawEventArgs e) {
 			if(CustomDrawCell != null) CustomDrawCell(this, e);
@@ -220,20 +211,13 @@ namespace DevExpress.XtraGrid.Views.BandedGrid {
 			column.Changed();
 		}
 	}
-	public class GridBandCollection : IEnumerable {
+	public class GridBandCollection {
 		readonly AdvBandedGridView view;
-		readonly List<GridBand> list = new List<GridBand>();
 		internal GridBandCollection(AdvBandedGridView view) {this.view = view;}
 		public void AddRange(GridBand[] bands) {
-			foreach(GridBand band in bands) {
-				band.View = view;
-				list.Add(band);
-			}
+			foreach(GridBand band in bands) band.View = view;
 			view.LayoutChanged();
 		}
-		public int Count {get {return list.Count;}}
-		public GridBand this[int index] {get {return list[index];}}
-		public IEnumerator GetEnumerator() {return list.GetEnumerator();}
 	}
 	/// <summary>A grid view whose columns stand in bands; the columns of hidden bands are not shown.</summary>
 	public class AdvBandedGridView : GridView {
@@ -254,10 +238,7 @@ namespace DevExpress.XtraGrid.Views.Card {
 	using DevExpress.XtraGrid.Views.Base;
 	/// <summary>One card per row; each field is drawn through CustomDrawCardField (the thumbnails of Find).</summary>
 	public class CardView : BaseView {
-		public CardView() {}
-		public CardView(GridControl gridControl) {
-			if(gridControl != null) GridControl = gridControl;
-		}
+		public CardView(GridControl gridControl) {GridControl = gridControl;}
 		public event RowCellCustomDrawEventHandler CustomDrawCardField;
 		internal override int RowHeight {get {return 120;}}
 		internal override void RaiseCustomDraw(RowCellCustomDrawEventArgs e) {

@@ -33,15 +33,8 @@ namespace DevExpress.XtraPrinting {
 				} else if(image != null && image.Image != null) {
 					g.DrawImage(image.Image, r);
 				} else if(line != null) {
-					using(Pen pen = new Pen(line.ForeColor, 3)) g.DrawLine(pen, r.Left, r.Top + r.Height / 2, r.Right, r.Top + r.Height / 2);
+					using(Pen pen = new Pen(Color.Black, 3)) g.DrawLine(pen, r.Left, r.Top + r.Height / 2, r.Right, r.Top + r.Height / 2);
 				}
-				if(brick.Sides != BorderSide.None)
-					using(Pen pen = new Pen(brick.BorderColor, 3)) {
-						if((brick.Sides & BorderSide.Left) != 0) g.DrawLine(pen, r.Left, r.Top, r.Left, r.Bottom);
-						if((brick.Sides & BorderSide.Top) != 0) g.DrawLine(pen, r.Left, r.Top, r.Right, r.Top);
-						if((brick.Sides & BorderSide.Right) != 0) g.DrawLine(pen, r.Right, r.Top, r.Right, r.Bottom);
-						if((brick.Sides & BorderSide.Bottom) != 0) g.DrawLine(pen, r.Left, r.Bottom, r.Right, r.Bottom);
-					}
 			}
 		}
 
@@ -111,7 +104,7 @@ namespace DevExpress.XtraPrinting {
 							html.AppendFormat("<div style=\"{0}\"><img style=\"width:100%;height:100%\" src=\"data:image/png;base64,{1}\"></div>\n", place, Convert.ToBase64String(png.ToArray()));
 						}
 					} else if(brick is LineBrick) {
-						html.AppendFormat("<div style=\"{0}\"><hr style=\"margin:0;position:relative;top:45%;border:0;border-top:1px solid {1}\"></div>\n", place, Css(((LineBrick)brick).ForeColor));
+						html.AppendFormat("<div style=\"{0}\"><hr style=\"margin:0;position:relative;top:45%;border:0;border-top:1px solid #000\"></div>\n", place);
 					} else {
 						html.AppendFormat("<div style=\"{0}\"></div>\n", place);
 					}
@@ -160,7 +153,7 @@ namespace DevExpress.XtraPrinting {
 								png.Position = 0;
 								g.DrawImage(XImage.FromStream(png), r);
 							} else if(brick is LineBrick) {
-								g.DrawLine(new XPen(XColor.FromArgb(((LineBrick)brick).ForeColor.ToArgb()), 3), r.Left, r.Top + r.Height / 2, r.Right, r.Top + r.Height / 2);
+								g.DrawLine(new XPen(XColors.Black, 3), r.Left, r.Top + r.Height / 2, r.Right, r.Top + r.Height / 2);
 							}
 						}
 					}

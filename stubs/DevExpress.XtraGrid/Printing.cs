@@ -13,7 +13,6 @@ using System.Windows.Forms;
 
 namespace DevExpress.XtraPrinting {
 	public enum BrickModifier {
-		None,
 		Detail,
 		MarginalHeader,
 		MarginalFooter
@@ -24,14 +23,8 @@ namespace DevExpress.XtraPrinting {
 		Center,
 		Far
 	}
-	[Flags]
 	public enum BorderSide {
-		None = 0,
-		Left = 1,
-		Top = 2,
-		Right = 4,
-		Bottom = 8,
-		All = 15
+		None
 	}
 	/// <summary>What a page-info brick shows besides its format text (only the text itself here).</summary>
 	public enum PageInfo {
@@ -53,14 +46,9 @@ namespace DevExpress.XtraPrinting {
 
 	/// <summary>A rectangle of a page; Rect is in document units (1/300 inch).</summary>
 	public class Brick {
-		public Brick() {
-			BackColor = Color.Transparent;
-			BorderColor = Color.Black;
-		}
+		public Brick() {BackColor = Color.Transparent;}
 		public RectangleF Rect {get; set;}
 		public Color BackColor {get; set;}
-		public Color BorderColor {get; set;}
-		public BorderSide Sides {get; set;}
 		internal BrickModifier Modifier {get; set;}
 	}
 	public class TextBrick : Brick {
@@ -85,7 +73,6 @@ namespace DevExpress.XtraPrinting {
 		public BrickAlignment LineAlignment {get; set;}
 	}
 	internal class LineBrick : Brick {
-		public Color ForeColor {get; set;}
 	}
 
 	public class Page {
@@ -131,8 +118,6 @@ namespace DevExpress.XtraPrinting {
 			PageUnit = GraphicsUnit.Document;
 			Font = new Font("Arial", 8);
 			BackColor = Color.Transparent;
-			BorderColor = Color.Black;
-			ForeColor = Color.Black;
 			StringFormat = new BrickStringFormat();
 		}
 		public BrickModifier Modifier {get; set;}
@@ -140,7 +125,6 @@ namespace DevExpress.XtraPrinting {
 		public Font Font {get; set;}
 		public Color BackColor {get; set;}
 		public Color BorderColor {get; set;}
-		public Color ForeColor {get; set;}
 		public BrickStringFormat StringFormat {get; set;}
 		/// <summary>The page inside the margins, in PageUnit.</summary>
 		public SizeF ClientPageSize {
@@ -187,14 +171,13 @@ namespace DevExpress.XtraPrinting {
 			TextBrick brick = new TextBrick();
 			brick.Text = text;
 			brick.Font = Font;
-			brick.ForeColor = ForeColor;
 			brick.StringFormat = StringFormat;
-			return (TextBrick)Add(brick, rect, BorderSide.None);
+			return (TextBrick)Add(brick, rect);
 		}
 		public ImageBrick DrawImage(Image image, RectangleF rect) {
 			ImageBrick brick = new ImageBrick();
 			brick.Image = image;
-			return (ImageBrick)Add(brick, rect, BorderSide.None);
+			return (ImageBrick)Add(brick, rect);
 		}
 		public PageInfoBrick DrawPageInfo(PageInfo pageInfo, string format, Color foreColor, RectangleF rect, BorderSide sides) {
 			PageInfoBrick brick = new PageInfoBrick();
@@ -202,22 +185,20 @@ namespace DevExpress.XtraPrinting {
 			brick.Font = Font;
 			brick.ForeColor = foreColor;
 			brick.StringFormat = StringFormat;
-			return (PageInfoBrick)Add(brick, rect, sides);
+			return (PageInfoBrick)Add(brick, rect);
 		}
 		public PageImageBrick DrawPageImage(Image image, RectangleF rect, BorderSide sides, Color backColor) {
 			PageImageBrick brick = new PageImageBrick();
 			brick.Image = image;
-			Add(brick, rect, sides);
+			Add(brick, rect);
 			brick.BackColor = backColor;
 			return brick;
 		}
-		Brick Add(Brick brick, RectangleF rect, BorderSide sides) {
+		Brick Add(Brick brick, RectangleF rect) {
 			float factor = UnitFactor(PageUnit);
 			brick.Rect = new RectangleF(rect.X * factor, rect.Y * factor, rect.Width * factor, rect.Height * factor);
-			brick.Modifier = Modifier == BrickModifier.None ? BrickModifier.Detail : Modifier;
+			brick.Modifier = Modifier;
 			brick.BackColor = BackColor;
-			brick.BorderColor = BorderColor;
-			brick.Sides = sides;
 			ImageBrick image = brick as ImageBrick;
 			// A photo far larger than its place on a 300 dpi page is kept at that size.
 			if(image != null && image.Image != null && image.Image.Width > brick.Rect.Width * 1.5f && brick.Rect.Width >= 1 && brick.Rect.Height >= 1)

@@ -28,19 +28,14 @@ namespace DevExpress.XtraReports.UI {
 	}
 	/// <summary>Which of the parent band's style values a control takes instead of its own.</summary>
 	public class StyleUsing {
-		public StyleUsing() {
-			UseBackColor = UseFont = UseForeColor = true;
-		}
 		public bool UseBackColor {get; set;}
 		public bool UseFont {get; set;}
-		public bool UseForeColor {get; set;}
 	}
 
 	public class XRControl : Component {
 		public XRControl() {
 			DataBindings = new XRBindingCollection();
 			ParentStyleUsing = new StyleUsing();
-			ForeColor = Color.Black;
 			BackColor = Color.Transparent;
 		}
 		/// <summary>Raised for each printed row before the control is drawn; the handler may change Text.</summary>
@@ -50,7 +45,6 @@ namespace DevExpress.XtraReports.UI {
 		public Size Size {get; set;}
 		public string Text {get; set;}
 		public Font Font {get; set;}
-		public Color ForeColor {get; set;}
 		public Color BackColor {get; set;}
 		public StyleUsing ParentStyleUsing {get; private set;}
 		public XRBindingCollection DataBindings {get; private set;}
@@ -61,7 +55,6 @@ namespace DevExpress.XtraReports.UI {
 			TextBrick brick = new TextBrick();
 			brick.Text = Text;
 			brick.Font = Font ?? reportFont;
-			brick.ForeColor = ForeColor;
 			brick.BackColor = BackColor;
 			return brick;
 		}
@@ -69,19 +62,11 @@ namespace DevExpress.XtraReports.UI {
 	public class XRLabel : XRControl {
 	}
 	public class XRPictureBox : XRControl {
-		public Image Image {get; set;}
-		internal override Brick CreateBrick(Font reportFont) {
-			ImageBrick brick = new ImageBrick();
-			brick.Image = Image;
-			brick.BackColor = BackColor;
-			return brick;
-		}
 	}
 	/// <summary>A horizontal line across the control.</summary>
 	public class XRLine : XRControl {
 		internal override Brick CreateBrick(Font reportFont) {
 			LineBrick brick = new LineBrick();
-			brick.ForeColor = ForeColor;
 			brick.BackColor = BackColor;
 			return brick;
 		}

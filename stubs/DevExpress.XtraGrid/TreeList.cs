@@ -383,7 +383,7 @@ namespace DevExpress.XtraTreeList.Columns {
 			set {sortOrder = value; owner.RefreshDataSource();}
 		}
 	}
-	public class TreeListColumnCollection : IEnumerable {
+	public class TreeListColumnCollection {
 		readonly TreeList owner;
 		readonly List<TreeListColumn> list = new List<TreeListColumn>();
 		internal TreeListColumnCollection(TreeList owner) {this.owner = owner;}
@@ -392,14 +392,6 @@ namespace DevExpress.XtraTreeList.Columns {
 			list.Add(column);
 			return column;
 		}
-		public TreeListColumn this[int index] {get {return list[index];}}
-		public TreeListColumn this[string fieldName] {get {return list.Find(c => c.FieldName == fieldName);}}
-		public int Count {get {return list.Count;}}
-		public void Clear() {
-			list.Clear();
-			owner.RefreshDataSource();
-		}
-		public IEnumerator GetEnumerator() {return list.GetEnumerator();}
 		internal List<TreeListColumn> Visible() {
 			List<TreeListColumn> shown = list.FindAll(c => c.VisibleIndex >= 0);
 			shown.Sort((a, b) => a.VisibleIndex.CompareTo(b.VisibleIndex));
