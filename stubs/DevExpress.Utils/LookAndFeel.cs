@@ -12,7 +12,6 @@ namespace DevExpress.LookAndFeel {
 
 	public class DefaultLookAndFeel : Component {
 		readonly UserLookAndFeel lookAndFeel = new UserLookAndFeel();
-		public DefaultLookAndFeel() {}
 		public DefaultLookAndFeel(IContainer container) {container.Add(this);}
 		public UserLookAndFeel LookAndFeel {get {return lookAndFeel;}}
 	}

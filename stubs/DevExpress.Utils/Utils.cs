@@ -3,7 +3,6 @@
 using System;
 using System.Collections;
 using System.Drawing;
-using System.Drawing.Drawing2D;
 using System.Windows.Forms;
 
 namespace DevExpress.Utils {
@@ -36,7 +35,6 @@ namespace DevExpress.Utils {
 	/// the font, the first colour (back) and the second colour (fore) are kept.
 	/// </summary>
 	public class ViewStyle {
-		internal string StyleName = "";
 		public Font Font;
 		public Color BackColor = Color.Empty;
 		public Color ForeColor = Color.Empty;
@@ -44,7 +42,6 @@ namespace DevExpress.Utils {
 		internal VertAlignment VAlignment;
 		public StyleOptions Options = StyleOptions.StyleEnabled;
 		public ViewStyle(params object[] values) {
-			if (values.Length > 0 && values[0] is string) StyleName = (string)values[0];
 			int colours = 0;
 			foreach (object v in values) {
 				if (v is Font && Font == null) Font = (Font)v;
@@ -72,17 +69,9 @@ namespace DevExpress.Utils {
 			if (!ForeColor.IsEmpty) c.ForeColor = ForeColor;
 		}
 	}
-	/// <summary>A style with a gradient: the third colour and the gradient mode are kept too.</summary>
+	/// <summary>A style with a gradient; the stand-in paints it with its back colour.</summary>
 	public class ViewStyleEx : ViewStyle {
-		internal Color BackColor2 = Color.Empty;
-		internal LinearGradientMode GradientMode;
-		public ViewStyleEx(params object[] values) : base(values) {
-			int colours = 0;
-			foreach (object v in values) {
-				if (v is Color && colours++ == 2) BackColor2 = (Color)v;
-				else if (v is LinearGradientMode) GradientMode = (LinearGradientMode)v;
-			}
-		}
+		public ViewStyleEx(params object[] values) : base(values) {}
 	}
 	/// <summary>The styles of a control by name; AddReplace(name, style) or AddReplace(element, styleName) to point an element at a named style.</summary>
 	public class ViewStyleCollection {

@@ -106,7 +106,7 @@ namespace DevExpress.XtraBars {
 				return images != null && imageIndex >= 0 && imageIndex < images.Images.Count ? images.Images[imageIndex] : null;
 			}
 		}
-		internal virtual Image LargeImage {get {return largeGlyph ?? SmallImage;}}
+		internal Image LargeImage {get {return largeGlyph ?? SmallImage;}}
 
 		/// <summary>An item shown before the link's view (a caption), or null.</summary>
 		internal virtual ToolStripItem CreateCaptionView(ViewPlace place) {return null;}

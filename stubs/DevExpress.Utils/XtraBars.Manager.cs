@@ -82,8 +82,7 @@ namespace DevExpress.XtraBars {
 	}
 	public class DefaultBarAndDockingController : Component {
 		readonly BarAndDockingController controller = new BarAndDockingController();
-		public DefaultBarAndDockingController() {BarAndDockingController.Default = controller;}
-		public DefaultBarAndDockingController(IContainer container) : this() {container.Add(this);}
+		public DefaultBarAndDockingController(IContainer container) {BarAndDockingController.Default = controller; container.Add(this);}
 		public BarAndDockingController Controller {get {return controller;}}
 	}
 

@@ -28,10 +28,7 @@ namespace DevExpress.XtraEditors.Controls {
 			}
 		}
 	}
-	public class EditorButtonCollection : List<EditorButton> {
-		public event EventHandler Changed;
-		public new void AddRange(IEnumerable<EditorButton> buttons) {base.AddRange(buttons); if (Changed != null) Changed(this, EventArgs.Empty);}
-	}
+	public class EditorButtonCollection : List<EditorButton> {}
 
 	public class ButtonPressedEventArgs : EventArgs {
 		readonly EditorButton button;
@@ -47,16 +44,14 @@ namespace DevExpress.XtraEditors.Controls {
 	}
 	public delegate void ProcessNewValueEventHandler(object sender, ProcessNewValueEventArgs e);
 
-	/// <summary>A column of a look-up's list: the field it shows, its width and caption.</summary>
+	/// <summary>A column of a look-up's list: the field it shows (the stand-in's list shows the display member only).</summary>
 	public class LookUpColumnInfo {
 		public string FieldName = "";
-		internal string Caption = "";
-		internal int Width;
 		public string FormatString = "";
 		public FormatType FormatType = FormatType.None;
 		public LookUpColumnInfo() {}
-		public LookUpColumnInfo(string fieldName) {FieldName = fieldName; Caption = fieldName;}
-		public LookUpColumnInfo(string fieldName, int width, string caption) {FieldName = fieldName; Width = width; Caption = caption;}
+		public LookUpColumnInfo(string fieldName) {FieldName = fieldName;}
+		public LookUpColumnInfo(string fieldName, int width, string caption) {FieldName = fieldName;}
 	}
 	public class LookUpColumnInfoCollection : List<LookUpColumnInfo> {}
 }

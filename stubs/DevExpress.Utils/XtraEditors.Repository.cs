@@ -46,7 +46,6 @@ namespace DevExpress.XtraEditors.Repository {
 
 	public class RepositoryItemButtonEdit : RepositoryItemTextEdit {
 		readonly EditorButtonCollection buttons = new EditorButtonCollection();
-		public RepositoryItemButtonEdit() {buttons.Changed += delegate {OnPropertiesChanged();};}
 		public EditorButtonCollection Buttons {get {return buttons;}}
 		internal override Control CreateEditor() {return new ButtonEdit(this);}
 	}
@@ -60,37 +59,23 @@ namespace DevExpress.XtraEditors.Repository {
 		public CheckStyles CheckStyle {get {return checkStyle;} set {checkStyle = value; OnPropertiesChanged();}}
 		/// <summary>Radio-style check edits with the same index in the same container exclude each other.</summary>
 		public int RadioGroupIndex {get {return radioGroupIndex;} set {radioGroupIndex = value; OnPropertiesChanged();}}
-		internal override Control CreateEditor() {return new CheckEdit(this);}
 	}
 
 	public class RepositoryItemColorEdit : RepositoryItemButtonEdit {
 		public bool StoreColorAsInteger;
 		public readonly FormatInfo EditFormat = new FormatInfo();
-		internal override Control CreateEditor() {return new ColorEdit(this);}
 	}
 
-	public class ComboBoxItemCollection : ArrayList {
-		public event EventHandler Changed;
-		public override int Add(object value) {int i = base.Add(value); OnChanged(); return i;}
-		public override void AddRange(ICollection c) {base.AddRange(c); OnChanged();}
-		public override void Clear() {base.Clear(); OnChanged();}
-		void OnChanged() {if (Changed != null) Changed(this, EventArgs.Empty);}
-	}
+	public class ComboBoxItemCollection : ArrayList {}
 
 	public class RepositoryItemComboBox : RepositoryItemButtonEdit {
 		readonly ComboBoxItemCollection items = new ComboBoxItemCollection();
-		public RepositoryItemComboBox() {items.Changed += delegate {OnPropertiesChanged();};}
 		public ComboBoxItemCollection Items {get {return items;}}
-		internal override Control CreateEditor() {return new ComboBoxEdit(this);}
 	}
 
-	public class RepositoryItemDateEdit : RepositoryItemButtonEdit {
-		internal override Control CreateEditor() {return new DateEdit(this);}
-	}
+	public class RepositoryItemDateEdit : RepositoryItemButtonEdit {}
 
-	public class RepositoryItemProgressBar : RepositoryItem {
-		internal override Control CreateEditor() {return new ProgressBarControl(this);}
-	}
+	public class RepositoryItemProgressBar : RepositoryItem {}
 
 	/// <summary>
 	/// A look-up: a list of rows from DataSource, shown by DisplayMember, whose edit value is ValueMember.
@@ -98,7 +83,7 @@ namespace DevExpress.XtraEditors.Repository {
 	/// </summary>
 	public class RepositoryItemLookUpEdit : RepositoryItemButtonEdit {
 		object dataSource;
-		string displayMember = "", valueMember = "", nullText = "";
+		string displayMember = "", valueMember = "";
 		int popupWidth;
 		readonly LookUpColumnInfoCollection columns = new LookUpColumnInfoCollection();
 		public TextEditStyles TextEditStyle = TextEditStyles.Standard;
@@ -115,7 +100,7 @@ namespace DevExpress.XtraEditors.Repository {
 		void DataSourceListChanged(object sender, ListChangedEventArgs e) {OnPropertiesChanged();}
 		public string DisplayMember {get {return displayMember;} set {displayMember = value ?? ""; OnPropertiesChanged();}}
 		public string ValueMember {get {return valueMember;} set {valueMember = value ?? ""; OnPropertiesChanged();}}
-		public string NullText {get {return nullText;} set {nullText = value ?? ""; OnPropertiesChanged();}}
+		public string NullText = "";
 		public int PopupWidth {get {return popupWidth;} set {popupWidth = value; OnPropertiesChanged();}}
 		public LookUpColumnInfoCollection Columns {get {return columns;}}
 		internal override Control CreateEditor() {return new LookUpEdit(this);}
@@ -171,19 +156,9 @@ namespace DevExpress.XtraEditors.Repository {
 
 	/// <summary>The repository items of a bar manager, grid or persistent repository.</summary>
 	public class RepositoryItemCollection : List<RepositoryItem> {
-		/// <summary>Adds a new repository item of the editor named (e.g. "ColorEdit", "TextEdit").</summary>
+		/// <summary>Adds a new repository item of the editor named: a colour edit for "ColorEdit" (the one RalroMex asks for), else a text edit.</summary>
 		public RepositoryItem Add(string editorName) {
-			RepositoryItem item;
-			switch (editorName) {
-				case "ColorEdit": item = new RepositoryItemColorEdit(); break;
-				case "CheckEdit": item = new RepositoryItemCheckEdit(); break;
-				case "ButtonEdit": item = new RepositoryItemButtonEdit(); break;
-				case "ComboBoxEdit": item = new RepositoryItemComboBox(); break;
-				case "DateEdit": item = new RepositoryItemDateEdit(); break;
-				case "LookUpEdit": item = new RepositoryItemLookUpEdit(); break;
-				case "ProgressBarControl": item = new RepositoryItemProgressBar(); break;
-				default: item = new RepositoryItemTextEdit(); break;
-			}
+			RepositoryItem item = editorName == "ColorEdit" ? new RepositoryItemColorEdit() : new RepositoryItemTextEdit();
 			Add(item);
 			return item;
 		}

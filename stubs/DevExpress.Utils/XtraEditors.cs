@@ -99,8 +99,7 @@ namespace DevExpress.XtraEditors {
 	/// <summary>Shows a colour; a click on it or on one of its buttons opens the colour dialog.</summary>
 	public class ColorEdit : ButtonEdit {
 		Color color = Color.Empty;
-		public ColorEdit() : this(new RepositoryItemColorEdit()) {}
-		internal ColorEdit(RepositoryItemColorEdit properties) : base(properties) {
+		public ColorEdit() : base(new RepositoryItemColorEdit()) {
 			ReadOnly = true;
 		}
 		public new RepositoryItemColorEdit Properties {get {return (RepositoryItemColorEdit)base.Properties;}}
@@ -139,15 +138,11 @@ namespace DevExpress.XtraEditors {
 	}
 
 	/// <summary>A check box; with CheckStyle Radio, checking it clears the others of its RadioGroupIndex in the same container.</summary>
-	public class CheckEdit : CheckBox, IEditValueControl {
+	public class CheckEdit : CheckBox {
 		static readonly ToolTip toolTips = new ToolTip();
-		readonly RepositoryItemCheckEdit properties;
-		readonly EditValueTracker tracker = new EditValueTracker();
+		readonly RepositoryItemCheckEdit properties = new RepositoryItemCheckEdit();
 		string toolTip = "";
-		public event EventHandler EditValueChanged;
-		public CheckEdit() : this(new RepositoryItemCheckEdit()) {}
-		internal CheckEdit(RepositoryItemCheckEdit properties) {
-			this.properties = properties;
+		public CheckEdit() {
 			properties.PropertiesChanged += delegate {ApplyProperties();};
 		}
 		public RepositoryItemCheckEdit Properties {get {return properties;}}
@@ -178,18 +173,13 @@ namespace DevExpress.XtraEditors {
 				}
 			}
 			base.OnCheckedChanged(e);
-			tracker.Check(this, EditValue, EditValueChanged);
 		}
 	}
 
 	/// <summary>A combo box whose list comes from Properties.Items; ReadOnly keeps the text to the list.</summary>
-	public class ComboBoxEdit : ComboBox, IEditValueControl {
-		readonly RepositoryItemComboBox properties;
-		readonly EditValueTracker tracker = new EditValueTracker();
-		public event EventHandler EditValueChanged;
-		public ComboBoxEdit() : this(new RepositoryItemComboBox()) {}
-		internal ComboBoxEdit(RepositoryItemComboBox properties) {
-			this.properties = properties;
+	public class ComboBoxEdit : ComboBox {
+		readonly RepositoryItemComboBox properties = new RepositoryItemComboBox();
+		public ComboBoxEdit() {
 			properties.PropertiesChanged += delegate {ApplyProperties();};
 		}
 		public RepositoryItemComboBox Properties {get {return properties;}}
@@ -210,22 +200,11 @@ namespace DevExpress.XtraEditors {
 				else Text = value == null ? "" : value.ToString();
 			}
 		}
-		protected override void OnSelectedIndexChanged(EventArgs e) {
-			base.OnSelectedIndexChanged(e);
-			tracker.Check(this, EditValue, EditValueChanged);
-		}
-		protected override void OnTextChanged(EventArgs e) {
-			base.OnTextChanged(e);
-			tracker.Check(this, EditValue, EditValueChanged);
-		}
 	}
 
-	public class DateEdit : DateTimePicker, IEditValueControl {
-		readonly RepositoryItemDateEdit properties;
-		public event EventHandler EditValueChanged;
-		public DateEdit() : this(new RepositoryItemDateEdit()) {}
-		internal DateEdit(RepositoryItemDateEdit properties) {
-			this.properties = properties;
+	public class DateEdit : DateTimePicker {
+		readonly RepositoryItemDateEdit properties = new RepositoryItemDateEdit();
+		public DateEdit() {
 			Format = DateTimePickerFormat.Short;
 			properties.PropertiesChanged += delegate {properties.ApplyCommon(this);};
 		}
@@ -236,10 +215,6 @@ namespace DevExpress.XtraEditors {
 				if (value is DateTime) Value = (DateTime)value;
 				else if (value != null && value != DBNull.Value) Value = Convert.ToDateTime(value);
 			}
-		}
-		protected override void OnValueChanged(EventArgs e) {
-			base.OnValueChanged(e);
-			if (EditValueChanged != null) EditValueChanged(this, e);
 		}
 	}
 
@@ -329,10 +304,8 @@ namespace DevExpress.XtraEditors {
 	}
 
 	public class ProgressBarControl : ProgressBar {
-		readonly RepositoryItemProgressBar properties;
-		public ProgressBarControl() : this(new RepositoryItemProgressBar()) {}
-		internal ProgressBarControl(RepositoryItemProgressBar properties) {
-			this.properties = properties;
+		readonly RepositoryItemProgressBar properties = new RepositoryItemProgressBar();
+		public ProgressBarControl() {
 			properties.PropertiesChanged += delegate {properties.ApplyCommon(this);};
 		}
 		public RepositoryItemProgressBar Properties {get {return properties;}}

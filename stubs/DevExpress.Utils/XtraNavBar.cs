@@ -201,9 +201,9 @@ namespace DevExpress.XtraNavBar {
 		protected override void OnPaint(PaintEventArgs e) {
 			base.OnPaint(e);
 			ViewStyle header = styles[viewStyles.StyleNameOf("GroupHeader")];
-			Font headerFont = header != null && header.Font != null ? header.Font : new Font(Font, FontStyle.Bold);
-			Color headerBack = header != null && !header.BackColor.IsEmpty ? header.BackColor : SystemColors.ControlDark;
-			Color headerFore = header != null && !header.ForeColor.IsEmpty ? header.ForeColor : SystemColors.ControlText;
+			Font headerFont = header.Font ?? new Font(Font, FontStyle.Bold);
+			Color headerBack = !header.BackColor.IsEmpty ? header.BackColor : SystemColors.ControlDark;
+			Color headerFore = !header.ForeColor.IsEmpty ? header.ForeColor : SystemColors.ControlText;
 			Graphics gr = e.Graphics;
 			Walk(delegate(NavBarGroup g, NavBarItemLink link, Rectangle r) {
 				if (link == null) {
