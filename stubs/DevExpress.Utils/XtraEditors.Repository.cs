@@ -1,6 +1,7 @@
 // Stand-in for DevExpress.XtraEditors.Repository: the editors' Properties objects. Each carries what the
 // designer code sets (caption, check style, buttons, items, look-up data source, ...) and tells the editors
-// that use it when it changes; CreateEditor makes the matching editor control (for bar edit items and grids).
+// that use it when the designer's init or an update ends, or a look-up's data changes; CreateEditor makes the
+// matching editor control for bar edit items.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -13,8 +14,6 @@ namespace DevExpress.XtraEditors.Repository {
 	public class RepositoryItem : Component, ISupportInitialize {
 		int lockCount;
 		bool? enabled;
-		bool readOnly;
-		ViewStyle style;
 		public string Name = "";
 		public bool AllowFocused = true;
 		public bool AutoHeight = true;
@@ -22,8 +21,8 @@ namespace DevExpress.XtraEditors.Repository {
 		/// <summary>Raised after a change, once the designer's BeginInit/EndInit or BeginUpdate/EndUpdate is over.</summary>
 		internal event EventHandler PropertiesChanged;
 		public bool Enabled {get {return enabled ?? true;} set {enabled = value; OnPropertiesChanged();}}
-		public bool ReadOnly {get {return readOnly;} set {readOnly = value; OnPropertiesChanged();}}
-		public ViewStyle Style {get {return style;} set {style = value; OnPropertiesChanged();}}
+		public bool ReadOnly;
+		public ViewStyle Style;
 		public void BeginInit() {lockCount++;}
 		public void EndInit() {EndUpdate();}
 		public void BeginUpdate() {lockCount++;}
@@ -32,17 +31,15 @@ namespace DevExpress.XtraEditors.Repository {
 			if (lockCount == 0 && PropertiesChanged != null) PropertiesChanged(this, EventArgs.Empty);
 		}
 		/// <summary>A new editor control that uses these properties.</summary>
-		internal virtual Control CreateEditor() {return new TextEdit(this as RepositoryItemTextEdit ?? new RepositoryItemTextEdit());}
+		internal virtual Control CreateEditor() {return new TextEdit();}
 		/// <summary>Applies what every editor shares: enabled state and style.</summary>
 		internal void ApplyCommon(Control c) {
 			if (enabled.HasValue) c.Enabled = enabled.Value;
-			if (style != null) style.ApplyTo(c);
+			if (Style != null) Style.ApplyTo(c);
 		}
 	}
 
-	public class RepositoryItemTextEdit : RepositoryItem {
-		internal override Control CreateEditor() {return new TextEdit(this);}
-	}
+	public class RepositoryItemTextEdit : RepositoryItem {}
 
 	public class RepositoryItemButtonEdit : RepositoryItemTextEdit {
 		readonly EditorButtonCollection buttons = new EditorButtonCollection();
@@ -51,14 +48,11 @@ namespace DevExpress.XtraEditors.Repository {
 	}
 
 	public class RepositoryItemCheckEdit : RepositoryItem {
-		string caption = "";
-		CheckStyles checkStyle;
-		int radioGroupIndex = -1;
 		public bool AllowGrayed;
-		public string Caption {get {return caption;} set {caption = value; OnPropertiesChanged();}}
-		public CheckStyles CheckStyle {get {return checkStyle;} set {checkStyle = value; OnPropertiesChanged();}}
+		public string Caption = "";
+		public CheckStyles CheckStyle;
 		/// <summary>Radio-style check edits with the same index in the same container exclude each other.</summary>
-		public int RadioGroupIndex {get {return radioGroupIndex;} set {radioGroupIndex = value; OnPropertiesChanged();}}
+		public int RadioGroupIndex = -1;
 	}
 
 	public class RepositoryItemColorEdit : RepositoryItemButtonEdit {
