@@ -4,7 +4,6 @@
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
-using System.Linq;
 using System.Windows.Forms;
 
 namespace Microsoft.VisualBasic.Compatibility.VB6
@@ -13,7 +12,6 @@ namespace Microsoft.VisualBasic.Compatibility.VB6
     {
         readonly SortedDictionary<short, Control> controls = new SortedDictionary<short, Control>();
 
-        protected BaseControlArray() { }
         protected BaseControlArray(IContainer container) { if (container != null) container.Add(this); }
 
         public void SetIndex(Control o, short index)
@@ -41,16 +39,13 @@ namespace Microsoft.VisualBasic.Compatibility.VB6
 
     public class LabelArray : BaseControlArray
     {
-        public LabelArray() { }
         public LabelArray(IContainer container) : base(container) { }
-        public event EventHandler Click;
         public Label this[short index] { get { return (Label)BaseGetItem(index); } }
-        protected override void HookUpControl(Control o) { o.Click += (s, e) => { if (Click != null) Click(s, e); }; }
+        protected override void HookUpControl(Control o) { }
     }
 
     public class ButtonArray : BaseControlArray
     {
-        public ButtonArray() { }
         public ButtonArray(IContainer container) : base(container) { }
         public event EventHandler Click;
         public Button this[short index] { get { return (Button)BaseGetItem(index); } }
@@ -59,7 +54,6 @@ namespace Microsoft.VisualBasic.Compatibility.VB6
 
     public class CheckBoxArray : BaseControlArray
     {
-        public CheckBoxArray() { }
         public CheckBoxArray(IContainer container) : base(container) { }
         public event EventHandler CheckStateChanged;
         public CheckBox this[short index] { get { return (CheckBox)BaseGetItem(index); } }
@@ -68,7 +62,6 @@ namespace Microsoft.VisualBasic.Compatibility.VB6
 
     public class RadioButtonArray : BaseControlArray
     {
-        public RadioButtonArray() { }
         public RadioButtonArray(IContainer container) : base(container) { }
         public event EventHandler CheckedChanged;
         public RadioButton this[short index] { get { return (RadioButton)BaseGetItem(index); } }
@@ -77,7 +70,6 @@ namespace Microsoft.VisualBasic.Compatibility.VB6
 
     public class TextBoxArray : BaseControlArray
     {
-        public TextBoxArray() { }
         public TextBoxArray(IContainer container) : base(container) { }
         public event EventHandler TextChanged;
         public TextBox this[short index] { get { return (TextBox)BaseGetItem(index); } }
@@ -86,7 +78,6 @@ namespace Microsoft.VisualBasic.Compatibility.VB6
 
     public class GroupBoxArray : BaseControlArray
     {
-        public GroupBoxArray() { }
         public GroupBoxArray(IContainer container) : base(container) { }
         public GroupBox this[short index] { get { return (GroupBox)BaseGetItem(index); } }
         protected override void HookUpControl(Control o) { }

@@ -24,9 +24,7 @@ namespace Microsoft.VisualBasic.Compatibility.VB6
 
         public static void SetItemString(Control list, int index, string text)
         {
-            var combo = list as ComboBox;
-            if (combo != null) combo.Items[index] = text;
-            else ((ListBox)list).Items[index] = text;
+            ((ComboBox)list).Items[index] = text;
         }
     }
 }
