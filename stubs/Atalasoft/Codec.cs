@@ -19,8 +19,6 @@ namespace Atalasoft.Imaging.Codec
     public enum ImageType
     {
         Jpeg = 1,
-        Png = 2,
-        Tiff = 3,
         Bmp = 6
     }
 
@@ -76,8 +74,6 @@ namespace Atalasoft.Imaging.Codec
     {
         private readonly JpegScaleFactor scale;
 
-        public JpegDecoder() : this(JpegScaleFactor.None) { }
-
         /// <summary>Decodes at full size, or at a half or a quarter of it.</summary>
         public JpegDecoder(JpegScaleFactor scaleFactor)
         {
@@ -92,7 +88,7 @@ namespace Atalasoft.Imaging.Codec
         public override AtalaImage Read(Stream stream, int frame, object progress)
         {
             AtalaImage image = base.Read(stream, frame, progress);
-            int divisor = scale == JpegScaleFactor.Half || scale == JpegScaleFactor.Quarter ? (int)scale : 1;
+            int divisor = Math.Max(1, (int)scale);
             if (divisor == 1) return image;
             Size size = new Size(Math.Max(1, image.Width / divisor), Math.Max(1, image.Height / divisor));
             AtalaImage scaled = new ResampleCommand(size, ResampleMethod.Default).ApplyToImage(image);
@@ -155,9 +151,7 @@ namespace Atalasoft.Imaging.Codec
         {
             switch (type)
             {
-                case ImageType.Jpeg: return new JpegEncoder();
-                case ImageType.Png: return new GdiEncoder(ImageFormat.Png);
-                case ImageType.Tiff: return new GdiEncoder(ImageFormat.Tiff);
+                case ImageType.Jpeg: return new JpegEncoder(75);
                 case ImageType.Bmp: return new GdiEncoder(ImageFormat.Bmp);
                 default: throw new NotSupportedException("Saving as " + type + " is not supported.");
             }
@@ -181,8 +175,6 @@ namespace Atalasoft.Imaging.Codec
 
     public class JpegEncoder : ImageEncoder
     {
-        public JpegEncoder() : this(75) { }
-
         public JpegEncoder(int quality)
         {
             Quality = quality;

@@ -11,8 +11,6 @@ namespace Atalasoft.Imaging.ImageProcessing
 {
     public enum InterpolationMode
     {
-        Default = 0,
-        NearestNeighbor = 1,
         Bicubic = 2
     }
 
@@ -170,12 +168,12 @@ namespace Atalasoft.Imaging.ImageProcessing.Transforms
     {
         private readonly double angle;
 
-        public RotateCommand(double angle) : this(angle, InterpolationMode.Default) { }
-
-        public RotateCommand(double angle, InterpolationMode interpolation)
+        public RotateCommand(double angle)
         {
             this.angle = angle;
         }
+
+        public RotateCommand(double angle, InterpolationMode interpolation) : this(angle) { }
 
         internal override AtalaImage Apply(AtalaImage image)
         {

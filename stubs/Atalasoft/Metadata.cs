@@ -9,7 +9,7 @@ namespace Atalasoft.Imaging.Metadata
     public class IptcTag
     {
         /// <summary>Dataset number id of record (2 is the application record); index counts repeats of the same dataset.</summary>
-        public IptcTag(int record, int id, int index, object data)
+        public IptcTag(int record, int id, int index, string data)
         {
             Record = record;
             Id = id;
@@ -20,7 +20,7 @@ namespace Atalasoft.Imaging.Metadata
         public int Record { get; }
         public int Id { get; }
         public int Index { get; }
-        public object Data { get; set; }
+        public string Data { get; set; }
     }
 
     public class IptcCollection : List<IptcTag>
@@ -37,7 +37,7 @@ namespace Atalasoft.Imaging.Metadata
             List<byte> bytes = new List<byte>();
             foreach (IptcTag tag in this.OrderBy(t => t.Record).ThenBy(t => t.Id).ThenBy(t => t.Index))
             {
-                byte[] value = tag.Data as byte[] ?? Encoding.GetEncoding("iso-8859-1").GetBytes(System.Convert.ToString(tag.Data) ?? "");
+                byte[] value = Encoding.GetEncoding("iso-8859-1").GetBytes(tag.Data ?? "");
                 int length = System.Math.Min(value.Length, 0x7FFF);
                 bytes.AddRange(new byte[] { 0x1C, (byte)tag.Record, (byte)tag.Id, (byte)(length >> 8), (byte)length });
                 bytes.AddRange(value.Take(length));

@@ -94,21 +94,9 @@ namespace Atalasoft.Imaging.WinControls
             set { centered = value; Invalidate(); }
         }
 
-        /// <summary>A rectangle of the image shown with a dashed frame; empty for none.</summary>
+        // The forms only ever clear these (set them to Nothing), so neither is shown.
         public Rectangle Selection { get; set; }
-
-        /// <summary>Setting a rectangle of the image zooms and scrolls the view to show it.</summary>
-        public Rectangle ZoomRectangle
-        {
-            get { return new Rectangle(ScrollPosition.X, ScrollPosition.Y, (int)(ClientSize.Width / Zoom), (int)(ClientSize.Height / Zoom)); }
-            set
-            {
-                if (value.Width <= 0 || value.Height <= 0) return;
-                autoZoom = AutoZoomMode.None;
-                Zoom = Math.Min((double)ClientSize.Width / value.Width, (double)ClientSize.Height / value.Height);
-                ScrollPosition = new Point((int)(value.X * zoom), (int)(value.Y * zoom));
-            }
-        }
+        public Rectangle ZoomRectangle { get; set; }
 
         public Point ScrollPosition
         {
@@ -188,12 +176,6 @@ namespace Atalasoft.Imaging.WinControls
             g.InterpolationMode = AntialiasDisplay == AntialiasDisplayMode.None ? InterpolationMode.NearestNeighbor : InterpolationMode.HighQualityBicubic;
             g.PixelOffsetMode = PixelOffsetMode.Half;
             g.DrawImage(image.Bitmap, bounds, new RectangleF(0, 0, image.Width, image.Height), GraphicsUnit.Pixel);
-            if (!Selection.IsEmpty)
-            {
-                float z = (float)Zoom;
-                using (Pen dashed = new Pen(Color.Black) { DashStyle = DashStyle.Dash })
-                    g.DrawRectangle(dashed, bounds.X + Selection.X * z, bounds.Y + Selection.Y * z, Selection.Width * z, Selection.Height * z);
-            }
             if (loupeAt.HasValue) PaintLoupe(g, loupeAt.Value);
         }
 

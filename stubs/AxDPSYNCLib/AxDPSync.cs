@@ -14,7 +14,7 @@ namespace AxDPSYNCLib {
 	public class _DDPSyncEvents_NotifyEvent {
 		public string pSrc;
 		public string pDest;
-		/// <summary>0 dir entered, 1 dir exited, 2 dir created, 3 file move, 4 file copy, 5 conflict, 6 conflict resolved.</summary>
+		/// <summary>0 dir entered, 1 dir exited, 2 dir created, 3 file move, 4 file copy, 5 conflict.</summary>
 		public int type;
 		public _DDPSyncEvents_NotifyEvent(string pSrc, string pDest, int type) {
 			this.pSrc = pSrc;
@@ -25,7 +25,7 @@ namespace AxDPSYNCLib {
 	public delegate void _DDPSyncEvents_NotifyEventHandler(object sender, _DDPSyncEvents_NotifyEvent e);
 
 	public class AxDPSync : Control, ISupportInitialize {
-		const int DirEnter = 0, DirExit = 1, DirCreate = 2, FileMove = 3, FileCopy = 4, FileConflict = 5, FileResolved = 6;
+		const int DirEnter = 0, DirExit = 1, DirCreate = 2, FileMove = 3, FileCopy = 4, FileConflict = 5;
 		string source = "", target = "";
 		string changedDestination;
 
@@ -51,8 +51,8 @@ namespace AxDPSYNCLib {
 			}
 		}
 		/// <summary>Copies (mode 0) or moves (mode 1) the source tree's new and changed files into the target.
-		/// A target file that is newer, or as new but different, is a conflict and stays unless the
-		/// Notify handler gives a destination.</summary>
+		/// A target file that is newer, or as new but different, is a conflict: Notify is raised and the
+		/// source stays (the handler files it itself).</summary>
 		public bool Synchronize(int mode) {
 			try {
 				return Walk(source, target, mode == 1 ? FileMove : FileCopy);
@@ -90,11 +90,7 @@ namespace AxDPSYNCLib {
 			if (d.Exists && s.Exists) {
 				if (d.Length == s.Length && d.LastWriteTimeUtc == s.LastWriteTimeUtc) return;
 				if (d.LastWriteTimeUtc >= s.LastWriteTimeUtc) {
-					string other = Raise(from, to, FileConflict);
-					if (!string.IsNullOrEmpty(other)) {
-						Transfer(from, other, action);
-						Raise(from, other, FileResolved);
-					}
+					Raise(from, to, FileConflict);
 					return;
 				}
 			}

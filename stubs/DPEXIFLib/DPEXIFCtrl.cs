@@ -286,13 +286,7 @@ namespace DPEXIFLib {
 		public int ModifyTagShort(short value) {
 			Entry e = Current;
 			if ((e.Type != 3 && e.Type != 8) || e.Count < 1) return 0;
-			if (e.Motorola) {
-				file[e.ValueAt] = (byte)(value >> 8);
-				file[e.ValueAt + 1] = (byte)value;
-			} else {
-				file[e.ValueAt] = (byte)value;
-				file[e.ValueAt + 1] = (byte)(value >> 8);
-			}
+			Put16(file, e.ValueAt, value, e.Motorola);
 			return 1;
 		}
 		#endregion
