@@ -120,9 +120,7 @@ namespace DevExpress.Xpo {
 		/// Forgets the loaded objects and unsaved changes; the next access loads again.
 		/// </summary>
 		public void Reload() {
-			changed.Clear();
-			newLinks.Clear();
-			deletedLinks.Clear();
+			AcceptChanges();
 			Reset();
 		}
 		internal void Reset() {

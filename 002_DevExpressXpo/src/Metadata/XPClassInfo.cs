@@ -25,11 +25,6 @@ namespace DevExpress.Xpo.Metadata {
 		public abstract IXPSimpleObject CreateObject(Session session);
 		protected abstract string GetDefaultTableName();
 		protected internal abstract XPMemberInfo GetOwnMember(string memberName);
-		protected override void DropCache() {
-			members = null;
-			keyProperty = null;
-			base.DropCache();
-		}
 		public virtual void AddMember(XPMemberInfo newMember) {
 			members = null;
 			keyProperty = null;
