@@ -10,7 +10,7 @@ using Mono.Unix.Native;
 
 namespace Scripting
 {
-    public enum DriveTypeConst { UnknownType = 0, Removable = 1, Fixed = 2, Remote = 3, CDRom = 4, RamDisk = 5 }
+    public enum DriveTypeConst { Removable = 1, Fixed = 2, CDRom = 4 }
 
     public class FileSystemObject
     {
@@ -35,7 +35,6 @@ namespace Scripting
     {
         readonly Drive[] drives = DriveInfo.GetDrives().Select(d => new Drive(d)).ToArray();
 
-        public int Count { get { return drives.Length; } }
         public IEnumerator GetEnumerator() { return drives.GetEnumerator(); }
     }
 
@@ -67,8 +66,6 @@ namespace Scripting
                 switch (Info.DriveType)
                 {
                     case System.IO.DriveType.CDRom: return DriveTypeConst.CDRom;
-                    case System.IO.DriveType.Network: return DriveTypeConst.Remote;
-                    case System.IO.DriveType.Ram: return DriveTypeConst.RamDisk;
                     case System.IO.DriveType.Removable: return DriveTypeConst.Removable;
                 }
                 // Desktops mount cards and sticks under /media or /run/media.

@@ -1,11 +1,10 @@
 // Stand-in for Word automation (ProgId "Word.Application"), used by dpOffice for the stock file list and the
 // delivery memo. A document is a list of paragraphs of plain text. A template is a plain text file, one
 // paragraph a line, in which <<Name>> marks the bookmark Name; filling a bookmark's range puts its text there.
-// SaveAs writes the document as a plain text file. A document made visible (Word left open for the user) is
+// A document made visible (Word left open for the user) is
 // saved as DocumentN.txt in ~/Documents (or home) and saved again on each change. Character and
 // paragraph formatting are kept but not written.
 using System;
-using System.Collections;
 using System.Collections.Generic;
 using System.IO;
 using System.Linq;
@@ -15,9 +14,9 @@ using System.Text.RegularExpressions;
 
 namespace Microsoft.Office.Interop.Word
 {
-    public enum WdParagraphAlignment { wdAlignParagraphLeft = 0, wdAlignParagraphCenter = 1, wdAlignParagraphRight = 2 }
+    public enum WdParagraphAlignment { wdAlignParagraphLeft = 0, wdAlignParagraphCenter = 1 }
 
-    public enum WdViewType { wdNormalView = 1, wdPrintView = 3 }
+    public enum WdViewType { wdNormalView = 1 }
 
     [ProgId("Word.Application")]
     public class Application
@@ -25,48 +24,22 @@ namespace Microsoft.Office.Interop.Word
         public Application() { Documents = new Documents(); }
 
         public Documents Documents { get; private set; }
-        public bool Visible { get; set; }
-
-        public void Quit(object SaveChanges = null) { Documents.Clear(); }
     }
 
-    public class Documents : IEnumerable
+    public class Documents
     {
-        readonly List<Document> docs = new List<Document>();
-
-        public int Count { get { return docs.Count; } }
-
         // A new document, from the template file when one is given.
-        public Document Add(object Template = null)
-        {
-            var doc = new Document(this, Template as string, null);
-            docs.Add(doc);
-            return doc;
-        }
-
-        public Document Open(object FileName)
-        {
-            var doc = new Document(this, (string)FileName, (string)FileName);
-            docs.Add(doc);
-            return doc;
-        }
-
-        internal void Remove(Document doc) { docs.Remove(doc); }
-        internal void Clear() { docs.Clear(); }
-
-        public IEnumerator GetEnumerator() { return docs.GetEnumerator(); }
+        public Document Add(object Template = null) { return new Document(Template as string); }
     }
 
     public class Document
     {
         static readonly Regex Mark = new Regex("<<(\\w+)>>");
-        readonly Documents owner;
+        string fullName;
         internal readonly List<Paragraph> Paras = new List<Paragraph>();
 
-        internal Document(Documents owner, string template, string fullName)
+        internal Document(string template)
         {
-            this.owner = owner;
-            FullName = fullName;
             ActiveWindow = new Window(this);
             Paragraphs = new Paragraphs(this);
             Bookmarks = new Bookmarks(this);
@@ -79,14 +52,12 @@ namespace Microsoft.Office.Interop.Word
             }
         }
 
-        public string FullName { get; private set; }
         public Window ActiveWindow { get; set; }
         public Paragraphs Paragraphs { get; private set; }
         public Bookmarks Bookmarks { get; private set; }
 
         // The whole document; text inserted after it joins the last paragraph.
         public Range Range() { return new Range(this, null); }
-        public Range Content { get { return Range(); } }
 
         public void Activate() { }
 
@@ -100,32 +71,19 @@ namespace Microsoft.Office.Interop.Word
             }
         }
 
-        public void SaveAs(object FileName, object FileFormat = null)
-        {
-            FullName = (string)FileName;
-            Save();
-        }
-
-        public void Save() { File.WriteAllText(FullName, Text); }
 
         // A visible document is kept saved; it gets a file the first time.
         internal void Changed()
         {
             if (ActiveWindow == null || !ActiveWindow.Visible) return;
-            if (FullName == null)
+            if (fullName == null)
             {
                 var dir = Environment.GetFolderPath(Environment.SpecialFolder.Personal);
                 if (Directory.Exists(Path.Combine(dir, "Documents"))) dir = Path.Combine(dir, "Documents");
                 int n = 1;
-                while (File.Exists(FullName = Path.Combine(dir, "Document" + n + ".txt"))) n++;
+                while (File.Exists(fullName = Path.Combine(dir, "Document" + n + ".txt"))) n++;
             }
-            Save();
-        }
-
-        public void Close(object SaveChanges = null)
-        {
-            if (SaveChanges is bool && (bool)SaveChanges && FullName != null) Save();
-            owner.Remove(this);
+            File.WriteAllText(fullName, Text);
         }
     }
 
@@ -145,14 +103,12 @@ namespace Microsoft.Office.Interop.Word
         public WdViewType Type { get; set; }
     }
 
-    public class Paragraphs : IEnumerable
+    public class Paragraphs
     {
         readonly Document doc;
 
         internal Paragraphs(Document doc) { this.doc = doc; }
 
-        public int Count { get { return doc.Paras.Count; } }
-        public Paragraph First { get { return doc.Paras[0]; } }
         public Paragraph Last { get { return doc.Paras[doc.Paras.Count - 1]; } }
 
         // A new empty paragraph at the end of the document.
@@ -163,17 +119,15 @@ namespace Microsoft.Office.Interop.Word
             doc.Changed();
             return p;
         }
-
-        public IEnumerator GetEnumerator() { return doc.Paras.GetEnumerator(); }
     }
 
     public class Paragraph
     {
         internal Paragraph(Document doc) { Range = new Range(doc, new StringBuilder()) { EndsParagraph = true }; }
-        public Range Range { get; set; }
+        public Range Range { get; private set; }
     }
 
-    public class Bookmarks : IEnumerable
+    public class Bookmarks
     {
         readonly Dictionary<string, Bookmark> marks = new Dictionary<string, Bookmark>(StringComparer.OrdinalIgnoreCase);
 
@@ -181,23 +135,19 @@ namespace Microsoft.Office.Interop.Word
 
         internal Bookmarks(Document doc) { this.doc = doc; }
 
-        internal void Define(string name) { if (!marks.ContainsKey(name)) marks[name] = new Bookmark(doc, name); }
+        internal void Define(string name) { if (!marks.ContainsKey(name)) marks[name] = new Bookmark(doc); }
 
-        public int Count { get { return marks.Count; } }
         public bool Exists(string Name) { return marks.ContainsKey(Name); }
         public Bookmark this[object Index] { get { return marks[(string)Index]; } }
-
-        public IEnumerator GetEnumerator() { return marks.Values.GetEnumerator(); }
     }
 
     public class Bookmark
     {
-        internal Bookmark(Document doc, string name) { Name = name; Range = new Range(doc, new StringBuilder()); }
-        public string Name { get; private set; }
+        internal Bookmark(Document doc) { Range = new Range(doc, new StringBuilder()); }
         public Range Range { get; private set; }
     }
 
-    // Text held by a paragraph or a bookmark, or the whole document (then inserts go to its first or last paragraph).
+    // Text held by a paragraph or a bookmark, or the whole document (then text inserted after it goes to its last paragraph).
     public class Range
     {
         readonly StringBuilder text;
@@ -233,7 +183,8 @@ namespace Microsoft.Office.Interop.Word
 
         public void InsertBefore(string Text)
         {
-            if (text == null) doc.Paragraphs.First.Range.InsertBefore(Text); else { text.Insert(0, Text); doc.Changed(); }
+            text.Insert(0, Text);
+            doc.Changed();
         }
 
         public object Bold { get; set; }
@@ -244,8 +195,6 @@ namespace Microsoft.Office.Interop.Word
     public class Font
     {
         public float Size { get; set; }
-        public object Bold { get; set; }
-        public string Name { get; set; }
     }
 
     public class ParagraphFormat
