@@ -15,11 +15,11 @@ using System.Windows.Forms;
 
 namespace Photoshop
 {
-    public enum PsDialogModes { psDisplayAllDialogs = 1, psDisplayErrorDialogs = 2, psDisplayNoDialogs = 3 }
-    public enum PsFormatOptionsType { psStandardBaseline = 1, psOptimizedBaseline = 2, psProgressive = 3 }
-    public enum PsResampleMethod { psNoResampling = 1, psNearestNeighbor = 2, psBilinear = 3, psBicubic = 4 }
-    public enum PsSaveOptions { psSaveChanges = 1, psDoNotSaveChanges = 2, psPromptToSaveChanges = 3 }
-    public enum PsTiffEncodingType { psNoTIFFCompression = 1, psTiffLZW = 2, psTiffJPEG = 3, psTiffZIP = 4 }
+    public enum PsDialogModes { psDisplayAllDialogs = 1, psDisplayNoDialogs = 3 }
+    public enum PsFormatOptionsType { psStandardBaseline = 1 }
+    public enum PsResampleMethod { psBicubic = 4 }
+    public enum PsSaveOptions { psDoNotSaveChanges = 2 }
+    public enum PsTiffEncodingType { psNoTIFFCompression = 1, psTiffLZW = 2 }
     public enum PsUnits { psPixels = 1, psInches = 2, psCM = 3 }
 
     public class Preferences
@@ -163,9 +163,7 @@ namespace Photoshop
         {
             var w = Math.Max(1, ToPixels(width, resolution));
             var h = Math.Max(1, ToPixels(height, resolution));
-            var mode = resampleMethod == PsResampleMethod.psNearestNeighbor ? InterpolationMode.NearestNeighbor
-                : resampleMethod == PsResampleMethod.psBilinear ? InterpolationMode.HighQualityBilinear : InterpolationMode.HighQualityBicubic;
-            Replace(w, h, g => { g.InterpolationMode = mode; g.DrawImage(bitmap, 0, 0, w, h); });
+            Replace(w, h, g => { g.InterpolationMode = InterpolationMode.HighQualityBicubic; g.DrawImage(bitmap, 0, 0, w, h); });
             bitmap.SetResolution((float)resolution, (float)resolution);
         }
 
