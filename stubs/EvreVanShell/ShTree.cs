@@ -176,7 +176,6 @@ namespace EvreVanShell
         internal void ShowMenu(ShTreeNode node, Point at)
         {
             bool cancel = false;
-            sinks.Raise(s => s.OnNodeContextMenu(node, at.X, at.Y, ref cancel));
             ShContextMenu menu = new ShContextMenu();
             sinks.Raise(s => s.OnBeforeShellMenuPopup(menu, node, ShContextMenu.FirstCustomId, ref cancel));
             if (cancel || menu.Items.Count == 0) return;

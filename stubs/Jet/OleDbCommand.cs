@@ -21,7 +21,6 @@ namespace Jet.OleDb {
 		string commandText = "";
 		Match constraint = Match.Empty;
 
-		public OleDbCommand() {}
 		public OleDbCommand(OleDbConnection connection) { Connection = connection; }
 
 		public override string CommandText {

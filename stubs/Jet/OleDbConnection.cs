@@ -24,7 +24,6 @@ namespace Jet.OleDb {
 		string connectionString = "";
 		string dataSource = "";
 
-		public OleDbConnection() {}
 		public OleDbConnection(string connectionString) { ConnectionString = connectionString; }
 
 		/// <summary>
