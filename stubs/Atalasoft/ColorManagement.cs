@@ -44,16 +44,19 @@ namespace Atalasoft.Imaging.ColorManagement
             File.WriteAllBytes(fileName, bytes);
         }
 
-        /// <summary>The display's profile. No display profile can be asked for here, so there is none.</summary>
+        /// <summary>The display's profile: sRGB, as for a display that was never calibrated; null without that file.</summary>
         public static ColorProfile GetProfileFromScreen()
         {
-            return null;
+            string name = GetScreenProfileName();
+            return name == "" ? null : new ColorProfile(name);
         }
 
-        /// <summary>The path of the display's profile; "" as no display profile is known here.</summary>
+        /// <summary>The path of the display's profile: the sRGB profile in the program's profiles folder (where
+        /// Windows would answer its own sRGB profile for an uncalibrated display), or "" when it is missing.</summary>
         public static string GetScreenProfileName()
         {
-            return "";
+            string name = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "profiles", "sRGB Color Space Profile.icm");
+            return File.Exists(name) ? name : "";
         }
 
         /// <summary>The profile of a JPEG file's APP2 ICC_PROFILE segments, or Nothing.</summary>

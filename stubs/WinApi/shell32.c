@@ -1,6 +1,7 @@
 /* Stand-in for shell32.dll: SHFileOperationA (fileCode.vb fileRecycle: delete to the desktop trash as the
    freedesktop.org trash spec lays it out; also copy, move and rename) and SHGetFolderPathA (winCode.vb
-   getDefaultPath: the user's folders). Built as libshell32.so beside RalroMex.exe. */
+   getDefaultPath: the user's folders); SHFormatDrive (cardCode.vb FormatCard) answers as a user who cancels the format
+   dialog, formatting a card being the device's. Built as libshell32.so beside RalroMex.exe. */
 #include <dirent.h>
 #include <errno.h>
 #include <fcntl.h>
@@ -226,4 +227,12 @@ int SHGetFolderPathA(int hwnd, int csidl, int token, int flags, char *path)
     }
     snprintf(path, 260, "%s", p);
     return 0;
+}
+
+#define SHFMT_CANCEL -2
+
+/* Formatting is left to the card's device: the dialog is cancelled and nothing is formatted. */
+int SHFormatDrive(int hwnd, short drive, short id, short options)
+{
+    return SHFMT_CANCEL;
 }
