@@ -51,11 +51,11 @@ namespace Atalasoft.Imaging.ColorManagement
             return name == "" ? null : new ColorProfile(name);
         }
 
-        /// <summary>The path of the display's profile: the sRGB profile in the program's profiles folder (where
+        /// <summary>The path of the display's profile: the sRGB profile in the profiles folder beside the program (where
         /// Windows would answer its own sRGB profile for an uncalibrated display), or "" when it is missing.</summary>
         public static string GetScreenProfileName()
         {
-            string name = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "profiles", "sRGB Color Space Profile.icm");
+            string name = Path.Combine(Path.GetDirectoryName(typeof(ColorProfile).Assembly.Location), "profiles", "sRGB Color Space Profile.icm");
             return File.Exists(name) ? name : "";
         }
 

@@ -43,6 +43,8 @@ Public Class GlyphsAndRawTests
         resCode.fMain.Show()
         Assert.True(imgCode.pubImages.DisplayFolder(sDir, True))
         WaitFor(Function() Enumerable.Range(0, sNames.Length).All(Function(i) resCode.fMain.ImgList.HasImage(CShort(i))))
+        ' The previews the background writes, done before anything reads them.
+        WaitFor(Function() sNames.All(Function(n) PreviewWritten(Path.Combine(sDir, n))))
         Return sDir
     End Function
 
@@ -67,6 +69,15 @@ Public Class GlyphsAndRawTests
             w.Write(New Byte(100000 - 98 - texts.Length - jpeg.Length) {})
         End Using
     End Sub
+
+    Private Shared Function PreviewWritten(ByVal sFile As String) As Boolean
+        Try
+            File.Open(imgCode.imgPreviewPath(sFile), FileMode.Open, FileAccess.ReadWrite, FileShare.None).Dispose()
+            Return True
+        Catch ex As IOException
+            Return False
+        End Try
+    End Function
 
     Private Shared Sub WaitFor(ByVal done As Func(Of Boolean))
         Dim until As Date = Now.AddSeconds(20)
@@ -199,5 +210,186 @@ Public Class GlyphsAndRawTests
             Assert.Equal({400, 300}, {Slideshow().ctlImageViewer.Image.Width, Slideshow().ctlImageViewer.Image.Height})
             boxes.AssertNone()
         End Using
+    End Sub
+
+    Private Shared Sub Raise(ByVal target As Control, ByVal sOn As String, ByVal e As EventArgs)
+        GetType(Control).GetMethod(sOn, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing, {e.GetType()}, Nothing).Invoke(target, {e})
+    End Sub
+
+    Private Shared Function Cataloged(ByVal sFile As String) As imageDB.ImageMetaData
+        Dim img As New clImage
+        img.Init(sFile, True)
+        img.MetaLoad(DP.DPDB.dbSession, False, True, False, True)
+        Return img.Meta
+    End Function
+
+    <Fact>
+    Public Sub SlideshowDeletesTheShownImageAndClosesAfterTheLast()
+        SaveSetting(DP.dpLicense_Renamed.AppName, "Settings", "no_delete_confirm", "1")
+        Dim bRecycle As Boolean = DP.dpSettings_Renamed.bUseRecycleBin
+        DP.dpSettings_Renamed.bUseRecycleBin = False
+        Try
+            Using boxes As New MessageBoxes
+                Dim sDir As String = ShowFolder("IMG_0001.jpg", "IMG_0002.jpg")
+                ClickCell(0, 60, 50, MouseButtons.Left, 2)
+                ClickItem(Slideshow().btnBarDelete)
+                Assert.False(File.Exists(Path.Combine(sDir, "IMG_0001.jpg")))
+                Assert.Equal("Viewing: IMG_0002.jpg, # 1 of 1", Slideshow().Text)
+                boxes.AssertNone()
+                ClickItem(Slideshow().btnBarDelete)
+                Assert.Empty(Directory.GetFiles(sDir, "*.jpg"))
+                Assert.Contains("Last image in slideshow", boxes.Texts.Single())
+                Assert.False(Slideshow().Visible)
+            End Using
+        Finally
+            DP.dpSettings_Renamed.bUseRecycleBin = bRecycle
+            SaveSetting(DP.dpLicense_Renamed.AppName, "Settings", "no_delete_confirm", "0")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SlideshowRotatesTheShownImageAndKeepsItsTurn()
+        Using boxes As New MessageBoxes
+            Dim sDir As String = ShowFolder("IMG_0001.jpg")
+            ClickCell(0, 60, 50, MouseButtons.Left, 2)
+            ClickItem(Slideshow().btnBarRotate)
+            Assert.Equal({300, 400}, {Slideshow().ctlImageViewer.Image.Width, Slideshow().ctlImageViewer.Image.Height})
+            Assert.Equal(90, Cataloged(Path.Combine(sDir, "IMG_0001.jpg")).Rotation)
+            ClickItem(Slideshow().btnBarRotateRight)
+            Assert.Equal(0, Cataloged(Path.Combine(sDir, "IMG_0001.jpg")).Rotation)
+            boxes.AssertNone()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SlideshowSetsThePriorityAndSelectsWithPriorityFive()
+        Using boxes As New MessageBoxes
+            Dim sFile As String = Path.Combine(ShowFolder("IMG_0001.jpg"), "IMG_0001.jpg")
+            ClickCell(0, 60, 50, MouseButtons.Left, 2)
+            ClickItem(Slideshow().btnPriority3)
+            Assert.Equal(3, Cataloged(sFile).Priority)
+            Assert.NotEqual(SystemColors.Window, Slideshow().barButtons.Appearance.BackColor)
+            ClickItem(Slideshow().btnBarSelect)
+            Assert.Equal(5, Cataloged(sFile).Priority)
+            ' Select again takes the selection back: no priority.
+            ClickItem(Slideshow().btnBarSelect)
+            Assert.Equal(0, Cataloged(sFile).Priority)
+            Assert.Equal(SystemColors.Window, Slideshow().barButtons.Appearance.BackColor)
+            boxes.AssertNone()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StartSlideshowGoesFullScreenAndTheTimerWrapsToTheFirst()
+        Using boxes As New MessageBoxes
+            ShowFolder("IMG_0001.jpg", "IMG_0002.jpg")
+            ClickCell(1, 60, 50, MouseButtons.Left, 2)
+            ClickItem(Slideshow().btnStartSlideshow)
+            Assert.Contains("auto-display timer on", boxes.Texts.Single())
+            Assert.Equal(FormBorderStyle.None, Slideshow().FormBorderStyle)
+            Assert.False(Slideshow().barButtons.Visible)
+            Assert.True(Slideshow().ctlImageTimer.Enabled)
+            GetType(Timer).GetMethod("OnTick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Slideshow().ctlImageTimer, {EventArgs.Empty})
+            Assert.Equal("Viewing: IMG_0001.jpg, # 1 of 2", Slideshow().Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SlideshowRightClickShowsThePopupForTheShownImage()
+        Using boxes As New MessageBoxes
+            Dim sFile As String = Path.Combine(ShowFolder("IMG_0001.jpg", "IMG_0002.jpg"), "IMG_0002.jpg")
+            ClickCell(1, 60, 50, MouseButtons.Left, 2)
+            Dim oShown As clImage = Nothing
+            AddHandler Slideshow().popupImageMenu.Popup, Sub() oShown = DP.oImmediateImage
+            Raise(Slideshow().ctlImageViewer, "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, 50, 50, 0))
+            Assert.Equal(sFile, oShown.sFullPath)
+            ' A left click opens nothing.
+            oShown = Nothing
+            Raise(Slideshow().ctlImageViewer, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 50, 50, 0))
+            Raise(Slideshow().ctlImageViewer, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 50, 50, 0))
+            Assert.Null(oShown)
+            boxes.AssertNone()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ColourManagementOffMonitorAndSoftProof()
+        Dim f As frmMain = resCode.fMain
+        Using boxes As New MessageBoxes
+            ' Soft-proof with no printer profile chosen says so and keeps the mode.
+            DP.dpSettings_Renamed.sICC_PRINTER = ""
+            DP.dpSettings_Renamed.sColorCorrect = "Off"
+            ClickItem(f.btnColorMgmtProof)
+            Assert.Contains("Please set your printer profile", boxes.Texts.Single())
+            Assert.Equal("Off", DP.dpSettings_Renamed.sColorCorrect)
+            DP.dpSettings_Renamed.sICC_PRINTER = Path.Combine(Program.Root, "profiles", "sRGB Color Space Profile.icm")
+            ClickItem(f.btnColorMgmtProof)
+            Assert.Contains("soft-proofed through your printer profile", boxes.Texts.Last())
+            Assert.Equal("Proof", DP.dpSettings_Renamed.sColorCorrect)
+            Assert.True(f.comImagePreview.ColorManage)
+            Assert.NotNull(f.comImagePreview.DisplayProfile)
+            Assert.Equal(Atalasoft.Imaging.ColorManagement.RenderingIntent.RelativeColorimetric, f.comImagePreview.RenderingIntent)
+            ClickItem(f.btnColorMgmtMonitor)
+            Assert.Equal("ICC", GetSetting(DP.dpLicense_Renamed.AppName, "ICC", "ColorCorrectMode", ""))
+            Assert.Equal(Atalasoft.Imaging.ColorManagement.RenderingIntent.Perceptual, f.comImagePreview.RenderingIntent)
+            ClickItem(f.btnColorMgmtOff)
+            Assert.Equal("Off", GetSetting(DP.dpLicense_Renamed.AppName, "ICC", "ColorCorrectMode", ""))
+            Assert.False(f.comImagePreview.ColorManage)
+            Assert.Equal(3, boxes.Texts.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PreviewEyedropperShowsThePixelAndRightClickAutoLevels()
+        Dim f As frmMain = resCode.fMain
+        Using boxes As New MessageBoxes
+            ShowFolder("IMG_0001.jpg")
+            ClickCell(0, 60, 50)
+            WaitFor(Function() f.comImagePreview.Image IsNot Nothing AndAlso f.comImagePreview.Image.Width > 1)
+            Dim pixel As Point
+            AddHandler f.comImagePreview.MouseMovePixel, Sub(s, e) pixel = e.Location
+            Dim inside As New Point(f.comImagePreview.ClientSize.Width \ 2, f.comImagePreview.ClientSize.Height \ 2)
+            Raise(f.comImagePreview, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, inside.X, inside.Y, 0))
+            Dim c As Color = f.comImagePreview.Image.GetPixelColor(pixel.X, pixel.Y)
+            Assert.Equal(String.Format("R: {0:000} G: {1:000} B: {2:000}", c.R, c.G, c.B), f.StatusRight.Caption)
+            ' With a button down the eyedropper keeps what it showed.
+            f.StatusRight.Caption = ""
+            Raise(f.comImagePreview, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, inside.X + 5, inside.Y, 0))
+            Assert.Equal("", f.StatusRight.Caption)
+            Dim before As Color() = Enumerable.Range(0, 10).Select(Function(i) f.comImagePreview.Image.GetPixelColor(i * 10, i * 8)).ToArray()
+            Raise(f.comImagePreview, "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, inside.X, inside.Y, 0))
+            Assert.NotEqual(before, Enumerable.Range(0, 10).Select(Function(i) f.comImagePreview.Image.GetPixelColor(i * 10, i * 8)).ToArray())
+            boxes.AssertNone()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CompareViewerShowsADroppedFile()
+        Dim f As frmMain = resCode.fMain
+        Dim sFile As String = Program.CopyData("IMG_0001.jpg", "compare")
+        Using boxes As New MessageBoxes
+            Dim text As New DragEventArgs(New DataObject(DataFormats.Text, "IMG_0001.jpg"), 0, 0, 0, DragDropEffects.All, DragDropEffects.Copy)
+            Raise(f.cFloatViewerPicture, "OnDragEnter", text)
+            Assert.Equal(DragDropEffects.None, text.Effect)
+            Dim files As New DragEventArgs(New DataObject(DataFormats.FileDrop, {sFile}), 0, 0, 0, DragDropEffects.All, DragDropEffects.Copy)
+            Raise(f.cFloatViewerPicture, "OnDragEnter", files)
+            Assert.Equal(DragDropEffects.Copy, files.Effect)
+            Raise(f.cFloatViewerPicture, "OnDragDrop", files)
+            Assert.Equal(400, f.cFloatViewerPicture.Image.Width)
+            Assert.Equal(sFile, f.cFloatViewerPicture.Text)
+            boxes.AssertNone()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub KeywordTreeDrawsUncheckedCheckedAndPartlyCheckedMarks()
+        Dim marks As ImageList = resCode.fMain.treeKeywords.StateImageList
+        Assert.Equal(3, marks.Images.Count)
+        Dim sums As Long() = Enumerable.Range(0, 3).Select(Function(i)
+                                                                  Using b As New Bitmap(marks.Images(i))
+                                                                      Return Enumerable.Range(0, 256).Sum(Function(p) CLng(b.GetPixel(p Mod 16, p \ 16).ToArgb() And &HFFFFFF))
+                                                                  End Using
+                                                              End Function).ToArray()
+        Assert.Equal(3, sums.Distinct().Count())
     End Sub
 End Class
