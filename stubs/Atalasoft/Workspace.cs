@@ -29,9 +29,14 @@ namespace Atalasoft.Imaging
             Image = command.ApplyToImage(Image);
         }
 
+        /// <summary>Written beside the file and then put in its place, so that a reader on another thread (the light
+        /// table, the preview and the slideshow load the same preview files) never meets a file being written.</summary>
         public void Save(string fileName, ImageEncoder encoder)
         {
-            using (FileStream file = File.Create(fileName)) encoder.Save(Image, file);
+            string part = fileName + "." + Guid.NewGuid().ToString("N") + ".part";
+            using (FileStream file = File.Create(part)) encoder.Save(Image, file);
+            if (File.Exists(fileName)) File.Replace(part, fileName, null);
+            else File.Move(part, fileName);
         }
 
         public void Save(string fileName, ImageType type)

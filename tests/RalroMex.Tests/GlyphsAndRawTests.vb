@@ -43,8 +43,6 @@ Public Class GlyphsAndRawTests
         resCode.fMain.Show()
         Assert.True(imgCode.pubImages.DisplayFolder(sDir, True))
         WaitFor(Function() Enumerable.Range(0, sNames.Length).All(Function(i) resCode.fMain.ImgList.HasImage(CShort(i))))
-        ' The previews the background writes, done before anything reads them.
-        WaitFor(Function() sNames.All(Function(n) PreviewWritten(Path.Combine(sDir, n))))
         Return sDir
     End Function
 
@@ -69,15 +67,6 @@ Public Class GlyphsAndRawTests
             w.Write(New Byte(100000 - 98 - texts.Length - jpeg.Length) {})
         End Using
     End Sub
-
-    Private Shared Function PreviewWritten(ByVal sFile As String) As Boolean
-        Try
-            File.Open(imgCode.imgPreviewPath(sFile), FileMode.Open, FileAccess.ReadWrite, FileShare.None).Dispose()
-            Return True
-        Catch ex As IOException
-            Return False
-        End Try
-    End Function
 
     Private Shared Sub WaitFor(ByVal done As Func(Of Boolean))
         Dim until As Date = Now.AddSeconds(20)
