@@ -197,6 +197,8 @@ Public Class GlyphsAndRawTests
             ClickCell(0, 60, 50, MouseButtons.Left, 2)
             Assert.Equal("Viewing: DSC_0001.NEF, # 1 of 1", Slideshow().Text)
             Assert.Equal({400, 300}, {Slideshow().ctlImageViewer.Image.Width, Slideshow().ctlImageViewer.Image.Height})
+            ' The bitmap handle the raw decoder gave was freed (gdi32 DeleteObject), or the program logs its failure.
+            Assert.DoesNotContain("Failed to create image workspace", File.ReadAllText(Path.Combine(Program.Root, "dpevent.log")))
             boxes.AssertNone()
         End Using
     End Sub
