@@ -131,7 +131,7 @@ Public Class GlyphsAndRawTests
         Environment.SetEnvironmentVariable("PATH", sBin & ":" & sPath)
         Using boxes As New MessageBoxes
             Dim sDir As String = ShowFolder("IMG_0001.jpg", "IMG_0002.jpg")
-            ' The first image's glyphs: audio (9), IPTC (17), EXIF (18); the second's: IPTC, EXIF.
+            ' The first image's glyphs: audio (9), IPTC (17), EXIF (18, or 26 while it is not in the catalog); the second's: IPTC, EXIF.
             ClickCell(0, GlyphX(0), 10)
             WaitFor(Function() File.Exists(sPlayed))
             Assert.Contains(Path.Combine(sDir, "IMG_0001.WAV"), File.ReadAllText(sPlayed))
