@@ -259,7 +259,7 @@ Partial Friend Class frmImageProperties
 		Me.lblShutterSpeed.Location = New System.Drawing.Point(168, 121)
 		Me.lblShutterSpeed.Name = "lblShutterSpeed"
 		Me.lblShutterSpeed.RightToLeft = System.Windows.Forms.RightToLeft.No
-		Me.lblShutterSpeed.Size = New System.Drawing.Size(143, 16)
+		Me.lblShutterSpeed.Size = New System.Drawing.Size(143, 18)
 		Me.lblShutterSpeed.TabIndex = 84
 		Me.lblShutterSpeed.Text = "Shutter Speed"
 		'
@@ -335,7 +335,7 @@ Partial Friend Class frmImageProperties
 		Me.lblTone.Location = New System.Drawing.Point(520, 217)
 		Me.lblTone.Name = "lblTone"
 		Me.lblTone.RightToLeft = System.Windows.Forms.RightToLeft.No
-		Me.lblTone.Size = New System.Drawing.Size(111, 16)
+		Me.lblTone.Size = New System.Drawing.Size(111, 18)
 		Me.lblTone.TabIndex = 8
 		Me.lblTone.Text = "Tone"
 		'
@@ -389,7 +389,7 @@ Partial Friend Class frmImageProperties
 		Me.lblFocusMode.Location = New System.Drawing.Point(520, 240)
 		Me.lblFocusMode.Name = "lblFocusMode"
 		Me.lblFocusMode.RightToLeft = System.Windows.Forms.RightToLeft.No
-		Me.lblFocusMode.Size = New System.Drawing.Size(128, 16)
+		Me.lblFocusMode.Size = New System.Drawing.Size(128, 18)
 		Me.lblFocusMode.TabIndex = 12
 		Me.lblFocusMode.Text = "Focus Mode"
 		'
@@ -402,7 +402,7 @@ Partial Friend Class frmImageProperties
 		Me.lblSharpening.Location = New System.Drawing.Point(520, 272)
 		Me.lblSharpening.Name = "lblSharpening"
 		Me.lblSharpening.RightToLeft = System.Windows.Forms.RightToLeft.No
-		Me.lblSharpening.Size = New System.Drawing.Size(120, 16)
+		Me.lblSharpening.Size = New System.Drawing.Size(120, 18)
 		Me.lblSharpening.TabIndex = 13
 		Me.lblSharpening.Text = "Sharpening"
 		'
@@ -572,7 +572,7 @@ Partial Friend Class frmImageProperties
 		Me.lblISO.Location = New System.Drawing.Point(520, 304)
 		Me.lblISO.Name = "lblISO"
 		Me.lblISO.RightToLeft = System.Windows.Forms.RightToLeft.No
-		Me.lblISO.Size = New System.Drawing.Size(88, 16)
+		Me.lblISO.Size = New System.Drawing.Size(88, 18)
 		Me.lblISO.TabIndex = 25
 		Me.lblISO.Text = "ISO"
 		'
@@ -614,7 +614,7 @@ Partial Friend Class frmImageProperties
 		Me.lblAperture.Location = New System.Drawing.Point(520, 128)
 		Me.lblAperture.Name = "lblAperture"
 		Me.lblAperture.RightToLeft = System.Windows.Forms.RightToLeft.No
-		Me.lblAperture.Size = New System.Drawing.Size(168, 16)
+		Me.lblAperture.Size = New System.Drawing.Size(168, 18)
 		Me.lblAperture.TabIndex = 28
 		Me.lblAperture.Text = "Aperture"
 		'
@@ -627,7 +627,7 @@ Partial Friend Class frmImageProperties
 		Me.lblFocalLength.Location = New System.Drawing.Point(168, 144)
 		Me.lblFocalLength.Name = "lblFocalLength"
 		Me.lblFocalLength.RightToLeft = System.Windows.Forms.RightToLeft.No
-		Me.lblFocalLength.Size = New System.Drawing.Size(143, 16)
+		Me.lblFocalLength.Size = New System.Drawing.Size(143, 18)
 		Me.lblFocalLength.TabIndex = 29
 		Me.lblFocalLength.Text = "Focal"
 		'
@@ -640,7 +640,7 @@ Partial Friend Class frmImageProperties
 		Me.lblFlash.Location = New System.Drawing.Point(168, 208)
 		Me.lblFlash.Name = "lblFlash"
 		Me.lblFlash.RightToLeft = System.Windows.Forms.RightToLeft.No
-		Me.lblFlash.Size = New System.Drawing.Size(192, 16)
+		Me.lblFlash.Size = New System.Drawing.Size(192, 18)
 		Me.lblFlash.TabIndex = 30
 		Me.lblFlash.Text = "Flash"
 		'
@@ -666,7 +666,7 @@ Partial Friend Class frmImageProperties
 		Me.lblMeteringMode.Location = New System.Drawing.Point(168, 176)
 		Me.lblMeteringMode.Name = "lblMeteringMode"
 		Me.lblMeteringMode.RightToLeft = System.Windows.Forms.RightToLeft.No
-		Me.lblMeteringMode.Size = New System.Drawing.Size(192, 16)
+		Me.lblMeteringMode.Size = New System.Drawing.Size(192, 18)
 		Me.lblMeteringMode.TabIndex = 32
 		Me.lblMeteringMode.Text = "Metering Mode"
 		'
@@ -679,7 +679,7 @@ Partial Friend Class frmImageProperties
 		Me.lblOrigDate.Location = New System.Drawing.Point(168, 41)
 		Me.lblOrigDate.Name = "lblOrigDate"
 		Me.lblOrigDate.RightToLeft = System.Windows.Forms.RightToLeft.No
-		Me.lblOrigDate.Size = New System.Drawing.Size(288, 16)
+		Me.lblOrigDate.Size = New System.Drawing.Size(288, 18)
 		Me.lblOrigDate.TabIndex = 34
 		Me.lblOrigDate.Text = "Original Date and Time"
 		'
@@ -855,7 +855,7 @@ Partial Friend Class frmImageProperties
 		Me.lblEXIFArtist.Location = New System.Drawing.Point(168, 16)
 		Me.lblEXIFArtist.Name = "lblEXIFArtist"
 		Me.lblEXIFArtist.RightToLeft = System.Windows.Forms.RightToLeft.No
-		Me.lblEXIFArtist.Size = New System.Drawing.Size(252, 16)
+		Me.lblEXIFArtist.Size = New System.Drawing.Size(252, 18)
 		Me.lblEXIFArtist.TabIndex = 47
 		Me.lblEXIFArtist.Text = "EXIF Artist"
 		'
@@ -881,7 +881,7 @@ Partial Friend Class frmImageProperties
 		Me.lblEXIFDescription.Location = New System.Drawing.Point(168, 64)
 		Me.lblEXIFDescription.Name = "lblEXIFDescription"
 		Me.lblEXIFDescription.RightToLeft = System.Windows.Forms.RightToLeft.No
-		Me.lblEXIFDescription.Size = New System.Drawing.Size(496, 16)
+		Me.lblEXIFDescription.Size = New System.Drawing.Size(496, 18)
 		Me.lblEXIFDescription.TabIndex = 49
 		Me.lblEXIFDescription.Text = "EXIF Description"
 		'

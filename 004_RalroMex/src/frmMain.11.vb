@@ -525,8 +525,7 @@ Partial Public Class frmMain
 
     Private Sub btnImageDeleteRaw_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnImageDeleteRaw.ItemClick
         Cursor.Current = Cursors.WaitCursor
-        ' Whether deleted files go to the Recycle Bin follows the user setting.
-        pubImages.DeleteSelected(DP.dpSettings_Renamed.bUseRecycleBin, True)
+        imgDeleteRawSelected()
         Cursor.Current = Cursors.Default
     End Sub
 
@@ -596,7 +595,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub btnViewRefresh_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnViewRefresh.ItemClick
-        pubImages.DisplayFolder("", False)
+        If Not pubImages.FileFolder Is Nothing Then pubImages.DisplayFolder(pubImages.FileFolder.FullName, True)
     End Sub
 
     Private Sub btnImportKeywords_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnImportKeywords.ItemClick

@@ -437,7 +437,7 @@ Partial Public Class frmMain
         Else
             bPerm = False
         End If
-        imgCode.pubImages.DeleteSelected(dpSettings_Renamed.bUseRecycleBin, bPerm)
+        imgCode.pubImages.DeleteSelected(dpSettings_Renamed.bUseRecycleBin And Not bPerm)
     End Sub
 
     Private Sub btnImageBatchCaption_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnImagePropertiesBatch.ItemClick

@@ -687,8 +687,7 @@ vbEx2:
         End Try
     End Sub
     ''' <summary>
-    ''' Modes 3 (files) and 8 (fixed 200) only record the area. They neither show nor refresh the
-    ''' image list.
+    ''' Mode 3 (files) only records the area. It neither shows nor refreshes the image list.
     ''' </summary>
     Public Sub imgMode(ByRef iDesiredMode As Short)
         pcurrentImageArea = iDesiredMode
@@ -700,7 +699,8 @@ vbEx2:
                     imgCode.DP_IMAGEMODE_SLIDES_VERTICAL, _
                     imgCode.DP_IMAGEMODE_SLIDES_VERTICAL_WIDE, _
                     imgCode.DP_IMAGEMODE_THUMBS, _
-                    imgCode.DP_IMAGEMODE_PANO
+                    imgCode.DP_IMAGEMODE_PANO, _
+                    imgCode.DP_IMAGEMODE_FIXED_200
                 fMain.ImgList.Visible = True
                 If pubImages.FileFolder Is Nothing Then
 
