@@ -77,6 +77,16 @@ Public Class DeleteAndViewTests
             [Enum].Parse(swf.GetType("System.Windows.Forms.VirtualKeys"), "VK_CONTROL"), 0, 0, [Enum].ToObject(swf.GetType("System.Windows.Forms.KeybdEventFlags"), If(bDown, 0, 2)), 0})
     End Sub
 
+    ''' <summary>Whether the screen shows dark text pixels where the label is.</summary>
+    Private Shared Function HasText(ByVal lbl As Label) As Boolean
+        Using shot As New Bitmap(lbl.Width, lbl.Height)
+            Using g As Graphics = Graphics.FromImage(shot)
+                g.CopyFromScreen(lbl.PointToScreen(Point.Empty), Point.Empty, lbl.Size)
+            End Using
+            Return Enumerable.Range(0, lbl.Width * lbl.Height).Any(Function(i) shot.GetPixel(i Mod lbl.Width, i \ lbl.Width).GetBrightness() < 0.4)
+        End Using
+    End Function
+
     Private Shared Function Cataloged(ByVal sPath As String) As Boolean
         Return New XPCollection(DP.DPDB.dbSession, GetType(imageDB.ImageMetaData), New BinaryOperator("FullPath", sPath)).Count > 0
     End Function
@@ -211,9 +221,13 @@ Public Class DeleteAndViewTests
         Dim drawn As New List(Of String)
         dialogs.OnForm = Sub(f As Form)
                              Dim props As frmImageProperties = CType(f, frmImageProperties)
+                             For i As Integer = 1 To 5
+                                 props.Refresh()
+                                 Application.DoEvents()
+                                 Threading.Thread.Sleep(20)
+                             Next
                              For Each lbl As Label In New Label() {props.lblOrigDate, props.lblShutterSpeed, props.lblFocalLength}
-                                 ' A label draws its text only when a whole line of its font fits.
-                                 If lbl.Visible AndAlso lbl.Parent Is props._tabProps_TabPage0 AndAlso lbl.Height >= lbl.Font.Height Then drawn.Add(lbl.Text)
+                                 If lbl.Parent Is props._tabProps_TabPage0 AndAlso HasText(lbl) Then drawn.Add(lbl.Text)
                              Next
                              props.CancelButton_Renamed.PerformClick()
                          End Sub
