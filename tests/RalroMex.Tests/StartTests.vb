@@ -47,7 +47,7 @@ Friend Class Dialogs
                     Dim txtInput As TextBox = f.Controls.OfType(Of TextBox)().FirstOrDefault()
                     If OnForm IsNot Nothing Then
                         ' After this tick, so that what it brings up is answered by the next ones.
-                        f.BeginInvoke(OnForm, f)
+                        f.BeginInvoke(New Action(Of Form)(AddressOf Run), f)
                     ElseIf txtInput IsNot Nothing AndAlso Files.Count > 0 Then ' an input box
                         Texts.Add(f.Text)
                         txtInput.Text = Files.Dequeue()
@@ -59,8 +59,20 @@ Friend Class Dialogs
         Next
     End Sub
 
+    ''' <summary>Runs OnForm; what fails there closes the form and fails the test at the end.</summary>
+    Private Sub Run(ByVal f As Form)
+        Try
+            OnForm(f)
+        Catch ex As Exception
+            Failure = ex
+            f.Close()
+        End Try
+    End Sub
+    Private Failure As Exception
+
     Public Sub Dispose() Implements IDisposable.Dispose
         tmrWatch.Dispose()
+        If Failure IsNot Nothing Then Throw New Exception("in the dialog: " & Failure.Message, Failure)
     End Sub
 End Class
 
@@ -91,11 +103,30 @@ Friend Module Ui
         Return group.ItemLinks.Cast(Of DevExpress.XtraNavBar.NavBarItemLink)().Select(Function(l) l.Caption).ToArray()
     End Function
 
-    ''' <summary>The main window shown (its Load runs), with its pending events handled.</summary>
+    ''' <summary>Brings up the tab page that holds a control, as a user does before using it.</summary>
+    Friend Sub ShowTab(ByVal ctl As Control)
+        Do Until TypeOf ctl Is TabPage
+            ctl = ctl.Parent
+        Loop
+        CType(ctl.Parent, TabControl).SelectedTab = CType(ctl, TabPage)
+    End Sub
+
+    ''' <summary>The main window shown (its Load runs) on the layouts the program ships, with its pending events handled.</summary>
     Friend Sub ShowMain()
         Program.StartMain()
-        resCode.fMain.Show()
-        Application.DoEvents()
+        Dim sLayouts As String = Path.Combine(Program.Root, "layouts")
+        If Not Directory.Exists(sLayouts) Then
+            Directory.CreateDirectory(sLayouts)
+            For Each sFile As String In Directory.GetFiles(Path.Combine(Path.GetDirectoryName(GetType(frmMain).Assembly.Location), "layouts"))
+                File.Copy(sFile, Path.Combine(sLayouts, Path.GetFileName(sFile)))
+            Next
+        End If
+        SaveSetting(DP.dpLicense_Renamed.AppName, "Settings", "disable_update_check", "True")
+        Using boxes As New Dialogs
+            resCode.fMain.Show()
+            Application.DoEvents()
+            Assert.Empty(boxes.Texts)
+        End Using
     End Sub
 End Module
 
@@ -144,5 +175,218 @@ Public Class StartTests
             sLog = r.ReadToEnd()
         End Using
         Assert.Contains("Error launching file: http://www.photosoftware.example/dp/purchase.htm", sLog)
+    End Sub
+
+    ''' <summary>A catalogued copy of the test image (taken 2006-07-14 09:30:15) in a folder under the working folder.</summary>
+    Friend Shared Function Catalogued(ByVal sFolder As String) As clImage
+        Dim img As New clImage
+        img.Init(Program.CopyData("IMG_0001.jpg", sFolder), True)
+        Assert.Equal(0, img.MetaLoad(DP.DPDB.dbSession, False, True, True, True))
+        Return img
+    End Function
+
+    ''' <summary>A row as the catalog file holds it, read through a session of its own.</summary>
+    Friend Shared Function Stored(ByVal t As Type, ByVal criteria As CriteriaOperator) As Object
+        Dim reopened As New clDB()
+        reopened.init()
+        Try
+            Return reopened.dbSession.FindObject(t, criteria)
+        Finally
+            reopened.dbSession.Disconnect()
+        End Try
+    End Function
+
+    <Fact>
+    Public Sub MainWindowLoadListsShootsAndReadsSettings()
+        Directory.CreateDirectory(Path.Combine(DP.dpSettings_Renamed.sShootDir, "2006-07-14 Heron"))
+        SaveSetting(DP.dpLicense_Renamed.AppName, "Settings", "JPEG_RAW", "1")
+        Try
+            Ui.ShowMain()
+            Assert.Contains("2006-07-14 Heron", Ui.Links(resCode.fMain.cProjects.Groups(0)))
+            Assert.True(DP.dpSettings_Renamed.bJPEGRaw)
+            Assert.True(resCode.fMain.btnViewJPEGRAW.Down)
+            Assert.StartsWith("1 - ", resCode.fMain.btnPriority1.Caption)
+            Assert.Equal(Path.Combine(DP.dpSettings_Renamed.sWorkingDir, "Archives"), Setting("Settings", "image_backup_folder"))
+        Finally
+            SaveSetting(DP.dpLicense_Renamed.AppName, "Settings", "JPEG_RAW", "0")
+            DP.dpSettings_Renamed.bJPEGRaw = False
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ReRunSetupWizardOpensTheWizard()
+        Using boxes As New Dialogs
+            Ui.Click(resCode.fMain.btnRunSetupWizard)
+            Assert.IsType(Of frmSetup)(boxes.Seen.Single())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ExitClosesTheMainWindowAndStopsTheBackgroundWork()
+        Ui.ShowMain()
+        Try
+            Ui.Click(resCode.fMain.btnExit)
+            Assert.False(resCode.fMain.Visible)
+            Assert.True(resCode.bExiting)
+            Assert.True(DP.Exiting)
+        Finally
+            resCode.bExiting = False
+            DP.Exiting = False
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub OptionsApplyOkAndCancel()
+        Dim bRecycle As Boolean = DP.dpSettings_Renamed.bUseRecycleBin
+        Dim iQuality As Integer = DP.dpSettings_Renamed.JPEGQuality
+        Try
+            Using boxes As New Dialogs
+                boxes.OnForm = Sub(f)
+                                   Dim fOptions As frmOptions = CType(f, frmOptions)
+                                   Ui.ShowTab(fOptions.chkUseRecycleBin)
+                                   fOptions.chkUseRecycleBin.Checked = False
+                                   Ui.ShowTab(fOptions.spinJPEGQuality)
+                                   fOptions.spinJPEGQuality.Value = 65
+                                   fOptions.cmdApply.PerformClick()
+                                   Assert.True(fOptions.Visible)
+                                   fOptions.spinJPEGQuality.Value = 55
+                                   fOptions.cmdCancel.PerformClick()
+                               End Sub
+                Ui.Click(resCode.fMain.btnToolsOptions)
+                Assert.Equal("False", Setting("Settings", "use_recycle_bin"))
+                Assert.Equal("65", Setting("Performance", "JPEGQuality"))
+                Assert.Equal(65, DP.dpSettings_Renamed.JPEGQuality)
+                boxes.Seen.Clear()
+                boxes.OnForm = Sub(f)
+                                   Dim fOptions As frmOptions = CType(f, frmOptions)
+                                   Assert.Equal(65D, fOptions.spinJPEGQuality.Value)
+                                   Ui.ShowTab(fOptions.chkLoadCardExpress)
+                                   fOptions.chkLoadCardExpress.Checked = True
+                                   fOptions.cmdOK.PerformClick()
+                               End Sub
+                Ui.Click(resCode.fMain.btnToolsOptions)
+                Assert.Equal("True", Setting("Settings", "load_card_express"))
+                Assert.True(DP.dpSettings_Renamed.bLoadCardExpress)
+                Assert.Empty(boxes.Texts)
+            End Using
+        Finally
+            DP.dpSettings_Renamed.bUseRecycleBin = bRecycle
+            DP.dpSettings_Renamed.JPEGQuality = iQuality
+            DP.dpSettings_Renamed.bLoadCardExpress = False
+            SaveSetting(DP.dpLicense_Renamed.AppName, "Settings", "use_recycle_bin", "True")
+            SaveSetting(DP.dpLicense_Renamed.AppName, "Settings", "load_card_express", "False")
+            SaveSetting(DP.dpLicense_Renamed.AppName, "Performance", "JPEGQuality", CStr(iQuality))
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub OptionsPriorityLabelEditedInTheGridIsSavedAndShownInTheMenu()
+        Ui.ShowMain()
+        Dim sOld As String = CType(DP.DPDB.priorities(2), imageDB.Priority).Label
+        Try
+            Using boxes As New Dialogs
+                boxes.OnForm = Sub(f)
+                                   Dim fOptions As frmOptions = CType(f, frmOptions)
+                                   Ui.ShowTab(fOptions.gridPrioritiesControl)
+                                   Dim grid As DataGridView = fOptions.gridPrioritiesControl
+                                   Dim iLabel As Integer = grid.Columns.Cast(Of DataGridViewColumn)().First(Function(c) TryCast(c.Tag, DevExpress.XtraGrid.Columns.GridColumn)?.FieldName = "Label").Index
+                                   Dim iValue As Integer = grid.Columns.Cast(Of DataGridViewColumn)().First(Function(c) TryCast(c.Tag, DevExpress.XtraGrid.Columns.GridColumn)?.FieldName = "Value").Index
+                                   Dim row As DataGridViewRow = grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) CInt(r.Cells(iValue).Value) = 2)
+                                   row.Cells(iLabel).Value = "Keeper"
+                                   fOptions.cmdOK.PerformClick()
+                               End Sub
+                Ui.Click(resCode.fMain.btnToolsOptions)
+                Assert.Empty(boxes.Texts)
+            End Using
+            Assert.Equal("2 - Keeper", resCode.fMain.btnPriority2.Caption)
+            Assert.Equal("Keeper", CType(Stored(GetType(imageDB.Priority), New BinaryOperator("Value", 2)), imageDB.Priority).Label)
+        Finally
+            Dim p As imageDB.Priority = CType(DP.DPDB.priorities(2), imageDB.Priority)
+            p.Label = sOld
+            p.Save()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub OptionsMeasuresAndTrimsThePreviewCache()
+        Dim sDir As String = Path.Combine(Program.Root, "image_previews", "sized")
+        Directory.CreateDirectory(sDir)
+        Dim sOld As String = Path.Combine(sDir, "old.cmp"), sNew As String = Path.Combine(sDir, "new.cmp")
+        For Each sFile As String In New String() {sOld, sNew}
+            Using fs As New FileStream(sFile, FileMode.Create)
+                fs.SetLength(30000000)
+            End Using
+        Next
+        File.SetLastWriteTime(sOld, Now.AddDays(-2))
+        File.SetLastAccessTime(sOld, Now.AddDays(-2))
+        Try
+            Using boxes As New Dialogs
+                boxes.OnForm = Sub(f)
+                                   Dim fOptions As frmOptions = CType(f, frmOptions)
+                                   Ui.ShowTab(fOptions.btnCalculateCache)
+                                   fOptions.btnCalculateCache.PerformClick()
+                                   Assert.Equal("60 Megabytes.", fOptions.lblCurrentCache.Text)
+                                   fOptions.ctlCacheSize.Value = 50
+                                   fOptions.btnCleanCache.PerformClick()
+                                   fOptions.cmdCancel.PerformClick()
+                               End Sub
+                Ui.Click(resCode.fMain.btnToolsOptions)
+                Assert.Contains("down to:  50 Megabytes", boxes.Texts.Single())
+            End Using
+            Assert.False(File.Exists(sOld))
+            Assert.True(File.Exists(sNew))
+        Finally
+            Directory.Delete(sDir, True)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub OptionsImportsATrackLogAndTagsTheImagesTakenOnIt()
+        Dim img As clImage = Catalogued("gps")
+        Dim sLog As String = Path.Combine(Program.Root, "gps", "track.txt")
+        File.WriteAllLines(sLog, New String() {"Header", "Trackpoint" & vbTab & "N40 26.78 W111 50.10" & vbTab & "2006-07-14 09:00:00 AM",
+                                              "Trackpoint" & vbTab & "N40 27.00 W111 51.00" & vbTab & "2006-07-14 10:00:00 AM"})
+        Using boxes As New Dialogs
+            boxes.Files.Enqueue(sLog)
+            boxes.OnForm = Sub(f)
+                               Dim fOptions As frmOptions = CType(f, frmOptions)
+                               Ui.ShowTab(fOptions.btnImportTrackLog)
+                               fOptions.btnImportTrackLog.PerformClick()
+                               fOptions.btnTagImages.PerformClick()
+                               fOptions.cmdCancel.PerformClick()
+                           End Sub
+            Ui.Click(resCode.fMain.btnToolsOptions)
+            Assert.Equal("Locate GPS Track Log to Import", boxes.Texts.Single())
+        End Using
+        Dim meta As imageDB.ImageMetaData = CType(Stored(GetType(imageDB.ImageMetaData), New BinaryOperator("FullPath", img.Meta.FullPath)), imageDB.ImageMetaData)
+        Assert.Equal(40.4463, meta.GPS.GPSLatitude, 3)
+        Assert.Equal(-111.835, meta.GPS.GPSLongitude, 3)
+    End Sub
+
+    <Fact>
+    Public Sub AboutShowsTheUnlicensedState()
+        Using boxes As New Dialogs
+            Dim sLicensee As String = Nothing
+            boxes.OnForm = Sub(f)
+                               sLicensee = CType(f, frmAbout).lblLicensee.Text
+                               f.Close()
+                           End Sub
+            Ui.Click(resCode.fMain.btnHelpAbout)
+            Assert.Equal("(un-licensed evaluation copy)", sLicensee)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ClearPreviewCacheDropsPreviewsOfGoneImagesOnly()
+        Dim img As clImage = Catalogued("cached")
+        Directory.CreateDirectory(DP.dpSettings_Renamed.sCacheDir)
+        ' A cache file is named after its image's path, as clICache names it.
+        Dim sKept As String = Path.Combine(DP.dpSettings_Renamed.sCacheDir, img.sFullPath.Replace("/", "-+-").Replace(".", "-+++-") & ".cmp")
+        Dim sGone As String = Path.Combine(DP.dpSettings_Renamed.sCacheDir, "-+-gone-+-IMG_0009-+++-jpg.cmp")
+        File.WriteAllText(sKept, "preview")
+        File.WriteAllText(sGone, "preview")
+        Ui.Click(resCode.fMain.btnToolsClearPreviewCache)
+        Assert.True(File.Exists(sKept))
+        Assert.False(File.Exists(sGone))
     End Sub
 End Class
