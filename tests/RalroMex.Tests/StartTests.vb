@@ -10,6 +10,7 @@ Friend Class Dialogs
     Friend ReadOnly Files As New Queue(Of String)
     Friend Answer As DialogResult = DialogResult.Yes
     Friend OnForm As Action(Of Form)
+    Private ReadOnly Filled As New HashSet(Of Form)
     Private WithEvents tmrWatch As New Timer With {.Interval = 50}
     Private Const Flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
 
@@ -33,15 +34,13 @@ Friend Class Dialogs
                     Texts.Add(f.Text & ": " & CStr(Field(f, "msgbox_text")))
                     f.DialogResult = If(CType(Field(f, "msgbox_buttons"), MessageBoxButtons) = MessageBoxButtons.OK, DialogResult.OK, Answer)
                 Case "DialogForm" ' a file dialog: its owner keeps the name box and the Open/Save button
+                    If Not Filled.Add(f) Then Continue For
                     Dim dlg As Object = Field(f, "owner")
                     Texts.Add(f.Text)
-                    If Files.Count = 0 Then
-                        CType(Field(dlg, "cancelButton"), Button).PerformClick()
-                    Else
-                        CType(Field(dlg, "fileNameComboBox"), ComboBox).Text = Files.Dequeue()
-                        CType(Field(dlg, "openSaveButton"), Button).PerformClick()
-                    End If
-                    Continue For ' it may ask again (an overwrite) before it closes
+                    Dim btn As Button = CType(Field(dlg, If(Files.Count = 0, "cancelButton", "openSaveButton")), Button)
+                    If Files.Count > 0 Then CType(Field(dlg, "fileNameComboBox"), ComboBox).Text = Files.Dequeue()
+                    ' After this tick: Save may ask about overwriting first.
+                    f.BeginInvoke(New MethodInvoker(AddressOf btn.PerformClick))
                 Case Else
                     Seen.Add(f)
                     Dim txtInput As TextBox = f.Controls.OfType(Of TextBox)().FirstOrDefault()
