@@ -678,7 +678,7 @@ Partial Public Class frmMain
                 If e.Link.Item.Caption = "" Then pInItemClick = False : Exit Sub
                 ' The dock caption changes only when DisplayFolder reports success, so a failed
                 ' load keeps the previous folder name.
-                If imgCode.pubImages.DisplayFolder(oFolder.sPathName, True) Then cDockProjects.DockCaption = "Folder: " & System.IO.Path.GetFileName(oFolder.sPathName)
+                If imgCode.pubImages.DisplayFolder(oFolder.sPathName, True) Then cDockProjects.DockCaption = "Folder: " & System.IO.Path.GetFileName(oFolder.sPathName.TrimEnd(System.IO.Path.DirectorySeparatorChar))
             Catch ex As System.Exception
             End Try
 

@@ -7,7 +7,7 @@ Public Class CatalogWindowTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Program.EndMain()
+        Ui.CloseMain()
     End Sub
 
     ''' <summary>The text of the pages in a report preview.</summary>
@@ -57,7 +57,7 @@ Public Class CatalogWindowTests
         DP.DPDB.dbSession.Delete(events)
         Using boxes As New Dialogs
             Ui.Click(resCode.fMain.btnReportEvents)
-            Assert.Contains("No image events to report on.", boxes.Texts.Single())
+            Assert.Equal("RalroMex: No image events to report on.", boxes.Texts.Single())
             Assert.Empty(boxes.Seen)
         End Using
     End Sub
@@ -178,5 +178,177 @@ Public Class CatalogWindowTests
             Ui.Click(resCode.fMain.btnImportKeywords)
             Assert.Contains("does not exist", boxes.Texts.Last())
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub ProjectsLinkShowsTheShootFolder()
+        Dim sShoot As String = Path.Combine(DP.dpSettings_Renamed.sShootDir, "2006-07-15 Egrets")
+        Directory.CreateDirectory(sShoot)
+        Program.CopyData("IMG_0001.jpg", Path.Combine("shoots", "2006-07-15 Egrets"))
+        Ui.ShowMain()
+        Using boxes As New Dialogs
+            Ui.ClickLink(resCode.fMain.cProjects, "2006-07-15 Egrets", MouseButtons.Left)
+            Assert.Empty(boxes.Texts)
+        End Using
+        Assert.Equal("Folder: 2006-07-15 Egrets", resCode.fMain.cDockProjects.DockCaption)
+        Dim shown As New SortedList
+        imgCode.pubImages.GetAll(shown, False)
+        Assert.Equal("IMG_0001.jpg", Path.GetFileName(shown.Values.Cast(Of clImage)().Single().sFullPath))
+    End Sub
+
+    <Fact>
+    Public Sub ProjectsDeleteMovesTheShootToTheTrashAndDropsItsLink()
+        Environment.SetEnvironmentVariable("XDG_DATA_HOME", Path.Combine(Program.Root, "xdg"))
+        Dim sShoot As String = Path.Combine(DP.dpSettings_Renamed.sShootDir, "2006-07-16 Rejects")
+        Directory.CreateDirectory(sShoot)
+        File.WriteAllText(Path.Combine(sShoot, "blurred.jpg"), "blurred")
+        Ui.ShowMain()
+        Dim menu As ContextMenu = resCode.fMain.contextProjectMenu
+        ' The user picks Delete on the menu the right click brings up.
+        Dim pick As EventHandler = Sub(sender, e) resCode.fMain.BeginInvoke(New MethodInvoker(Sub()
+                                                                                                  Dim tracker As Object = GetType(Menu).GetField("tracker", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(menu)
+                                                                                                  tracker.GetType().GetMethod("Deactivate", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance, Nothing, Type.EmptyTypes, Nothing).Invoke(tracker, Nothing)
+                                                                                                  resCode.fMain.cmnuProjectDelete.PerformClick()
+                                                                                              End Sub))
+        AddHandler menu.Popup, pick
+        Try
+            Using boxes As New Dialogs
+                Ui.ClickLink(resCode.fMain.cProjects, "2006-07-16 Rejects", MouseButtons.Right)
+                Application.DoEvents()
+                Assert.Empty(boxes.Texts)
+            End Using
+        Finally
+            RemoveHandler menu.Popup, pick
+        End Try
+        Assert.False(Directory.Exists(sShoot))
+        Assert.True(File.Exists(Path.Combine(Program.Root, "xdg", "Trash", "files", "2006-07-16 Rejects", "blurred.jpg")))
+        Assert.DoesNotContain("2006-07-16 Rejects", Ui.Links(resCode.fMain.cProjects.Groups(0)))
+    End Sub
+
+    <Fact>
+    Public Sub OldBackupsAreOfferedForDeletionAtLoad()
+        Dim sArchives As String = Path.Combine(Program.Root, "Archives")
+        Dim sOld As String = Path.Combine(sArchives, "card-2006-05-01"), sNew As String = Path.Combine(sArchives, "card-today")
+        Directory.CreateDirectory(sOld)
+        Directory.CreateDirectory(sNew)
+        Directory.SetLastWriteTime(sOld, Now.AddDays(-60))
+        SaveSetting(DP.dpLicense_Renamed.AppName, "Settings", "image_backup_folder", sArchives)
+        SaveSetting(DP.dpLicense_Renamed.AppName, "Settings", "BackupDays", "30")
+        Using boxes As New Dialogs
+            Ui.ShowMain(boxes)
+            Assert.Contains("delete backup folder: card-2006-05-01", boxes.Texts.Single())
+        End Using
+        Assert.False(Directory.Exists(sOld))
+        Assert.Equal(New String() {"card-today"}, Ui.Links(resCode.fMain.cProjects.Groups(2)))
+    End Sub
+
+    <Fact>
+    Public Sub OfflineMediaAndTravelAskForTheProEdition()
+        Using boxes As New Dialogs
+            Ui.Click(resCode.fMain.btnCatalogOfflineMediaforArchiving)
+            Ui.Click(resCode.fMain.btnToolsTravelReturn)
+            Assert.Equal(2, boxes.Texts.Count)
+            Assert.Contains("Offline Media Cataloging requires the Pro Edition", boxes.Texts(0))
+            Assert.Contains("Travel & Return functionality requires the Pro Edition", boxes.Texts(1))
+            Assert.Empty(boxes.Seen)
+        End Using
+    End Sub
+
+    ''' <summary>Travel &amp; Return as its menu item opens it after the Pro check, with the server and notebook folders typed in.</summary>
+    Private Shared Sub Travel(ByVal boxes As Dialogs, ByVal sServer As String, ByVal sNotebook As String, ByVal btn As Func(Of frmTravel, Button))
+        boxes.Seen.Clear()
+        boxes.OnForm = Sub(f)
+                           Dim fTravel As frmTravel = CType(f, frmTravel)
+                           fTravel.txtServerFolder.Text = sServer
+                           fTravel.txtNotebookFolder.Text = sNotebook
+                           fTravel.chkCopyReturn.Checked = True
+                           btn(fTravel).PerformClick()
+                           fTravel.btnClose.PerformClick()
+                       End Sub
+        frmTravel.DefInstance.init()
+        frmTravel.DefInstance.ShowDialog(resCode.fMain)
+    End Sub
+
+    <Fact>
+    Public Sub TravelClonesTheServerFoldersAndReturnCopiesTheImagesBack()
+        Dim sServer As String = Path.Combine(Program.Root, "server"), sNotebook As String = Path.Combine(Program.Root, "notebook")
+        Directory.CreateDirectory(Path.Combine(sServer, "Birds", "Herons"))
+        File.WriteAllText(Path.Combine(sServer, "Birds", "Herons", "old.jpg"), "filed before")
+        Directory.CreateDirectory(sNotebook)
+        Using boxes As New Dialogs
+            boxes.Answers.Enqueue(DialogResult.Yes) ' copy the folders
+            boxes.Answers.Enqueue(DialogResult.No) ' keep the File Cabinet where it is
+            Travel(boxes, sServer, sNotebook, Function(f) f.btnClone)
+            Assert.True(Directory.Exists(Path.Combine(sNotebook, "Birds", "Herons")))
+            Assert.False(File.Exists(Path.Combine(sNotebook, "Birds", "Herons", "old.jpg")))
+            Program.CopyData("IMG_0001.jpg", Path.Combine("notebook", "Birds", "Herons"), "IMG_0100.jpg")
+            boxes.Answers.Enqueue(DialogResult.Yes) ' copy the images
+            boxes.Answers.Enqueue(DialogResult.No)
+            Travel(boxes, sServer, sNotebook, Function(f) f.btnSync)
+            Assert.Contains("About to Copy 1 files", boxes.Texts(2))
+        End Using
+        Assert.True(File.Exists(Path.Combine(sServer, "Birds", "Herons", "IMG_0100.jpg")))
+    End Sub
+
+    <Fact>
+    Public Sub TravelToAMissingFolderSaysSoAndCopiesNothing()
+        Dim sServer As String = Path.Combine(Program.Root, "server-only")
+        Directory.CreateDirectory(Path.Combine(sServer, "Mammals"))
+        Using boxes As New Dialogs
+            Travel(boxes, sServer, Path.Combine(Program.Root, "no-notebook"), Function(f) f.btnClone)
+            Assert.Contains(boxes.Texts, Function(t) t.Contains("no-notebook does not exist"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub WindowLayoutSavedAndLoadedBringsBackAHiddenWindow()
+        Ui.ShowMain()
+        Dim sLayout As String = Path.Combine(Program.Root, "layouts", "mine.layout3")
+        Using boxes As New Dialogs
+            boxes.Files.Enqueue(sLayout)
+            Ui.Click(resCode.fMain.btnWindowSave)
+            Assert.True(File.Exists(sLayout))
+            Ui.ClickMenu("Window", "Show / Hide Windows", "Projects")
+            Assert.False(resCode.fMain.cDockProjects.DockWindowVisible)
+            boxes.Files.Enqueue(sLayout)
+            Ui.Click(resCode.fMain.btnWindowLoad)
+            Assert.Equal(New String() {"Save Layout", "Restore Layout"}, boxes.Texts.ToArray())
+        End Using
+        Assert.True(resCode.fMain.cDockProjects.DockWindowVisible)
+    End Sub
+
+    <Fact>
+    Public Sub WindowUserDefaultIsSavedAndResetToAsIsTheSoftwareDefault()
+        Ui.ShowMain()
+        Dim sUser As String = Path.Combine(Program.Root, "layouts", DP.dpUserLayoutName())
+        Try
+            Using boxes As New Dialogs
+                Ui.ClickMenu("Window", "Show / Hide Windows", "Projects")
+                Ui.Click(resCode.fMain.btnWindowSaveAsDefault)
+                Assert.Equal("RalroMex: Saved layout as user default in: " & sUser, boxes.Texts.Single())
+                Assert.Equal(CStr(resCode.fMain.Width), GetSetting(DP.dpLicense_Renamed.AppName, "Settings", "DP2-MainWidth", ""))
+                Ui.Click(resCode.fMain.btnWindowReset)
+                Assert.True(resCode.fMain.cDockProjects.DockWindowVisible)
+                Ui.Click(resCode.fMain.btnWindowResetUser)
+                Assert.False(resCode.fMain.cDockProjects.DockWindowVisible)
+            End Using
+        Finally
+            File.Delete(sUser)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub WindowResetWithoutTheLayoutsFolderSaysSo()
+        Ui.ShowMain()
+        Dim sLayouts As String = Path.Combine(Program.Root, "layouts")
+        Directory.Move(sLayouts, sLayouts & "-away")
+        Try
+            Using boxes As New Dialogs
+                Ui.Click(resCode.fMain.btnWindowReset)
+                Assert.Contains("Can not find the default layout folder", boxes.Texts.Single())
+            End Using
+        Finally
+            Directory.Move(sLayouts & "-away", sLayouts)
+        End Try
     End Sub
 End Class

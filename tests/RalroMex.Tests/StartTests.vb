@@ -9,6 +9,8 @@ Friend Class Dialogs
     Friend ReadOnly Seen As New List(Of Form)
     Friend ReadOnly Files As New Queue(Of String)
     Friend Answer As DialogResult = DialogResult.Yes
+    ''' <summary>Answers for the next message boxes, in turn, before Answer.</summary>
+    Friend ReadOnly Answers As New Queue(Of DialogResult)
     Friend OnForm As Action(Of Form)
     Private ReadOnly Filled As New HashSet(Of Form)
     Private WithEvents tmrWatch As New Timer With {.Interval = 50}
@@ -32,7 +34,7 @@ Friend Class Dialogs
             Select Case f.GetType().Name
                 Case "MessageBoxForm"
                     Texts.Add(f.Text & ": " & CStr(Field(f, "msgbox_text")))
-                    f.DialogResult = If(CType(Field(f, "msgbox_buttons"), MessageBoxButtons) = MessageBoxButtons.OK, DialogResult.OK, Answer)
+                    f.DialogResult = If(CType(Field(f, "msgbox_buttons"), MessageBoxButtons) = MessageBoxButtons.OK, DialogResult.OK, If(Answers.Count > 0, Answers.Dequeue(), Answer))
                 Case "DialogForm" ' a file dialog: its owner keeps the name box and the Open/Save button
                     If Not Filled.Add(f) Then Continue For
                     Dim dlg As Object = Field(f, "owner")
@@ -102,6 +104,16 @@ Friend Module Ui
         Return group.ItemLinks.Cast(Of DevExpress.XtraNavBar.NavBarItemLink)().Select(Function(l) l.Caption).ToArray()
     End Function
 
+    ''' <summary>Closes the main window as the program does on leaving (its background work stops), then ends it.</summary>
+    Friend Sub CloseMain()
+        If resCode.fMain.Visible Then
+            resCode.fMain.Close()
+            resCode.bExiting = False
+            DP.Exiting = False
+        End If
+        Program.EndMain()
+    End Sub
+
     ''' <summary>Brings up the tab page that holds a control, as a user does before using it.</summary>
     Friend Sub ShowTab(ByVal ctl As Control)
         Do Until TypeOf ctl Is TabPage
@@ -110,8 +122,31 @@ Friend Module Ui
         CType(ctl.Parent, TabControl).SelectedTab = CType(ctl, TabPage)
     End Sub
 
+    ''' <summary>Clicks a command of the main window's menu bar by its captions, opening each menu on the way.</summary>
+    Friend Sub ClickMenu(ByVal ParamArray sPath() As String)
+        Dim strips As New List(Of Control) From {resCode.fMain}
+        For i As Integer = 0 To Integer.MaxValue
+            If i >= strips.Count OrElse TypeOf strips(i) Is MenuStrip Then Exit For
+            strips.AddRange(strips(i).Controls.Cast(Of Control)())
+        Next
+        Dim items As ToolStripItemCollection = strips.OfType(Of MenuStrip)().First().Items
+        Dim opened As New List(Of ToolStripDropDownItem)
+        For Each sCaption As String In sPath
+            Dim item As ToolStripItem = items.Cast(Of ToolStripItem)().First(Function(i) i.Text = sCaption)
+            Dim menu As ToolStripDropDownItem = TryCast(item, ToolStripDropDownItem)
+            If menu IsNot Nothing AndAlso menu.HasDropDownItems Then
+                menu.ShowDropDown()
+                opened.Insert(0, menu)
+                items = menu.DropDownItems
+            Else
+                item.PerformClick()
+            End If
+        Next
+        opened.ForEach(Sub(m) m.HideDropDown())
+    End Sub
+
     ''' <summary>The main window shown (its Load runs) on the layouts the program ships, with its pending events handled.</summary>
-    Friend Sub ShowMain()
+    Friend Sub ShowMain(Optional ByVal boxes As Dialogs = Nothing)
         Program.StartMain()
         Dim sLayouts As String = Path.Combine(Program.Root, "layouts")
         If Not Directory.Exists(sLayouts) Then
@@ -121,10 +156,18 @@ Friend Module Ui
             Next
         End If
         SaveSetting(DP.dpLicense_Renamed.AppName, "Settings", "disable_update_check", "True")
-        Using boxes As New Dialogs
+        ' What Main does between creating the window and running it.
+        imgCode.imgInit()
+        dpImaging.Init()
+        If boxes IsNot Nothing Then
             resCode.fMain.Show()
             Application.DoEvents()
-            Assert.Empty(boxes.Texts)
+            Return
+        End If
+        Using ownBoxes As New Dialogs
+            resCode.fMain.Show()
+            Application.DoEvents()
+            Assert.Empty(ownBoxes.Texts)
         End Using
     End Sub
 End Module
@@ -138,7 +181,7 @@ Public Class StartTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Program.EndMain()
+        Ui.CloseMain()
     End Sub
 
     Private Shared Function Setting(ByVal sSection As String, ByVal sKey As String) As String
@@ -147,6 +190,7 @@ Public Class StartTests
 
     <Fact>
     Public Sub EnteredLicenceRefusedKeepsTheDialogAndStoresNothing()
+        Dim licence As DP.dpLicense = DP.dpLicense_Renamed
         Using boxes As New Dialogs
             boxes.OnForm = Sub(f)
                                Dim fLicense As frmLicense = CType(f, frmLicense)
@@ -159,6 +203,7 @@ Public Class StartTests
             frmLicense.DefInstance.ShowDialog()
             Assert.Contains("not valid", boxes.Texts.Single())
         End Using
+        DP.dpLicense_Renamed = licence
         Assert.Equal("", Setting("Options", "user_info_name"))
         Assert.NotEqual("DP3-TST-11111111-11", Setting("Options", "zoom_string_2"))
     End Sub
