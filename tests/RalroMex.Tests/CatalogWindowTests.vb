@@ -161,13 +161,13 @@ Public Class CatalogWindowTests
     <Fact>
     Public Sub ImportKeywordFileAddsKeywordsUnderTheirGroups()
         Dim sFile As String = Path.Combine(Program.Root, "keywords.txt")
-        File.WriteAllLines(sFile, New String() {"Waders", "Waders" & vbTab & "Heron", vbTab & "Egret"})
+        File.WriteAllLines(sFile, New String() {"Waders", vbTab & "Egret", "Birds" & vbTab & "Heron"})
         Using boxes As New Dialogs
             boxes.Files.Enqueue(sFile)
             Ui.Click(resCode.fMain.btnImportKeywords)
             Assert.Equal("RalroMex3 Keyword Import", boxes.Texts.Single())
         End Using
-        Assert.Equal("Waders", CType(StartTests.Stored(GetType(imageDB.Keyword), New BinaryOperator("KeywordName", "Heron")), imageDB.Keyword).KeywordGroup)
+        Assert.Equal("Birds", CType(StartTests.Stored(GetType(imageDB.Keyword), New BinaryOperator("KeywordName", "Heron")), imageDB.Keyword).KeywordGroup)
         Assert.Equal("Waders", CType(StartTests.Stored(GetType(imageDB.Keyword), New BinaryOperator("KeywordName", "Egret")), imageDB.Keyword).KeywordGroup)
     End Sub
 

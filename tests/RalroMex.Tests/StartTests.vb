@@ -12,7 +12,7 @@ Friend Class Dialogs
     ''' <summary>Answers for the next message boxes, in turn, before Answer.</summary>
     Friend ReadOnly Answers As New Queue(Of DialogResult)
     Friend OnForm As Action(Of Form)
-    Private ReadOnly Filled As New HashSet(Of Form)
+    Private ReadOnly Filled As New Dictionary(Of Form, Integer)
     Private WithEvents tmrWatch As New Timer With {.Interval = 50}
     Private Const Flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
 
@@ -36,8 +36,14 @@ Friend Class Dialogs
                     Texts.Add(f.Text & ": " & CStr(Field(f, "msgbox_text")))
                     f.DialogResult = If(CType(Field(f, "msgbox_buttons"), MessageBoxButtons) = MessageBoxButtons.OK, DialogResult.OK, If(Answers.Count > 0, Answers.Dequeue(), Answer))
                 Case "DialogForm" ' a file dialog: its owner keeps the name box and the Open/Save button
-                    If Not Filled.Add(f) Then Continue For
                     Dim dlg As Object = Field(f, "owner")
+                    If Filled.ContainsKey(f) Then
+                        Filled(f) += 1
+                        ' Still open a second after: the name was refused (a missing file); give up.
+                        If Filled(f) = 20 Then Texts.Add("(refused) " & f.Text) : CType(Field(dlg, "cancelButton"), Button).PerformClick()
+                        Continue For
+                    End If
+                    Filled.Add(f, 0)
                     Texts.Add(f.Text)
                     Dim btn As Button = CType(Field(dlg, If(Files.Count = 0, "cancelButton", "openSaveButton")), Button)
                     If Files.Count > 0 Then CType(Field(dlg, "fileNameComboBox"), ComboBox).Text = Files.Dequeue()
@@ -244,6 +250,7 @@ Public Class StartTests
     Public Sub MainWindowLoadListsShootsAndReadsSettings()
         Directory.CreateDirectory(Path.Combine(DP.dpSettings_Renamed.sShootDir, "2006-07-14 Heron"))
         SaveSetting(DP.dpLicense_Renamed.AppName, "Settings", "JPEG_RAW", "1")
+        SaveSetting(DP.dpLicense_Renamed.AppName, "Settings", "image_backup_folder", "")
         Try
             Ui.ShowMain()
             Assert.Contains("2006-07-14 Heron", Ui.Links(resCode.fMain.cProjects.Groups(0)))
@@ -432,5 +439,36 @@ Public Class StartTests
         Ui.Click(resCode.fMain.btnToolsClearPreviewCache)
         Assert.True(File.Exists(sKept))
         Assert.False(File.Exists(sGone))
+    End Sub
+
+    <Fact>
+    Public Sub OptionsDeclinedCacheCleanAndCancelledTrackLogChangeNothing()
+        Dim sDir As String = Path.Combine(Program.Root, "image_previews", "declined")
+        Directory.CreateDirectory(sDir)
+        Dim sPreview As String = Path.Combine(sDir, "big.cmp")
+        Using fs As New FileStream(sPreview, FileMode.Create)
+            fs.SetLength(60000000)
+        End Using
+        Dim iRanges As Integer = New XPCollection(DP.DPDB.dbSession, GetType(imageDB.TrackRange), Nothing).Count
+        Try
+            Using boxes As New Dialogs
+                boxes.Answer = DialogResult.No
+                boxes.OnForm = Sub(f)
+                                   Dim fOptions As frmOptions = CType(f, frmOptions)
+                                   Ui.ShowTab(fOptions.btnCleanCache)
+                                   fOptions.ctlCacheSize.Value = 50
+                                   fOptions.btnCleanCache.PerformClick()
+                                   Ui.ShowTab(fOptions.btnImportTrackLog)
+                                   fOptions.btnImportTrackLog.PerformClick() ' no file given: the dialog is cancelled
+                                   fOptions.cmdCancel.PerformClick()
+                               End Sub
+                Ui.Click(resCode.fMain.btnToolsOptions)
+                Assert.Equal(2, boxes.Texts.Count)
+            End Using
+            Assert.True(File.Exists(sPreview))
+            Assert.Equal(iRanges, New XPCollection(DP.DPDB.dbSession, GetType(imageDB.TrackRange), Nothing).Count)
+        Finally
+            Directory.Delete(sDir, True)
+        End Try
     End Sub
 End Class
