@@ -198,6 +198,8 @@ Public Class CatalogWindowTests
 
     <Fact>
     Public Sub ProjectsDeleteMovesTheShootToTheTrashAndDropsItsLink()
+        ' The trash of the shell32 stand-in, under the working folder for this test.
+        Dim sDataHome As String = Environment.GetEnvironmentVariable("XDG_DATA_HOME")
         Environment.SetEnvironmentVariable("XDG_DATA_HOME", Path.Combine(Program.Root, "xdg"))
         Dim sShoot As String = Path.Combine(DP.dpSettings_Renamed.sShootDir, "2006-07-16 Rejects")
         Directory.CreateDirectory(sShoot)
@@ -219,6 +221,7 @@ Public Class CatalogWindowTests
             End Using
         Finally
             RemoveHandler menu.Popup, pick
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", sDataHome)
         End Try
         Assert.False(Directory.Exists(sShoot))
         Assert.True(File.Exists(Path.Combine(Program.Root, "xdg", "Trash", "files", "2006-07-16 Rejects", "blurred.jpg")))

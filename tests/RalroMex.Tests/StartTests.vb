@@ -203,7 +203,7 @@ Public Class StartTests
                                fLicense.txtUserName.Text = "Pat Heron"
                                fLicense._txtSN_0.Text = " dp3-tst-11111111-11 "
                                fLicense.btnOkay.PerformClick()
-                               Assert.False(fLicense.IsDisposed)
+                               Assert.True(fLicense.Visible)
                                fLicense.btnCancel.PerformClick()
                            End Sub
             frmLicense.DefInstance.ShowDialog()
