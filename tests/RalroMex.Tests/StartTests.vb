@@ -431,7 +431,7 @@ Public Class StartTests
     Public Sub ClearPreviewCacheDropsPreviewsOfGoneImagesOnly()
         Dim img As clImage = Catalogued("cached")
         Directory.CreateDirectory(DP.dpSettings_Renamed.sCacheDir)
-        ' A cache file is named after its image's path, as clICache names it.
+        ' A cache file is named after its image's path, each separator as -+- and each dot as -+++-.
         Dim sKept As String = Path.Combine(DP.dpSettings_Renamed.sCacheDir, img.sFullPath.Replace("/", "-+-").Replace(".", "-+++-") & ".cmp")
         Dim sGone As String = Path.Combine(DP.dpSettings_Renamed.sCacheDir, "-+-gone-+-IMG_0009-+++-jpg.cmp")
         File.WriteAllText(sKept, "preview")
