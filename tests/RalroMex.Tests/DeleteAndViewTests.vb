@@ -98,9 +98,9 @@ Public Class DeleteAndViewTests
         WaitCataloged(sDir)
         Assert.True(Cataloged(sA))
         SelectCell("a.jpg")
-        dialogs.Answer = "Yes"
+        dialogs.Answer = DialogResult.Yes
         Click(resCode.fMain.btnDelete)
-        Assert.Contains(dialogs.Texts, Function(t) t.StartsWith("Do you want to move  1 images to the Recycle Bin?  They are: a.jpg"))
+        Assert.Contains(dialogs.Texts, Function(t) t.Contains("Do you want to move  1 images to the Recycle Bin?  They are: a.jpg"))
         Assert.False(File.Exists(sA))
         Assert.True(File.Exists(Path.Combine(sTrash, "a.jpg")))
         Assert.False(Cataloged(sA))
@@ -114,14 +114,14 @@ Public Class DeleteAndViewTests
         WaitCataloged(sDir)
         Assert.True(Cataloged(sFile))
         SelectCell("perm.jpg")
-        dialogs.Answer = "Yes"
+        dialogs.Answer = DialogResult.Yes
         HoldCtrl(True)
         Try
             Click(resCode.fMain.btnDelete)
         Finally
             HoldCtrl(False)
         End Try
-        Assert.Contains(dialogs.Texts, Function(t) t.StartsWith("Do you wish to delete  1 images? They are: perm.jpg"))
+        Assert.Contains(dialogs.Texts, Function(t) t.Contains("Do you wish to delete  1 images? They are: perm.jpg"))
         Assert.False(File.Exists(sFile))
         Assert.False(File.Exists(Path.Combine(sTrash, "perm.jpg")))
         Assert.False(Cataloged(sFile))
@@ -131,9 +131,9 @@ Public Class DeleteAndViewTests
     <Fact>
     Public Sub DeleteWithNothingSelectedSaysSoAndDeletesNothing()
         Dim sDir As String = Shown("a.jpg")
-        dialogs.Answer = "Yes"
+        dialogs.Answer = DialogResult.Yes
         Click(resCode.fMain.btnDelete)
-        Assert.Contains("No images selected, so none to delete", dialogs.Texts)
+        Assert.Contains(dialogs.Texts, Function(t) t.EndsWith("No images selected, so none to delete"))
         Assert.True(File.Exists(Path.Combine(sDir, "a.jpg")))
         Assert.Equal(New String() {"a.jpg"}, Cells())
     End Sub
@@ -256,39 +256,5 @@ Public Class DeleteAndViewTests
         Dim scroll As VScrollBar = resCode.fMain.ImgList.Controls.OfType(Of VScrollBar)().Single()
         resCode.fMain.btnGoto.EditValue = "heron"
         Assert.Equal(0, scroll.Value)
-    End Sub
-End Class
-
-''' <summary>
-''' Answers the modal windows a job opens, as the user would: a message box with the button named
-''' Answer (its text kept), any other dialog with OnForm.
-''' </summary>
-Friend Class Dialogs
-    Implements IDisposable
-    Friend ReadOnly Texts As New List(Of String)
-    Friend Answer As String = ""
-    Friend OnForm As Action(Of Form)
-    Private WithEvents tmrWatch As New Timer With {.Interval = 100}
-
-    Public Sub New()
-        tmrWatch.Start()
-    End Sub
-
-    Private Sub tmrWatch_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles tmrWatch.Tick
-        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
-            If Not f.Modal OrElse Not f.Visible Then Continue For
-            If f.GetType().Name = "MessageBoxForm" Then
-                Dim fiText As Reflection.FieldInfo = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                Texts.Add(CStr(fiText.GetValue(f)))
-                Dim button As Button = f.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = Answer)
-                If button Is Nothing Then f.Close() Else button.PerformClick()
-            ElseIf OnForm IsNot Nothing Then
-                OnForm(f)
-            End If
-        Next
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        tmrWatch.Dispose()
     End Sub
 End Class
