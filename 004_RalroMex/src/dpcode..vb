@@ -1306,7 +1306,20 @@ done:
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
     End Sub
 
+    ' Held open and locked while this instance runs.
+    Private fsInstanceLock As FileStream
+
+    ' Under Mono every program's process is named "mono", so an instance is known by the lock it
+    ' holds on RalroMex.lock in the program's folder. The lock goes with the process that holds it.
     Public Function dpPrevInstance() As Boolean
+        fsInstanceLock = New FileStream(Path.Combine(Application.StartupPath, "RalroMex.lock"), FileMode.OpenOrCreate, FileAccess.ReadWrite, FileShare.ReadWrite)
+        Try
+            fsInstanceLock.Lock(0, 1)
+        Catch ex As IOException
+            fsInstanceLock.Close()
+            Return True
+        End Try
+        Return False
     End Function
 
     ''' <summary>
