@@ -324,7 +324,8 @@ Partial Public Class frmMain
      btnLexarMedia.ItemClick, _
      btnNikonUSATechSupportSite.ItemClick, _
      btnZalbeZaLLC.ItemClick, _
-     btnTorsaBex.ItemClick
+     btnTorsaBex.ItemClick, _
+     btnProShootersLLC.ItemClick
         ' The tag is converted to a Char array and then to a String before it is passed as the
         ' URL.
         webBrowseURL(New String(CType(e.Item.Tag, Char())))
