@@ -457,6 +457,20 @@ Partial Public Class frmMain
         End Try
     End Sub
 
+    ' The keys no bar shortcut takes: Page Up and Page Down show the previous and next light-table
+    ' page, as the Previous and Next buttons do.
+    Private Sub frmMain_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+        Select Case e.KeyCode
+            Case Keys.PageUp
+                btnBarPrevious_ItemClick(sender, Nothing)
+            Case Keys.PageDown
+                btnBarNext_ItemClick(sender, Nothing)
+            Case Else
+                Exit Sub
+        End Select
+        e.Handled = True
+    End Sub
+
     Private Sub btnWindowResetUser_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnWindowResetUser.ItemClick
         doWindowReset("User")
     End Sub
