@@ -205,12 +205,18 @@ Partial Public Class ctlIPTCEditor
     ElseIf KeyAscii = System.Windows.Forms.Keys.Escape Then
       KeyAscii = 0
       UneditControl(ctlEdited, txtEdit)
-    ElseIf KeyAscii = System.Windows.Forms.Keys.Tab Or KeyAscii = System.Windows.Forms.Keys.Right Then
-      MsgBox("Right arrow or tab pressed!")
-
     End If
 
     If KeyAscii = 0 Then eventArgs.Handled = True
+  End Sub
+
+  ' The arrow keys raise no KeyPress. Right at the end of the text moves on to the next field as
+  ' Tab does.
+  Private Sub txtEdit_KeyDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles txtEdit.KeyDown
+    If eventArgs.KeyCode = System.Windows.Forms.Keys.Right AndAlso txtEdit.SelectionStart = txtEdit.TextLength Then
+      txtEdit_KeyPress(eventSender, New System.Windows.Forms.KeyPressEventArgs(ChrW(System.Windows.Forms.Keys.Tab)))
+      eventArgs.Handled = True
+    End If
   End Sub
 
   Private Sub txtIPTCCaption_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtIPTCCaption.TextChanged
