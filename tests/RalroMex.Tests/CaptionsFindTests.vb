@@ -1,0 +1,154 @@
+''' <summary>Captions, keywords, find and events, from the main window's menus and the dialogs they open.</summary>
+Public Class CaptionsFindTests
+    Implements IDisposable
+
+    Public Sub New()
+        Program.StartMain()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Program.EndMain()
+    End Sub
+
+    ''' <summary>Raises a bar item's click as the menu or tool bar does.</summary>
+    Private Shared Sub Click(ByVal item As DevExpress.XtraBars.BarItem)
+        GetType(DevExpress.XtraBars.BarItem).GetMethod("OnViewClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(item, Nothing)
+    End Sub
+
+    ''' <summary>Runs act on the dialog of type T once the program shows it (while its ShowDialog waits).</summary>
+    Private Shared Function OnDialog(Of T As Form)(ByVal act As Action(Of T)) As Timer
+        Dim tmr As New Timer With {.Interval = 100}
+        AddHandler tmr.Tick, Sub()
+                                 Dim f As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
+                                 If f Is Nothing Then Return
+                                 tmr.Stop()
+                                 act(f)
+                             End Sub
+        tmr.Start()
+        Return tmr
+    End Function
+
+    ''' <summary>The main window showing a folder of copies of the test image.</summary>
+    Private Shared Function ShowFolder(ByVal sFolder As String, ByVal iCount As Integer) As String
+        Dim sDir As String = Path.GetDirectoryName(Program.CopyData("IMG_0001.jpg", sFolder))
+        For i As Integer = 2 To iCount
+            Program.CopyData("IMG_0001.jpg", sFolder, "IMG_" & i.ToString("0000") & ".jpg")
+        Next
+        KeysAndInstanceTests.ShowMain()
+        Assert.True(imgCode.pubImages.DisplayFolder(sDir, False))
+        Application.DoEvents()
+        Return sDir
+    End Function
+
+    ''' <summary>The IPTC editor a dialog holds.</summary>
+    Private Shared Function Editor(ByVal c As Control) As ctlIPTCEditor
+        If TypeOf c Is ctlIPTCEditor Then Return CType(c, ctlIPTCEditor)
+        For Each child As Control In c.Controls
+            Dim found As ctlIPTCEditor = Editor(child)
+            If found IsNot Nothing Then Return found
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>The image as the catalog holds it.</summary>
+    Private Shared Function Cataloged(ByVal sFile As String) As clImage
+        Dim img As New clImage
+        img.Init(sFile, True)
+        Assert.True(img.IsCataloged)
+        Return img
+    End Function
+
+    Private Shared Function FromFile(ByVal sFile As String) As clImage
+        Dim img As New clImage
+        img.Init(sFile, True)
+        Assert.Equal(0, img.MetaLoad(DP.DPDB.dbSession, True, False, False, True))
+        Return img
+    End Function
+
+    <Fact>
+    Public Sub ImagePropertiesApplyWritesTheCaptionIntoFileAndCatalog()
+        Dim sDir As String = ShowFolder("props", 2)
+        resCode.fMain.ImgList.SelectCell(1, 1)
+        Using boxes As New MessageBoxes
+            Using OnDialog(Of frmImageProperties)(Sub(f)
+                                                       Editor(f).txtIPTCCaption.Text = "Heron in flight"
+                                                       f.btnApply.PerformClick()
+                                                       f.OKButton.PerformClick()
+                                                   End Sub)
+                Click(resCode.fMain.btnImagePropertiesIPTC)
+            End Using
+            boxes.AssertNone()
+        End Using
+        Assert.Equal("Heron in flight", FromFile(Path.Combine(sDir, "IMG_0002.jpg")).Meta.IPTC.Caption)
+        Assert.Equal("Heron in flight", Cataloged(Path.Combine(sDir, "IMG_0002.jpg")).Meta.IPTC.Caption)
+        Assert.Equal("Heron at dawn", FromFile(Path.Combine(sDir, "IMG_0001.jpg")).Meta.IPTC.Caption)
+    End Sub
+
+    <Fact>
+    Public Sub IPTCEditorAddsATypedTermToItsPickListFile()
+        ShowFolder("lists", 1)
+        resCode.fMain.ImgList.SelectCell(0, 1)
+        Using boxes As New MessageBoxes
+            Using OnDialog(Of frmImageProperties)(Sub(f)
+                                                       Dim city As ComboBox = Editor(f).lblIPTCCity
+                                                       city.Text = "Sandpoint"
+                                                       city.SelectedIndex = city.Items.IndexOf(DP.DP_ADD_TO_LIST)
+                                                       f.btnApply.PerformClick()
+                                                       f.OKButton.PerformClick()
+                                                   End Sub)
+                Click(resCode.fMain.btnImagePropertiesIPTC)
+            End Using
+            boxes.AssertNone()
+        End Using
+        Assert.Contains("Sandpoint", File.ReadAllLines(Path.Combine(Program.Root, "lists", "IPTCCity.txt")))
+    End Sub
+
+    <Fact>
+    Public Sub LogEventRecordsASaleForEachSelectedImage()
+        Dim sDir As String = ShowFolder("events", 3)
+        resCode.fMain.ImgList.SelectCell(0, 1)
+        resCode.fMain.ImgList.SelectCell(2, 1)
+        Using boxes As New MessageBoxes
+            Using OnDialog(Of frmEvent)(Sub(f)
+                                            f.cmbEventType.Text = "Sale"
+                                            f.txtEventName.Text = "Print sale"
+                                            f.txtValue.Text = "120"
+                                            f.btnCreate.PerformClick()
+                                        End Sub)
+                Click(resCode.fMain.btnRecordEvent)
+            End Using
+            boxes.AssertNone()
+        End Using
+        For Each sName As String In New String() {"IMG_0001.jpg", "IMG_0003.jpg"}
+            Dim sale As imageDB.Sale = Cataloged(Path.Combine(sDir, sName)).Meta.EventLog.Cast(Of imageDB.DPEvent)().OfType(Of imageDB.Sale)().Single()
+            Assert.Equal("Print sale", sale.EventName)
+            Assert.Equal(120, sale.Value)
+        Next
+        Assert.Equal(0, Cataloged(Path.Combine(sDir, "IMG_0002.jpg")).Meta.EventLog.Count)
+    End Sub
+
+    <Fact>
+    Public Sub FindByCaptionShowsTheFoundImagesInTheLightTable()
+        Dim sDir As String = ShowFolder("find", 3)
+        Dim img As clImage = Cataloged(Path.Combine(sDir, "IMG_0002.jpg"))
+        Dim newMeta As New imageDB.ImageMetaData(DP.DPDB.dbSession)
+        newMeta.IPTC = img.Meta.IPTC.Copy()
+        newMeta.IPTC.Caption = "Osprey with fish"
+        img.WriteIPTC(img.Meta, newMeta, False, True, False)
+        Using boxes As New MessageBoxes
+            Click(resCode.fMain.btnFind)
+            Dim f As frmFindImage = Application.OpenForms.OfType(Of frmFindImage)().Single()
+            f.txtInCaption.Text = "Osprey"
+            f.btnFind.PerformClick()
+            f.btnDisplay.PerformClick()
+            Application.DoEvents()
+            Assert.Equal(1, resCode.fMain.ImgList.CellTotal)
+            Assert.Equal(img.sFullPath, imgCode.pubImages.GetImageObject(0).sFullPath)
+            f.txtInCaption.Text = "Eagle"
+            f.btnFind.PerformClick()
+            f.btnDisplay.PerformClick()
+            Assert.Contains("No images in found collection to display", boxes.Texts.Single())
+            f.Close()
+        End Using
+    End Sub
+End Class
