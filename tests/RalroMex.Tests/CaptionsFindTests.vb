@@ -18,9 +18,15 @@ Public Class CaptionsFindTests
     ''' <summary>Runs act on the dialog of type T once the program shows it (while its ShowDialog waits).</summary>
     Private Shared Function OnDialog(Of T As Form)(ByVal act As Action(Of T)) As Timer
         Dim tmr As New Timer With {.Interval = 100}
+        Dim bSeen As Boolean
+        ' Acts a tick after the dialog is first seen, when its modal loop surely runs.
         AddHandler tmr.Tick, Sub()
                                  Dim f As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
                                  If f Is Nothing Then Return
+                                 If Not bSeen Then
+                                     bSeen = True
+                                     Return
+                                 End If
                                  tmr.Stop()
                                  act(f)
                              End Sub
@@ -29,14 +35,22 @@ Public Class CaptionsFindTests
     End Function
 
     ''' <summary>The main window showing a folder of copies of the test image.</summary>
-    Private Shared Function ShowFolder(ByVal sFolder As String, ByVal iCount As Integer) As String
+    Friend Shared Function ShowFolder(ByVal sFolder As String, ByVal iCount As Integer) As String
         Dim sDir As String = Path.GetDirectoryName(Program.CopyData("IMG_0001.jpg", sFolder))
         For i As Integer = 2 To iCount
             Program.CopyData("IMG_0001.jpg", sFolder, "IMG_" & i.ToString("0000") & ".jpg")
         Next
-        KeysAndInstanceTests.ShowMain()
-        Assert.True(imgCode.pubImages.DisplayFolder(sDir, False))
-        Application.DoEvents()
+        ' A cell may ask for a preview the background is still writing and say so (a light-table
+        ' matter, not these jobs'), so the folder is shown, and its previews made, before the job.
+        Using boxes As New MessageBoxes
+            KeysAndInstanceTests.ShowMain()
+            Assert.True(imgCode.pubImages.DisplayFolder(sDir, False))
+            Dim sw As Stopwatch = Stopwatch.StartNew()
+            Do
+                Application.DoEvents()
+                Threading.Thread.Sleep(20)
+            Loop Until sw.Elapsed.TotalSeconds > 10 OrElse (sw.ElapsedMilliseconds > 300 AndAlso Directory.GetFiles(sDir).All(Function(sFile) imgCode.imgPreviewOkay(sFile, Nothing)))
+        End Using
         Return sDir
     End Function
 
@@ -150,5 +164,92 @@ Public Class CaptionsFindTests
             Assert.Contains("No images in found collection to display", boxes.Texts.Single())
             f.Close()
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub ShowOnlyPriorityImagesAfterTheWarningKeepsThePriorityOnes()
+        ShowFolder("marked", 3)
+        resCode.fMain.ImgList.SelectCell(1, 1)
+        Click(resCode.fMain.btnPriority3)
+        Using boxes As New MessageBoxes
+            Using OnDialog(Of frmWarning)(Sub(f) f.btnOkay.PerformClick())
+                Click(resCode.fMain.btnShowMarked)
+            End Using
+            Assert.Equal(1, resCode.fMain.ImgList.CellTotal)
+            Assert.Equal("IMG_0002.jpg", Path.GetFileName(imgCode.pubImages.GetImageObject(0).sFullPath))
+            Click(resCode.fMain.btnShowMarked)
+            Assert.Equal(3, resCode.fMain.ImgList.CellTotal)
+            boxes.AssertNone()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DeliveryMemoLogsTheDeliveryAndFillsTheMemo()
+        Dim sDir As String = ShowFolder("delivery", 3)
+        resCode.fMain.ImgList.SelectCell(0, 1)
+        resCode.fMain.ImgList.SelectCell(1, 1)
+        ' The Word stand-in keeps a shown document in the user's documents folder.
+        Dim sDocs As String = Environment.GetFolderPath(Environment.SpecialFolder.Personal)
+        If Directory.Exists(Path.Combine(sDocs, "Documents")) Then sDocs = Path.Combine(sDocs, "Documents")
+        Dim before As String() = Directory.GetFiles(sDocs, "Document*.txt")
+        ' The memo template the program ships in its working folder.
+        Directory.CreateDirectory(Path.Combine(DP.dpSettings_Renamed.sTemplateDir, "memos"))
+        File.Copy(Path.Combine(Path.GetDirectoryName(GetType(Program).Assembly.Location), "templates", "memos", "delivery.doc"), Path.Combine(DP.dpSettings_Renamed.sTemplateDir, "memos", "delivery.doc"), True)
+        Using boxes As New MessageBoxes
+            Click(resCode.fMain.btnToolsDeliveryMemo)
+            Dim f As frmDelivery = Application.OpenForms.OfType(Of frmDelivery)().Single()
+            f.btnNew.PerformClick()
+            f.txtOrganizationNameDB.Text = "Heron Press"
+            f.ValidateChildren()
+            f.btnSaveOrg.PerformClick()
+            f.lookOrganizationDB.EditValue = "Heron Press"
+            f.txtDeliveryNameDB.Text = "July proofs"
+            f.ValidateChildren()
+            f.btnOkay.PerformClick()
+            boxes.AssertNone()
+        End Using
+        For Each sName As String In New String() {"IMG_0001.jpg", "IMG_0002.jpg"}
+            Dim ev As imageDB.DPEvent = Cataloged(Path.Combine(sDir, sName)).Meta.EventLog.Cast(Of imageDB.DPEvent)().Single()
+            Assert.Equal("July proofs", ev.EventName)
+            Assert.Equal("Delivery", ev.EventType)
+            Assert.Equal("Heron Press", ev.CustomerData.OrganizationName)
+        Next
+        Dim sMemo As String = Directory.GetFiles(sDocs, "Document*.txt").Except(before).Single()
+        Dim sText As String = File.ReadAllText(sMemo)
+        File.Delete(sMemo)
+        Assert.Contains("To: Heron Press", sText)
+        Assert.Contains("IMG_0002", sText)
+        Assert.DoesNotContain("IMG_0003", sText)
+    End Sub
+
+    <Fact>
+    Public Sub PropertiesOfAnEmptyLightTableSayThereIsNoImage()
+        KeysAndInstanceTests.ShowMain()
+        Using boxes As New MessageBoxes
+            Using OnDialog(Of frmImageProperties)(Sub(f) f.Close())
+                Click(resCode.fMain.btnImagePropertiesIPTC)
+            End Using
+            Assert.EndsWith(": No current image.", boxes.Texts.Single())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AddToListWithNothingTypedAsksForATerm()
+        ShowFolder("emptyterm", 1)
+        Dim iItems As Integer
+        resCode.fMain.ImgList.SelectCell(0, 1)
+        Using boxes As New MessageBoxes
+            Using OnDialog(Of frmImageProperties)(Sub(f)
+                                                       Dim city As ComboBox = Editor(f).lblIPTCCity
+                                                       city.SelectedIndex = city.Items.IndexOf(DP.DP_ADD_TO_LIST)
+                                                       iItems = city.Items.Count
+                                                       f.CancelButton_Renamed.PerformClick()
+                                                   End Sub)
+                Click(resCode.fMain.btnImagePropertiesIPTC)
+            End Using
+            Assert.Contains("Please enter a term or phrase", boxes.Texts.Single())
+        End Using
+        ' Nothing was added to the list.
+        Assert.Equal(1, iItems)
     End Sub
 End Class

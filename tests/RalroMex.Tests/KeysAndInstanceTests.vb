@@ -34,14 +34,8 @@ Public Class KeysAndInstanceTests
 
     <Fact>
     Public Sub PageDownAndPageUpTurnTheLightTablePages()
-        Dim sDir As String = Path.GetDirectoryName(Program.CopyData("IMG_0001.jpg", "pages"))
-        For i As Integer = 2 To 60
-            Program.CopyData("IMG_0001.jpg", "pages", "IMG_" & i.ToString("0000") & ".jpg")
-        Next
+        CaptionsFindTests.ShowFolder("pages", 30)
         Using boxes As New MessageBoxes
-            ShowMain()
-            Assert.True(imgCode.pubImages.DisplayFolder(sDir, False))
-            Application.DoEvents()
             Dim bar As VScrollBar = resCode.fMain.ImgList.Controls.OfType(Of VScrollBar)().Single()
             Assert.Equal(0, bar.Value)
             ' The main window sees a key first (KeyPreview), wherever the focus is.
