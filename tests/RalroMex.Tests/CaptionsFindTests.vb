@@ -252,4 +252,35 @@ Public Class CaptionsFindTests
         ' Nothing was added to the list.
         Assert.Equal(1, iItems)
     End Sub
+
+    ''' <summary>Raises a protected event method of a control, as the user's mouse or focus does.</summary>
+    Private Shared Sub Raise(ByVal c As Control, ByVal sMethod As String, ByVal e As EventArgs)
+        c.GetType().GetMethod(sMethod, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing, New Type() {e.GetType()}, Nothing).Invoke(c, New Object() {e})
+    End Sub
+
+    <Fact>
+    Public Sub KeywordMarkedInTheTreeIsSavedAndItsDoubleClickShowsTheImages()
+        ' A keyword in the catalog, as the tree's Add makes it.
+        DP.DPDB.CreateKeyword("Wading birds", "0")
+        Dim sDir As String = ShowFolder("keywords", 3)
+        Using boxes As New MessageBoxes
+            ' The second image is picked in the light table.
+            KeysAndInstanceTests.Press(resCode.fMain.ImgList, Keys.Home)
+            KeysAndInstanceTests.Press(resCode.fMain.ImgList, Keys.Right)
+            Dim tree As cTree = resCode.fMain.treeKeywords
+            Dim node As DevExpress.XtraTreeList.Nodes.TreeListNode = tree.FindNodeByKeyID("Wading birds")
+            ' A click on the node's mark, then the focus leaves the tree.
+            Raise(tree, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, node.Bounds.Left - 4, node.Bounds.Top + node.Bounds.Height \ 2, 0))
+            Raise(tree, "OnLostFocus", EventArgs.Empty)
+            Assert.Equal(New String() {"Wading birds"}, Cataloged(Path.Combine(sDir, "IMG_0002.jpg")).Meta.Keywords.Cast(Of imageDB.Keyword)().Select(Function(k) k.KeywordName).ToArray())
+            Assert.Equal(0, Cataloged(Path.Combine(sDir, "IMG_0001.jpg")).Meta.Keywords.Count)
+            ' A double-click on the keyword shows the images that have it.
+            tree.SetFocusedNode(node)
+            Raise(tree, "OnDoubleClick", EventArgs.Empty)
+            Application.DoEvents()
+            Assert.Equal(1, resCode.fMain.ImgList.CellTotal)
+            Assert.Equal("IMG_0002.jpg", Path.GetFileName(imgCode.pubImages.GetImageObject(0).sFullPath))
+            boxes.AssertNone()
+        End Using
+    End Sub
 End Class
