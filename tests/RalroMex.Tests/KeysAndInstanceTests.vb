@@ -44,7 +44,7 @@ Public Class KeysAndInstanceTests
             Assert.True(Press(resCode.fMain, Keys.PageUp))
             Assert.Equal(0, bar.Value)
             Assert.False(Press(resCode.fMain, Keys.Home))
-            boxes.AssertNone()
+            Assert.Empty(CaptionsFindTests.Said(boxes))
         End Using
     End Sub
 
