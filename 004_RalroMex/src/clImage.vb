@@ -143,6 +143,7 @@ Public Class clImage
                 If bForce Then Meta = Nothing
                 If DPDB.LoadImageMetaData(session, Me) = 1 Then
                     Cataloged = "Yes"
+                    If bFile AndAlso Meta.GPS IsNot Nothing AndAlso Meta.GPS.lGPSLattitude.Degrees.Denominator = 0 Then LoadGPS()
                     If Not bForce Then Return 0
                 Else
                     Cataloged = "No"
@@ -165,6 +166,17 @@ Public Class clImage
         End Try
         End SyncLock
     End Function
+
+    ' The catalog keeps a position as decimals only: the degrees, minutes and seconds that the map
+    ' reads come from the file, as for a new image.
+    Private Sub LoadGPS()
+        Dim fromFile As New clImage
+        fromFile.Init(sFullPath)
+        If Not File.Exists(sFullPath) OrElse exifCode.exifLoad(fromFile, Nothing, False) <> 0 OrElse fromFile.Meta.GPS Is Nothing Then Return
+        Meta.GPS.lGPSLattitude = fromFile.Meta.GPS.lGPSLattitude
+        Meta.GPS.lGPSLongitude = fromFile.Meta.GPS.lGPSLongitude
+        Meta.GPS.lGPSTime = fromFile.Meta.GPS.lGPSTime
+    End Sub
 
     Public Function MetaSave() As Integer
         If Meta Is Nothing Then Return -1
@@ -299,7 +311,10 @@ Public Class clImage
         Try
             Dim iRet As Integer = CInt(exifCode.IPTCWriteFile(oldMeta, newMeta, sFullPath, bBatchAdd, bSync))
             If bSave AndAlso Meta IsNot Nothing Then
-                If newMeta IsNot Nothing AndAlso Not newMeta Is Meta AndAlso newMeta.IPTC IsNot Nothing Then
+                If bBatchAdd Then
+                    ' A batch adds to each file's own caption: the catalog takes what the file now holds.
+                    MetaLoad(DPDB.dbSession, True, True, False, True)
+                ElseIf newMeta IsNot Nothing AndAlso Not newMeta Is Meta AndAlso newMeta.IPTC IsNot Nothing Then
                     Meta.IPTC = newMeta.IPTC.Copy()
                 End If
                 MetaSave()
@@ -459,7 +474,9 @@ Public Class clImage
             If pSettings.lSharpenAmount > 0 Then ws.SharpenNormal(imgCode.imageType.dp_image_full)
             Dim lQuality As Integer = pSettings.lQuality
             If lQuality <= 0 OrElse lQuality > 100 Then lQuality = dpSettings_Renamed.JPEGQuality
-            Dim sOut As String = Path.ChangeExtension(sDest, ".jpg")
+            ' The callers open the name they built, so a camera's ".JPG" is kept as it is.
+            Dim sOut As String = sDest
+            If LCase(Path.GetExtension(sDest)) <> ".jpg" Then sOut = Path.ChangeExtension(sDest, ".jpg")
             ws.Save(sOut, New JpegEncoder(lQuality))
             If pSettings.sWatermark <> "" OrElse pSettings.eFormat <> Submissions.DP_Image_Format.DP_EXIF_JPEG Then
                 sOut = ProcessOutput(sOut, pSettings, fontWatermark, fontColor, lQuality)
@@ -513,7 +530,8 @@ Public Class clImage
     Public Sub PreserveMetaData(ByVal encoder As JpegEncoder, ByVal bIPTC As Boolean)
         If Not bIPTC Then Return
         If Meta Is Nothing Then MetaLoad(DPDB.dbSession, False, True, False, True)
-        If Meta Is Nothing Then Return
+        ' A record made from a file without captions has no IPTC record to copy.
+        If Meta Is Nothing OrElse Meta.IPTC Is Nothing Then Return
         Dim tIptc As New Atalasoft.Imaging.Metadata.IptcCollection
         exifCode.exifTransferMetaData(Me, tIptc)
         encoder.Iptc = tIptc

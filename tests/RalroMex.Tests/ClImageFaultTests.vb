@@ -1,0 +1,148 @@
+''' <summary>
+''' What the main window's jobs need before a user's click: the window shown (its Load binds the
+''' light table), a folder on the light table, items clicked, and the log the program writes.
+''' </summary>
+Friend Module MainWindow
+    Friend Sub Show()
+        Program.StartMain()
+        If resCode.fMain.Visible Then Return
+        imgCode.imgInit()
+        dpImaging.Init()
+        ' The working folder holds the templates and layouts the program ships beside it.
+        Dim sBin As String = Path.GetDirectoryName(GetType(MainWindow).Assembly.Location)
+        For Each sFile As String In Directory.GetFiles(Path.Combine(sBin, "templates"), "*", SearchOption.AllDirectories).Concat(Directory.GetFiles(Path.Combine(sBin, "layouts")))
+            Dim sTo As String = Path.Combine(Program.Root, sFile.Substring(sBin.Length + 1))
+            Directory.CreateDirectory(Path.GetDirectoryName(sTo))
+            If Not File.Exists(sTo) Then File.Copy(sFile, sTo)
+        Next
+        Using boxes As New MessageBoxes
+            resCode.fMain.Show()
+            Application.DoEvents()
+        End Using
+    End Sub
+
+    ''' <summary>Shows sDir on the light table (as a double-click in the folder tree does) with every image selected.</summary>
+    Friend Sub ShowFolder(ByVal sDir As String)
+        Assert.True(imgCode.pubImages.DisplayFolder(sDir, False))
+        imgCode.pubImages.SelectCells(-1, 1)
+    End Sub
+
+    ''' <summary>Raises a bar item's click, as a click on its menu entry or button does.</summary>
+    Friend Sub Click(ByVal item As DevExpress.XtraBars.BarItem)
+        item.GetType().GetMethod("OnViewClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(item, Nothing)
+    End Sub
+
+    ''' <summary>The program's log (dpevent.log in the working folder) so far.</summary>
+    Friend Function Log() As String
+        Using s As New FileStream(Path.Combine(Program.Root, "dpevent.log"), FileMode.Open, FileAccess.Read, FileShare.ReadWrite), r As New StreamReader(s)
+            Return r.ReadToEnd()
+        End Using
+    End Function
+
+    Friend Function Record(ByVal sPath As String) As imageDB.ImageMetaData
+        Return DP.DPDB.dbSession.FindObject(GetType(imageDB.ImageMetaData), New BinaryOperator("FullPath", sPath))
+    End Function
+End Module
+
+''' <summary>Faults of clImage seen by use (issue 22): the jobs that showed them.</summary>
+Public Class ClImageFaultTests
+    Implements IDisposable
+
+    Public Sub New()
+        MainWindow.Show()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Program.EndMain()
+    End Sub
+
+    <Fact>
+    Public Sub SubmitsCameraFilesKeepingTheirUpperCaseNames()
+        Dim sSource As String = Program.CopyData("IMG_0001.jpg", "camera", "DSC_0001.JPG")
+        Dim sDest As String = Path.Combine(Program.Root, "client")
+        Directory.CreateDirectory(sDest)
+        MainWindow.ShowFolder(Path.GetDirectoryName(sSource))
+        Using boxes As New MessageBoxes
+            MainWindow.Click(resCode.fMain.btnSubmitImages)
+            Dim fSub As frmSubmission = Application.OpenForms.OfType(Of frmSubmission)().Single()
+            fSub._txtDestFolder_1.Text = sDest
+            fSub.chkConvert.Checked = True
+            fSub.chkResize.Checked = True
+            fSub.txtMaxSize.Text = "200"
+            fSub.chkWebPages.Checked = False
+            fSub.OKButton.PerformClick()
+            boxes.AssertNone()
+        End Using
+        Dim sOut As String = Path.Combine(sDest, "DSC_0001.JPG")
+        Using bmp As New Bitmap(sOut)
+            Assert.Equal(New Size(200, 150), bmp.Size)
+        End Using
+        Assert.Equal(sSource, MainWindow.Record(sOut).OriginalImage.FullPath)
+        Assert.Contains(MainWindow.Record(sSource).EventLog.Cast(Of imageDB.DPEvent)(), Function(ev) ev.EventName = "client" AndAlso ev.EventType = "Submission")
+    End Sub
+
+    <Fact>
+    Public Sub BatchCaptionKeepsEachImagesOwnCaptionInTheCatalog()
+        Dim sFirst As String = Program.CopyData("IMG_0001.jpg", "batch")
+        Program.CopyData("IMG_0001.jpg", "batch", "IMG_0002.jpg")
+        Program.CopyData("IMG_0001.jpg", "batch", "IMG_0003.jpg")
+        MainWindow.ShowFolder(Path.GetDirectoryName(sFirst))
+        Using boxes As New MessageBoxes
+            ' Image > Batch Caption opens this form once the Pro check has passed.
+            Dim fBatch As New frmBatchCaption
+            fBatch.Show()
+            fBatch.ctlIPTCEdit.lblIPTCCity.Text = "Lima"
+            fBatch.btnApply.PerformClick()
+            Assert.Equal("IPTC information written.", boxes.Texts.Single().Split(": ".ToCharArray(), 2)(1).Trim())
+            fBatch.Dispose()
+        End Using
+        For Each sFile As String In Directory.GetFiles(Path.GetDirectoryName(sFirst), "*.jpg")
+            Dim rec As imageDB.ImageMetaData = MainWindow.Record(sFile)
+            Assert.Equal("Lima", rec.IPTC.City)
+            Assert.Equal("Heron at dawn", rec.IPTC.Caption)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub OfflineProxyOfAnImageWithoutCaptionsIsWritten()
+        ' Catalog offline media stays behind the Pro check (dpHasOffline): these are the steps
+        ' offlineCreate takes for each catalogued image.
+        Dim sFile As String = Program.CopyData("GPS_0001.jpg", "media")
+        Dim img As New clImage
+        img.Init(sFile, True)
+        Assert.Equal(0, img.MetaLoad(DP.DPDB.dbSession, False, True, False, True))
+        Dim proxy As New clImage
+        proxy.Init(sFile, True)
+        Dim ws As New dpWorkspace
+        Dim displayInfo As imgCode.imgDisplayInfo = Nothing
+        Assert.Equal(0, proxy.LoadFile(ws, 0, 3, displayInfo, True, False, Nothing, False))
+        Dim jpOut As New Atalasoft.Imaging.Codec.JpegEncoder(32)
+        Using boxes As New MessageBoxes
+            proxy.PreserveMetaData(jpOut, True)
+            ws.Save(Path.Combine(Program.Root, "media", "GPS_0001.ofl"), jpOut)
+            boxes.AssertNone()
+        End Using
+        Assert.True(File.Exists(Path.Combine(Program.Root, "media", "GPS_0001.ofl")))
+    End Sub
+
+    <Fact>
+    Public Sub MapItOfACataloguedImageOpensItsPosition()
+        Dim sFile As String = Program.CopyData("GPS_0001.jpg", "gps")
+        Dim img As New clImage
+        img.Init(sFile, True)
+        Assert.Equal(0, img.MetaLoad(DP.DPDB.dbSession, False, True, False, True))
+        ' The next start: the catalog is opened anew, and the properties form loads the image
+        ' from it before Map it (btnGPSMapIt) hands the position to GPSMap.
+        Dim nextStart As New Session()
+        nextStart.ConnectionString = DP.DPDB.dbSession.ConnectionString
+        nextStart.Connect()
+        Dim again As New clImage
+        again.Init(sFile, True)
+        Assert.Equal(0, again.MetaLoad(nextStart, False, True, False, True))
+        Using boxes As New MessageBoxes
+            exifCode.GPSMap(again)
+            boxes.AssertNone()
+        End Using
+        Assert.Contains("Error launching file: http://www.topozone.com/map.asp?lat=38.8833333&lon=-77.0333333 ", MainWindow.Log())
+    End Sub
+End Class
