@@ -64,13 +64,14 @@ Public Class ClImageFaultTests
         MainWindow.ShowFolder(Path.GetDirectoryName(sSource))
         Using boxes As New MessageBoxes
             MainWindow.Click(resCode.fMain.btnSubmitImages)
-            Dim fSub As frmSubmission = Application.OpenForms.OfType(Of frmSubmission)().Single()
+            Dim fSub As frmSubmission = Application.OpenForms.OfType(Of frmSubmission)().Single(Function(f) f.Visible)
             fSub._txtDestFolder_1.Text = sDest
             fSub.chkConvert.Checked = True
             fSub.chkResize.Checked = True
             fSub.txtMaxSize.Text = "200"
             fSub.chkWebPages.Checked = False
             fSub.OKButton.PerformClick()
+            fSub.Dispose()
             boxes.AssertNone()
         End Using
         Dim sOut As String = Path.Combine(sDest, "DSC_0001.JPG")
