@@ -83,4 +83,27 @@ Public Class OutputTests
             Assert.Contains("An error occurred when checking for a new version.", boxes.Texts.Single())
         End Using
     End Sub
+    <Fact>
+    Public Sub ProofSheetOfTheSelectedImagesIsPreviewed()
+        Dim sFirst As String = Program.CopyData("IMG_0001.jpg", "proof")
+        Program.CopyData("IMG_0001.jpg", "proof", "IMG_0002.jpg")
+        MainWindow.ShowFolder(Path.GetDirectoryName(sFirst))
+        Dim sPreview As String = ""
+        Using boxes As New MessageBoxes, closer As New Timer With {.Interval = 200}
+            MainWindow.Click(resCode.fMain.btnPrintProofSheets)
+            Dim fPrint As frmPrintDialog = Application.OpenForms.OfType(Of frmPrintDialog)().Single(Function(f) f.Visible)
+            Assert.Equal(New String() {"IMG_0001.jpg", "IMG_0002.jpg"}, fPrint.lstPrintImages.Items.Cast(Of String)().ToArray())
+            ' The preview is a dialog (the page form: no printer here); closed as a user would.
+            AddHandler closer.Tick, Sub()
+                                        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+                                            If f.Modal AndAlso f.Text = "Print preview" Then sPreview = f.Text : f.Close()
+                                        Next
+                                    End Sub
+            closer.Start()
+            fPrint.OKButton.PerformClick()
+            fPrint.Dispose()
+            boxes.AssertNone()
+        End Using
+        Assert.Equal("Print preview", sPreview)
+    End Sub
 End Class
