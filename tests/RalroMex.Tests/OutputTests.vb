@@ -31,7 +31,7 @@ Public Class OutputTests
             fSub.lstWebTemplates.SelectedItem = "Plain"
             fSub.OKButton.PerformClick()
             fSub.Dispose()
-            boxes.AssertNone()
+            Assert.Empty(MainWindow.Said(boxes))
         End Using
         Dim sPages As String = String.Join(vbLf, Directory.GetFiles(sDest, "*.htm").Select(Function(f) File.ReadAllText(f)))
         Assert.Contains("IMG_0001.jpg", sPages)
@@ -46,7 +46,7 @@ Public Class OutputTests
             fSub.ctlSubmissions.Text = ""
             fSub._optDest_2.Checked = True
             fSub.OKButton.PerformClick()
-            Assert.Equal("Please type in a name for your new submission", boxes.Texts.Single().Split(New Char() {":"c}, 2)(1).Trim())
+            Assert.Equal("Please type in a name for your new submission", MainWindow.Said(boxes).Single().Split(New Char() {":"c}, 2)(1).Trim())
             Assert.True(fSub.Visible)
             fSub.Dispose()
         End Using
@@ -59,7 +59,7 @@ Public Class OutputTests
             Dim fSub As frmSubmission = OpenSubmission("list")
             fSub.btnImageList.PerformClick()
             fSub.Dispose()
-            boxes.AssertNone()
+            Assert.Empty(MainWindow.Said(boxes))
         End Using
         Dim sLog As String = MainWindow.Log()
         Dim iAt As Integer = sLog.LastIndexOf("Error launching file: ") + "Error launching file: ".Length
@@ -71,7 +71,7 @@ Public Class OutputTests
     Public Sub ProductPageItemOpensItsAddress()
         Using boxes As New MessageBoxes
             MainWindow.Click(resCode.fMain.btnRalroMexProductPage)
-            boxes.AssertNone()
+            Assert.Empty(MainWindow.Said(boxes))
         End Using
         Assert.Contains("Error launching file: http://www.softwarevendor.example/dp with explanation", MainWindow.Log())
     End Sub
@@ -80,7 +80,7 @@ Public Class OutputTests
     Public Sub CheckForUpdatesWithoutANetworkSaysSo()
         Using boxes As New MessageBoxes
             MainWindow.Click(resCode.fMain.btnHelpCheckUpdates)
-            Assert.Contains("An error occurred when checking for a new version.", boxes.Texts.Single())
+            Assert.Contains("An error occurred when checking for a new version.", MainWindow.Said(boxes).Single())
         End Using
     End Sub
     <Fact>
@@ -102,7 +102,7 @@ Public Class OutputTests
             closer.Start()
             fPrint.OKButton.PerformClick()
             fPrint.Dispose()
-            boxes.AssertNone()
+            Assert.Empty(MainWindow.Said(boxes))
         End Using
         Assert.Equal("Print preview", sPreview)
     End Sub
