@@ -285,7 +285,7 @@ Public Class Stats
             dDir = bDir.GetDirectories
             For Each cDir In dDir
                 gStats.AddShoot(False)
-                gStats.AddUnfiled((UBound(dDir) - LBound(dDir)) + 1, False)
+                gStats.AddUnfiled(cDir.GetFiles.Length, False)
 
             Next
 
@@ -298,7 +298,7 @@ Public Class Stats
 
             For Each cDir In dDir
                 gStats.AddSubmission(False)
-                gStats.AddActive((UBound(dDir) - LBound(dDir)) + 1, False)
+                gStats.AddActive(cDir.GetFiles.Length, False)
             Next
         End If
         System.Windows.Forms.Cursor.Current = Cursors.Default
