@@ -105,7 +105,7 @@ Partial Class frmMain
 
             If DR = DialogResult.OK Then
 
-                File.Copy(cImage.sFullPath, objSaveDialog.FileName)
+                File.Copy(cImage.sFullPath, objSaveDialog.FileName, True)
 
             End If
 
@@ -686,7 +686,7 @@ Partial Class frmMain
         rptEventLists = New rptEventLists
 
         Try
-            Dim Events As New XPCollection(GetType(RalroMex.imageDB.DPEvent))
+            Dim Events As New XPCollection(GetType(RalroMex.imageDB.EventList))
 
 
             If Events.Count > 0 Then
