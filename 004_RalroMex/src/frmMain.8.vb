@@ -601,12 +601,11 @@ Partial Public Class frmMain
     Private Sub btnToolsDeliveryMemo_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnToolsDeliveryMemo.ItemClick
 
         Try
-            ' The delivery form is created and initialised once, then reused. Later clicks only
-            ' show it again, non-modally.
-            If fDelivery Is Nothing Then
-                fDelivery = New frmDelivery
-                fDelivery.init()
-            End If
+            ' Each click makes a new delivery form for the current selection, shown non-modally;
+            ' the previous one is closed.
+            If fDelivery IsNot Nothing Then fDelivery.Dispose()
+            fDelivery = New frmDelivery
+            fDelivery.init()
             fDelivery.Show()
         Catch ex As System.Exception
             dpEx(ex, "Error launching Delivery form", True)
