@@ -643,12 +643,13 @@ ErrHandler:
                     ret = SHGetFolderPath(0, CSIDL_COMMON_APPDATA, 1, 0, pathRet)
                 Case "My Pictures"
                     Try
-                        ' For this case the result is always this fixed path, returned after the
-                        ' setup dialog closes. Errors from the dialog are ignored.
+                        ' For this case the result is the folder the setup dialog saved, or this
+                        ' fixed path when it saved none. Errors from the dialog are ignored.
                         pathRet = "C:\Photos"
                         Dim frm As New frmSetup()
                         frm.WindowState = System.Windows.Forms.FormWindowState.Normal
                         frm.ShowDialog()
+                        pathRet = GetSetting(dpLicense_Renamed.AppName, "Options", "file_cabinet_dir", pathRet)
                     Catch ex As Exception
 
                     End Try
