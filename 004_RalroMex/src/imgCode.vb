@@ -863,9 +863,11 @@ vbEx2:
 
             For Each ourImage In tmpImages.Values
                 If System.IO.File.Exists(ourImage.sFullPath) Then
-                    sFiles = sFiles & ourImage.sFullPath & ", "
+                    sFiles = sFiles & "&attach=" & Uri.EscapeDataString(ourImage.sFullPath)
                 End If
             Next
+            ' The desktop's mail composer gets a new message with the files attached.
+            If sFiles <> "" Then RunFile("mailto:?" & Mid(sFiles, 2), False)
 
         Catch err
             dpEx(err, "Error sending email", True)
