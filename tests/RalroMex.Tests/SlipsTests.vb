@@ -8,7 +8,7 @@ Imports System.Reflection
 Public Class SlipsTests
     Implements IDisposable
 
-    Private strays As Dialogs
+    Private strays As ButtonAnswers
 
     Public Sub New()
         Program.StartMain()
@@ -33,7 +33,7 @@ Public Class SlipsTests
 
     ''' <summary>Shows the main window as Main does, and on its light table a new folder of copies of the test image.</summary>
     Private Function Table(ByVal sFolder As String, ByVal ParamArray sNames() As String) As String
-        strays = New Dialogs(Nothing)
+        strays = New ButtonAnswers(Nothing)
         imgCode.imgInit()
         ' The layouts RalroMex ships beside its program, in the working folder.
         Dim sLayouts As String = Path.Combine(Program.Root, "layouts")
@@ -99,12 +99,12 @@ Public Class SlipsTests
         resCode.gStats.NDeleted = 1
         Dim fStats As frmStats = frmStats.DefInstance
         fStats.Show()
-        Using dialogs As New Dialogs("No")
+        Using dialogs As New ButtonAnswers("No")
             fStats.btnReset.PerformClick()
             Assert.Contains("reset your shooting statistics", dialogs.Texts.Single())
         End Using
         Assert.Equal({"5", "80%"}, {fStats.lblNLoaded.Text, fStats.lblPKeeper.Text})
-        Using dialogs As New Dialogs("Yes")
+        Using dialogs As New ButtonAnswers("Yes")
             fStats.btnReset.PerformClick()
         End Using
         Assert.Equal({"0", "N/A"}, {fStats.lblNLoaded.Text, fStats.lblPKeeper.Text})
@@ -117,7 +117,7 @@ Public Class SlipsTests
         Dim sTarget As String = Path.Combine(sDir, "Heron.jpg")
         File.WriteAllText(sTarget, "an older file")
         SelectOnly(0)
-        Using dialogs As New Dialogs("OK", Sub(f) SaveAs(f, "Heron.jpg"))
+        Using dialogs As New ButtonAnswers("OK", Sub(f) SaveAs(f, "Heron.jpg"))
             Click(resCode.fMain.btnFileCopyImage)
             Assert.Contains("already exists", dialogs.Texts.Single())
         End Using
@@ -128,7 +128,7 @@ Public Class SlipsTests
     Public Sub CopyImageToCopiesNothingWithoutASelectionOrWhenCancelled()
         Dim sDir As String = Table("copy-none", "IMG_0001.jpg")
         Dim bAsked As Boolean
-        Using dialogs As New Dialogs("OK", Sub(f)
+        Using dialogs As New ButtonAnswers("OK", Sub(f)
                                               bAsked = True
                                               SaveAs(f, Nothing)
                                           End Sub)
@@ -189,7 +189,7 @@ Public Class SlipsTests
         Click(resCode.fMain.btnToolsDeliveryMemo)
         Dim fDelivery As frmDelivery = Application.OpenForms.OfType(Of frmDelivery)().Single(Function(f) f.Visible)
         fDelivery.lookOrganizationDB.Text = sOrganization
-        Using dialogs As New Dialogs("OK")
+        Using dialogs As New ButtonAnswers("OK")
             fDelivery.btnOkay.PerformClick()
             Assert.Empty(dialogs.Texts)
         End Using
@@ -229,7 +229,7 @@ Public Class SlipsTests
             ev.Save()
         Next
         Dim sTexts As New List(Of String)
-        Using dialogs As New Dialogs("OK", Sub(f)
+        Using dialogs As New ButtonAnswers("OK", Sub(f)
                                               sTexts.AddRange(PageTexts(f))
                                               f.Close()
                                           End Sub)
@@ -248,7 +248,7 @@ Public Class SlipsTests
         For Each eventList As imageDB.EventList In New XPCollection(DP.DPDB.dbSession, GetType(imageDB.EventList), Nothing).Cast(Of imageDB.EventList)().ToArray()
             eventList.Delete()
         Next
-        Using dialogs As New Dialogs("OK", Sub(f) f.Close())
+        Using dialogs As New ButtonAnswers("OK", Sub(f) f.Close())
             Click(resCode.fMain.btnReportEventList)
             Assert.EndsWith(": No events to report on.", dialogs.Texts.Single())
         End Using
@@ -271,7 +271,7 @@ Public Class SlipsTests
         Dim sParent As String = Path.Combine(Program.Root, "wizard")
         Directory.CreateDirectory(sParent)
         Dim sCabinet As String
-        Using dialogs As New Dialogs("OK", Sub(f)
+        Using dialogs As New ButtonAnswers("OK", Sub(f)
                                               Dim fSetup As frmSetup = DirectCast(f, frmSetup)
                                               Press(fSetup, "Next >")
                                               fSetup.btnCreateNew.Checked = True
@@ -295,7 +295,7 @@ Public Class SlipsTests
     <Fact>
     Public Sub SetupWizardStaysOnAPageUntilAnOptionAndAnExistingParentAreGiven()
         Dim fPages As New List(Of String)
-        Using dialogs As New Dialogs("OK", Sub(f)
+        Using dialogs As New ButtonAnswers("OK", Sub(f)
                                               Dim fSetup As frmSetup = DirectCast(f, frmSetup)
                                               Press(fSetup, "Next >")
                                               Press(fSetup, "Next >")
@@ -379,7 +379,7 @@ End Class
 ''' their texts, and hands each other modal window (file dialog, wizard, preview) once to a handler,
 ''' as a user would.
 ''' </summary>
-Friend Class Dialogs
+Friend Class ButtonAnswers
     Implements IDisposable
     Friend ReadOnly Texts As New List(Of String)
     Private ReadOnly sAnswer As String
