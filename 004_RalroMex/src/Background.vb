@@ -25,6 +25,11 @@ Module Background
     ''' to the grid.
     ''' </summary>
     Private m_LightTableGeneration As Integer
+    ''' <summary>
+    ''' Held by backgroundLightTableAbort and by a pass from its generation check through its writes to a cell, so
+    ''' that no write of an older generation lands after a grid reset.
+    ''' </summary>
+    Private ReadOnly m_LightTableLock As New Object
     Private m_CreatePreviewFolderGeneration As Integer
     Private m_LoadImageDesired As String
     Private m_LoadImageCurrent As String
@@ -235,7 +240,9 @@ Module Background
         ' Bumping the generation makes every pass that captured the old number stop before writing
         ' to a cell. That includes the display loop, queued preview items and backgroundSetCell.
         ' Nothing is cancelled directly; stale work just stops touching the grid.
-        Interlocked.Increment(m_LightTableGeneration)
+        SyncLock m_LightTableLock
+            Interlocked.Increment(m_LightTableGeneration)
+        End SyncLock
     End Sub
     Sub backgroundCreatePreviewFolderAbort()
         Interlocked.Increment(m_CreatePreviewFolderGeneration)
@@ -373,16 +380,18 @@ Module Background
                             ' The generation is checked again right before the first write,
                             ' because loading and colour correcting the preview can take long
                             ' enough for the grid to be reset.
-                            If myGeneration <> m_LightTableGeneration Then
-                                Exit Sub
-                            End If
                             Try
-                                sCurrentMethod = "SetCell"
-                                cSetCell.Invoke(cLightTable, reflectSetCellArgs)
-                                sCurrentMethod = "PaintGlyphs"
-                                pubImages.PaintGlyphs(shortCell, tmpImage)
-                                sCurrentMethod = "UserString"
-                                cSetCellUserString.Invoke(cLightTable, reflectSetCellUserStringArgs)
+                                SyncLock m_LightTableLock
+                                    If myGeneration <> m_LightTableGeneration Then
+                                        Exit Sub
+                                    End If
+                                    sCurrentMethod = "SetCell"
+                                    cSetCell.Invoke(cLightTable, reflectSetCellArgs)
+                                    sCurrentMethod = "PaintGlyphs"
+                                    pubImages.PaintGlyphs(shortCell, tmpImage)
+                                    sCurrentMethod = "UserString"
+                                    cSetCellUserString.Invoke(cLightTable, reflectSetCellUserStringArgs)
+                                End SyncLock
                                 sCurrentMethod = "SetStatus"
                                 backSetStatus("", "", "Loaded: " & tmpImage.sTitle, True)
                                 tmpImage.lDisplayIndex = iCell
@@ -656,13 +665,17 @@ Module Background
 
                                                 If CheckLTGeneration(myGeneration) = True Then
                                                     Try
-                                                        dpLog("==SETTING CELL FROM DLT with hBitmap: " & iBitmap.ToString, "", False)
-                                                        cSetCell.Invoke(m_LightTable, reflectSetCellArgs)
-                                                        dpLog("==AFTER SETTING CELL FROM DLT with hBitmap: " & iBitmap.ToString, "", False)
-                                                        pubImages.PaintGlyphs(shortCell, tmpImage)
-                                                        dpLog("==AFTER PAINTGLYPHS CELL FROM DLT with cell: " & shortCell.ToString, "", False)
-                                                        cSetCellUserString.Invoke(m_LightTable, reflectSetCellUserStringArgs)
-                                                        dpLog("==AFTER CELLUSERSTRING CELL FROM DLT with string: " & tmpImage.sFullPath, "", False)
+                                                        ' Checked again under the lock a grid reset takes, so that these writes land before it.
+                                                        SyncLock m_LightTableLock
+                                                            If Not CheckLTGeneration(myGeneration) Then Exit For
+                                                            dpLog("==SETTING CELL FROM DLT with hBitmap: " & iBitmap.ToString, "", False)
+                                                            cSetCell.Invoke(m_LightTable, reflectSetCellArgs)
+                                                            dpLog("==AFTER SETTING CELL FROM DLT with hBitmap: " & iBitmap.ToString, "", False)
+                                                            pubImages.PaintGlyphs(shortCell, tmpImage)
+                                                            dpLog("==AFTER PAINTGLYPHS CELL FROM DLT with cell: " & shortCell.ToString, "", False)
+                                                            cSetCellUserString.Invoke(m_LightTable, reflectSetCellUserStringArgs)
+                                                            dpLog("==AFTER CELLUSERSTRING CELL FROM DLT with string: " & tmpImage.sFullPath, "", False)
+                                                        End SyncLock
                                                         If CheckLTGeneration(myGeneration) Then
                                                             backSetStatus("", "", "Loaded: " & tmpImage.sTitle, True)
                                                         End If
