@@ -93,6 +93,12 @@ Public Class GlyphsAndRawTests
         Return 2 + 17 * iPlace + 8
     End Function
 
+    ''' <summary>How many glyphs a cell shows.</summary>
+    Private Shared Function Glyphs(ByVal iCell As Integer) As Integer
+        Dim cell As Object = CType(GetType(AxIMGLISTLib.AxImgList).GetField("cells", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(resCode.fMain.ImgList), IList)(iCell)
+        Return CType(cell.GetType().GetField("Glyphs").GetValue(cell), IList).Count
+    End Function
+
     ''' <summary>A bar item's click, as its menu entry or button gives it.</summary>
     Private Shared Sub ClickItem(ByVal item As DevExpress.XtraBars.BarItem)
         item.GetType().GetMethod("OnViewClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(item, Nothing)
@@ -132,6 +138,8 @@ Public Class GlyphsAndRawTests
         Using boxes As New MessageBoxes
             Dim sDir As String = ShowFolder("IMG_0001.jpg", "IMG_0002.jpg")
             ' The first image's glyphs: audio (9), IPTC (17), EXIF (18, or 26 while it is not in the catalog); the second's: IPTC, EXIF.
+            ' A cell can show its thumbnail before the preview thread has drawn its glyphs.
+            WaitFor(Function() Glyphs(0) >= 3 AndAlso Glyphs(1) >= 2)
             ClickCell(0, GlyphX(0), 10)
             WaitFor(Function() File.Exists(sPlayed))
             Assert.Contains(Path.Combine(sDir, "IMG_0001.WAV"), File.ReadAllText(sPlayed))

@@ -6,20 +6,51 @@ Friend Class MessageBoxes
     Implements IDisposable
     Friend ReadOnly Texts As New List(Of String)
     Private WithEvents tmrWatch As New Timer With {.Interval = 100}
+    Private Shared iOpen As Integer
+    Private Shared tmrStray As Threading.Timer
 
     Public Sub New()
+        iOpen += 1
         tmrWatch.Start()
     End Sub
 
-    Private Sub tmrWatch_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles tmrWatch.Tick
+    ''' <summary>The message boxes shown, each with its title and message.</summary>
+    Private Shared Function Shown() As Dictionary(Of Form, String)
+        Dim boxes As New Dictionary(Of Form, String)
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
             If f.Modal AndAlso f.GetType().Name = "MessageBoxForm" Then
                 ' Mono keeps the message in this field of its message box form.
                 Dim fiText As Reflection.FieldInfo = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                Texts.Add(f.Text & ": " & If(fiText Is Nothing, "", CStr(fiText.GetValue(f))))
-                f.Close()
+                boxes(f) = f.Text & ": " & If(fiText Is Nothing, "", CStr(fiText.GetValue(f)))
             End If
         Next
+        Return boxes
+    End Function
+
+    Private Sub tmrWatch_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles tmrWatch.Tick
+        For Each box As KeyValuePair(Of Form, String) In Shown()
+            Texts.Add(box.Value)
+            box.Key.Close()
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' From now on closes, from a thread of its own, each box shown while no scope is open (as one a background
+    ''' thread shows after its test has ended), and writes its text to the console, so that no run waits for a click.
+    ''' </summary>
+    Friend Shared Sub CloseStray()
+        tmrStray = New Threading.Timer(Sub()
+                                           If iOpen > 0 Then Return
+                                           Try
+                                               For Each box As KeyValuePair(Of Form, String) In Shown()
+                                                   If box.Key.Tag IsNot Nothing Then Continue For
+                                                   box.Key.Tag = "closed"
+                                                   Console.WriteLine("Message box shown while no test looked, closed: " & box.Value)
+                                                   box.Key.BeginInvoke(New MethodInvoker(AddressOf box.Key.Close))
+                                               Next
+                                           Catch ex As InvalidOperationException ' the forms changed meanwhile: the next tick looks again
+                                           End Try
+                                       End Sub, Nothing, 500, 500)
     End Sub
 
     ''' <summary>Fails with the texts when the program said anything.</summary>
@@ -28,6 +59,7 @@ Friend Class MessageBoxes
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        iOpen -= 1
         tmrWatch.Dispose()
     End Sub
 End Class

@@ -10,7 +10,9 @@ Friend Module Program
         If bStarted Then Return
         bStarted = True
         Directory.CreateDirectory(Root)
-        DP.dpLicense_Renamed.AppName = "RalroMex.Tests"
+        MessageBoxes.CloseStray()
+        ' A settings key of the run's own: runs at the same time share the settings store.
+        DP.dpLicense_Renamed.AppName = Path.GetFileName(Root)
         DP.dpSettings_Renamed.sWorkingDir = Root
         DP.dpSettings_Renamed.JPEGQuality = 80
         ' The folders IniInit puts under the working folder.
@@ -31,7 +33,7 @@ Friend Module Program
 
     Private Sub Finish(ByVal sender As Object, ByVal e As EventArgs)
         Try
-            DeleteSetting("RalroMex.Tests")
+            DeleteSetting(DP.dpLicense_Renamed.AppName)
         Catch ex As ArgumentException ' nothing was saved
         End Try
         Directory.Delete(Root, True)
@@ -52,6 +54,10 @@ Friend Module Program
 
     ''' <summary>Closes the main window as the program does on leaving, with the windows it owns.</summary>
     Friend Sub EndMain()
+        ' The program's one main window keeps its grid for the background painting for good; the next one's grid is
+        ' to be painted instead, and work begun for this grid is to stop.
+        Background.backgroundLightTableAbort()
+        GetType(Background).GetField("m_LightTable", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, Nothing)
         resCode.fMain.Dispose()
         resCode.fMain = Nothing
     End Sub
