@@ -43,14 +43,18 @@ Friend Class MessageBoxes
                                            If iOpen > 0 Then Return
                                            Try
                                                For Each box As KeyValuePair(Of Form, String) In Shown()
-                                                   If box.Key.Tag IsNot Nothing Then Continue For
-                                                   box.Key.Tag = "closed"
-                                                   Console.WriteLine("Message box shown while no test looked, closed: " & box.Value)
-                                                   box.Key.BeginInvoke(New MethodInvoker(AddressOf box.Key.Close))
+                                                   ' A box is left a second for a test's own watcher to answer.
+                                                   If box.Key.Tag Is Nothing Then
+                                                       box.Key.Tag = "seen"
+                                                   ElseIf box.Key.Tag.Equals("seen") Then
+                                                       box.Key.Tag = "closed"
+                                                       Console.WriteLine("Message box shown while no test looked, closed: " & box.Value)
+                                                       box.Key.BeginInvoke(New MethodInvoker(AddressOf box.Key.Close))
+                                                   End If
                                                Next
                                            Catch ex As InvalidOperationException ' the forms changed meanwhile: the next tick looks again
                                            End Try
-                                       End Sub, Nothing, 500, 500)
+                                       End Sub, Nothing, 1000, 1000)
     End Sub
 
     ''' <summary>Fails with the texts when the program said anything.</summary>
