@@ -88,7 +88,10 @@ Public Class DeleteAndViewTests
     End Function
 
     Private Shared Function Cataloged(ByVal sPath As String) As Boolean
-        Return New XPCollection(DP.DPDB.dbSession, GetType(imageDB.ImageMetaData), New BinaryOperator("FullPath", sPath)).Count > 0
+        ' Under the lock the program's own catalog reads take, as the light-table thread catalogs meanwhile.
+        SyncLock DP.MetaSaveLock
+            Return New XPCollection(DP.DPDB.dbSession, GetType(imageDB.ImageMetaData), New BinaryOperator("FullPath", sPath)).Count > 0
+        End SyncLock
     End Function
 
     <Fact>
