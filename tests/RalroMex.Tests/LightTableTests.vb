@@ -265,8 +265,12 @@ Public Class LightTableTests
     End Sub
     <Fact>
     Public Sub RenamesTheSelectedImageToTheNameTypedAndKeepsItWhenNoneIsTyped()
-        Dim sDir As String = ShowFolder("rename", "IMG_0001.jpg")
-        ClickCell(0)
+        Dim sDir As String
+        Using boxes As New MessageBoxes
+            sDir = ShowFolder("rename", "IMG_0001.jpg")
+            ClickCell(0)
+            AssertNone(boxes)
+        End Using
         Using answers As New Answers("")
             Click(fMain.btnRenameImage)
         End Using
