@@ -53,6 +53,8 @@ Public Class LightTableTests
         fMain.ctlDirTree.SelectedFolder.PathName = sDir
         Dim tree As TreeView = fMain.ctlDirTree.Controls.OfType(Of TreeView)().First()
         GetType(TreeView).GetMethod("OnNodeMouseDoubleClick", Flags).Invoke(tree, New Object() {New TreeNodeMouseClickEventArgs(tree.SelectedNode, MouseButtons.Left, 2, 0, 0)})
+        ' Only the cells in view: the cells out of view are filled by the background light-table
+        ' thread, which stays with the first window this process showed.
         WaitFor(Function() fMain.ImgList.CellTotal >= sNames.Length AndAlso Enumerable.Range(0, fMain.ImgList.CellTotal).All(Function(i) fMain.ImgList.HasImage(CShort(i)) OrElse Not fMain.ImgList.ClientRectangle.IntersectsWith(CellBounds(i))), "the thumbnails in view")
         ' And for the previews made in the background, which a selection loads.
         WaitFor(Function() Background.cFolders Is Nothing OrElse Background.cFolders.Count = 0, "the previews")
