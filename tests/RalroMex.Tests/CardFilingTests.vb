@@ -11,7 +11,17 @@ Public Class CardFilingTests
         Program.StartMain()
         ' What Main sets up after the main window is made (the light table's layouts).
         imgCode.imgInit()
+        ' The settings of RalroMex.exe.config, which the card wizard's designer code reads (the
+        ' runner's config is the one loaded here).
+        Dim cm As Type = Type.GetType("System.Configuration.ConfigurationManager, System.Configuration, Version=4.0.0.0, Culture=neutral, PublicKeyToken=b03f5f7f11d50a3a")
+        cm.GetProperty("AppSettings").GetValue(Nothing)
+        Dim system As Object = cm.GetField("configSystem", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
+        Dim settings As Object = system.GetType().GetField("cfg", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(system).AppSettings.Settings
+        For Each add As Xml.Linq.XElement In Xml.Linq.XDocument.Load(GetType(frmMain).Assembly.Location & ".config").Descendants("add")
+            If settings(add.@key) Is Nothing Then settings.Add(add.@key, add.@value)
+        Next
         Directory.CreateDirectory(sCabinet)
+        Directory.CreateDirectory(Path.Combine(Program.Root, "shoots", "Egrets"))
         SaveSetting(DP.dpLicense_Renamed.AppName, "Settings", "disable_update_check", "True")
         Using boxes As New Answers
             resCode.fMain.Show()
@@ -25,16 +35,16 @@ Public Class CardFilingTests
 
     ''' <summary>Clicks the main window's menu command of this caption, as the user does.</summary>
     Private Shared Sub ClickMenu(ByVal sCaption As String)
-        Dim menu As MenuStrip = AllControls(resCode.fMain).OfType(Of MenuStrip)().First()
-        Dim item As ToolStripItem = MenuItems(menu.Items).First(Function(i) i.Text.Replace("&", "") = sCaption)
+        Dim item As ToolStripItem = AllControls(resCode.fMain).OfType(Of MenuStrip)().SelectMany(Function(m) MenuItems(m.Items)).First(Function(i) i.Text.Replace("&", "") = sCaption)
         item.PerformClick()
+        Application.DoEvents()
     End Sub
 
     Private Shared Function MenuItems(ByVal items As ToolStripItemCollection) As IEnumerable(Of ToolStripItem)
         Return items.Cast(Of ToolStripItem)().SelectMany(Function(i) New ToolStripItem() {i}.Concat(If(TypeOf i Is ToolStripDropDownItem, MenuItems(CType(i, ToolStripDropDownItem).DropDownItems), Enumerable.Empty(Of ToolStripItem)())))
     End Function
 
-    Private Shared Function AllControls(ByVal c As Control) As IEnumerable(Of Control)
+    Friend Shared Function AllControls(ByVal c As Control) As IEnumerable(Of Control)
         Return c.Controls.Cast(Of Control)().SelectMany(Function(x) New Control() {x}.Concat(AllControls(x)))
     End Function
 
@@ -95,6 +105,207 @@ Public Class CardFilingTests
         Return all.Values.Cast(Of clImage)().Select(Function(i) Path.GetFileName(i.sFullPath)).OrderBy(Function(f) f).ToArray()
     End Function
 
+    Private Shared Function Catalogued(ByVal sFile As String) As imageDB.ImageMetaData
+        Return DP.DPDB.dbSession.FindObject(GetType(imageDB.ImageMetaData), New BinaryOperator("FullPath", sFile))
+    End Function
+
+    <Fact>
+    Public Sub LoadCardCopiesIntoANewShootRenamedWithABackupSidecarsAndCatalogRows()
+        Dim sCard As String = Card("card-copy", "IMG_0001.jpg", "IMG_0002.jpg")
+        File.WriteAllText(Path.Combine(sCard, "IMG_0001.thm"), "thumb")
+        Dim sArchive As String = Path.Combine(Program.Root, "archive")
+        Directory.CreateDirectory(sArchive)
+        SaveSetting(DP.dpLicense_Renamed.AppName, "Settings", "image_backup_folder", sArchive)
+        Dim nLoaded As Integer = resCode.gStats.NLoaded
+        Using boxes As New Answers
+            ClickMenu("Load Card")
+            Dim wiz As frmLoadCardWiz = resCode.fMain.fGetPhotos
+            wiz.ctlDrives.SelectedFolder.PathName = sCard
+            wiz.txtNewShootName.Text = "Herons"
+            wiz.chkCopyImages.Checked = True
+            wiz.chkImageRename.Checked = True
+            wiz.txtImageRename.Text = "%Y%M%D-%F"
+            wiz.chkBackupFolder.Checked = True
+            PressWizard(wiz.wizLoadCard, "Next >")
+            PressWizard(wiz.wizLoadCard, "Next >")
+            Assert.Equal("Copy  2 images from: " & sCard & " to: Shoot Herons", wiz.lblLoadAction.Text)
+            PressWizard(wiz.wizLoadCard, "Next >")
+            PressWizard(wiz.wizLoadCard, "Finish")
+            boxes.AssertNone()
+            Assert.False(wiz.Visible)
+        End Using
+        Dim sShoot As String = Path.Combine(Program.Root, "shoots", "Herons")
+        Assert.Equal(New String() {"20060714-IMG_0001.jpg", "20060714-IMG_0001.thm", "20060714-IMG_0002.jpg"}, Names(sShoot, "2006*"))
+        Assert.Equal(New String() {"20060714-IMG_0001.jpg", "20060714-IMG_0002.jpg"}, Names(Directory.GetDirectories(sArchive).Single()))
+        Assert.Equal(3, Names(sCard).Length)
+        Assert.Equal("Heron at dawn", Catalogued(Path.Combine(sShoot, "20060714-IMG_0002.jpg")).IPTC.Caption)
+        Assert.Contains("Herons", resCode.fMain.cProjects.Groups(0).ItemLinks.Cast(Of DevExpress.XtraNavBar.NavBarItemLink)().Select(Function(l) l.Item.Caption))
+        Assert.Equal(nLoaded + 2, resCode.gStats.NLoaded)
+    End Sub
+
+    <Fact>
+    Public Sub LoadCardMovesIntoAnExistingShootWithACustomCaption()
+        Dim sCard As String = Card("card-move", "IMG_0001.jpg")
+        Dim typeCaption As Action(Of Form) = Sub(f)
+                                                 AllControls(f).First(Function(c) c.Name = "txtIPTCCaption").Text = "Egret fishing"
+                                                 Answers.Press("OK")(f)
+                                             End Sub
+        Using boxes As New Answers(typeCaption)
+            ClickMenu("Load Card")
+            Dim wiz As frmLoadCardWiz = resCode.fMain.fGetPhotos
+            wiz.ctlDrives.SelectedFolder.PathName = sCard
+            wiz.ctlShootCombo.SelectedIndex = wiz.ctlShootCombo.Items.IndexOf("Egrets")
+            wiz.chkCopyImages.Checked = False
+            wiz.chkImageRename.Checked = False
+            wiz.chkBackupFolder.Checked = False
+            PressWizard(wiz.wizLoadCard, "Next >")
+            PressWizard(wiz.wizLoadCard, "Next >")
+            wiz.btnCustomCaption.PerformClick()
+            PressWizard(wiz.wizLoadCard, "Next >")
+            PressWizard(wiz.wizLoadCard, "Finish")
+            Assert.Single(boxes.Texts) ' the caption window
+        End Using
+        Dim sLoaded As String = Path.Combine(Program.Root, "shoots", "Egrets", "IMG_0001.jpg")
+        Assert.Empty(Names(sCard))
+        Dim img As New clImage
+        img.Init(sLoaded, True)
+        Assert.Equal(0, img.MetaLoad(DP.DPDB.dbSession, True, False, False, True))
+        Assert.Equal("Egret fishing", img.Meta.IPTC.Caption)
+        Assert.Equal("Egret fishing", Catalogued(sLoaded).IPTC.Caption)
+    End Sub
+
+    <Fact>
+    Public Sub LoadCardPagesRefuseAMissingCardAnEmptySubFolderPatternAndNoShoot()
+        Dim sCard As String = Card("card-checks", "IMG_0001.jpg")
+        Using boxes As New Answers
+            ClickMenu("Load Card")
+            Dim wiz As frmLoadCardWiz = resCode.fMain.fGetPhotos
+            wiz.ctlDrives.SelectedFolder.PathName = Path.Combine(sCard, "missing")
+            PressWizard(wiz.wizLoadCard, "Next >")
+            PressWizard(wiz.wizLoadCard, "Next >")
+            Assert.Same(wiz.pgGetDestination, wiz.wizLoadCard.SelectedPage)
+            wiz.ctlDrives.SelectedFolder.PathName = sCard
+            wiz.lblFilingLocation.Text = sCabinet
+            wiz._optAddToShoot_2.Checked = True
+            wiz.chkSubFolder.Checked = True
+            wiz.txtSubFolder.Text = ""
+            PressWizard(wiz.wizLoadCard, "Next >")
+            wiz._optAddToShoot_0.Checked = True
+            wiz.ctlShootCombo.SelectedIndex = -1
+            wiz._optAddToShoot_0.Checked = True
+            PressWizard(wiz.wizLoadCard, "Next >")
+            Assert.Same(wiz.pgGetDestination, wiz.wizLoadCard.SelectedPage)
+            Assert.Equal(3, boxes.Texts.Count)
+            Assert.Contains("does not exist", boxes.Texts(0))
+            Assert.Contains("sub-folder pattern", boxes.Texts(1))
+            Assert.Contains("No filing option selected", boxes.Texts(2))
+            PressWizard(wiz.wizLoadCard, "Cancel")
+        End Using
+        Assert.Single(Names(sCard))
+    End Sub
+
+    <Fact>
+    Public Sub CardInsertedOffersToLoadItAndOpensTheWizard()
+        ' WM_DEVICECHANGE, DBT_DEVICEARRIVAL of a volume on drive E (bit 4).
+        Dim device As New DP.WinDevice With {.MySize = 20, .DeviceType = 2, .UnitMask = 16}
+        Dim ptr As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(20)
+        Runtime.InteropServices.Marshal.StructureToPtr(device, ptr, False)
+        Using boxes As New Answers(Answers.Press("Yes"))
+            Dim m As Message = Message.Create(resCode.fMain.Handle, 537, New IntPtr(32768), ptr)
+            GetType(Form).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(resCode.fMain, New Object() {m})
+            Application.DoEvents()
+            Assert.Contains("as drive: E.", boxes.Texts.Single())
+        End Using
+        Runtime.InteropServices.Marshal.FreeHGlobal(ptr)
+        Assert.True(resCode.fMain.fGetPhotos.Visible)
+        ' No removable drive E here: the card picker is left on the drives list.
+        Assert.Equal(EvreVan.TPTxCSIDL.csidlDrives, resCode.fMain.fGetPhotos.ctlDrives.SelectedFolder.CSIDL)
+        resCode.fMain.fGetPhotos.Close()
+    End Sub
+
+    <Fact>
+    Public Sub FilesDroppedOnTheTreeAreFiledThereByNamePattern()
+        Dim sCard As String = Card("dropped", "IMG_0001.jpg")
+        Dim sDest As String = Path.Combine(sCabinet, "Dropped")
+        Directory.CreateDirectory(sDest)
+        Dim byPattern As Action(Of Form) = Sub(f)
+                                               Dim fd As frmFileDialog = CType(f, frmFileDialog)
+                                               fd._optMoveCopy_0.Checked = True
+                                               fd.txtImageRename.Text = "%Y-%F"
+                                               fd.OKButton.PerformClick()
+                                           End Sub
+        Using boxes As New Answers(byPattern)
+            DropOn(SelectFolder(sDest), Path.Combine(sCard, "IMG_0001.jpg"))
+            Assert.Single(boxes.Texts)
+        End Using
+        Assert.Equal(New String() {"2006-IMG_0001.jpg"}, Names(sDest, "*.jpg"))
+        Assert.Empty(Names(sCard))
+        Assert.NotNull(Catalogued(Path.Combine(sDest, "2006-IMG_0001.jpg")))
+    End Sub
+
+    <Fact>
+    Public Sub AFolderDroppedOnTheTreeStaysWhereItIs()
+        Dim sFolder As String = Card("drop-folder", "IMG_0001.jpg")
+        Using boxes As New Answers
+            DropOn(SelectFolder(sCabinet), sFolder)
+            Assert.Contains("Can not currently move Folders", boxes.Texts.Single())
+        End Using
+        Assert.Single(Names(sFolder))
+        Assert.Empty(Directory.GetDirectories(sCabinet, "drop-folder"))
+    End Sub
+
+    <Fact>
+    Public Sub TreeFileImagesHereFilesTheLightTablesSelectionIntoThatFolder()
+        Dim sShown As String = Card("file-here", "IMG_0001.jpg")
+        Dim sDest As String = Path.Combine(sCabinet, "Here")
+        Directory.CreateDirectory(sDest)
+        Dim bySequence As Action(Of Form) = Sub(f)
+                                                Dim fd As frmFileDialog = CType(f, frmFileDialog)
+                                                fd._optDest_0.Checked = True
+                                                fd._optMoveCopy_1.Checked = True
+                                                fd.optRename0.Checked = True
+                                                fd.txtFilingCode.Text = "Here_"
+                                                fd.OKButton.PerformClick()
+                                            End Sub
+        Using boxes As New Answers(bySequence)
+            imgCode.pubImages.DisplayFolder(sShown, True)
+            imgCode.pubImages.SelectAll()
+            TreeCommand(SelectFolder(sDest), "File images here...")
+            Assert.Single(boxes.Texts)
+        End Using
+        Assert.Equal(New String() {"Here_0001.jpg"}, Names(sDest, "*.jpg"))
+        Assert.Single(Names(sShown))
+    End Sub
+
+    <Fact>
+    Public Sub QuickFileFilesIntoARecentFolderAndExplainsAnEmptyOrStaleList()
+        Dim sShown As String = Card("quick", "IMG_0001.jpg")
+        Dim sDest As String = Path.Combine(sCabinet, "Quick")
+        Dim sGone As String = Path.Combine(sCabinet, "Gone")
+        Directory.CreateDirectory(sDest)
+        Dim byName As Action(Of Form) = Sub(f)
+                                            Dim fd As frmFileDialog = CType(f, frmFileDialog)
+                                            fd._optDest_0.Checked = True
+                                            fd._optMoveCopy_0.Checked = True
+                                            fd.optRename3.Checked = True
+                                            fd.OKButton.PerformClick()
+                                        End Sub
+        Using boxes As New Answers(Answers.Press("OK"), Answers.Press("OK"), byName)
+            ClickMenu("Quick File")
+            Assert.Contains("Quick File remembers", boxes.Texts(0))
+            resCode.fMain.listRecentFolders.Strings.Add(sGone)
+            resCode.fMain.listRecentFolders.Strings.Add(sDest)
+            imgCode.pubImages.DisplayFolder(sShown, True)
+            imgCode.pubImages.SelectAll()
+            ClickMenu(sGone)
+            Assert.Contains(sGone & " no longer exists", boxes.Texts(1))
+            ClickMenu(sDest)
+            Assert.Equal(3, boxes.Texts.Count)
+        End Using
+        Assert.Equal(New String() {"IMG_0001.jpg"}, Names(sDest, "*.jpg"))
+        Assert.Empty(Names(sShown))
+    End Sub
+
     <Fact>
     Public Sub FolderTreeDoubleClickShowsTheFolderAndKeepsItInQuickFile()
         Dim sDir As String = Card(Path.Combine("cabinet", "Herons"), "IMG_0001.jpg", "IMG_0002.jpg")
@@ -127,13 +338,13 @@ Friend Class Answers
 
     ''' <summary>Presses the window's button of this text.</summary>
     Friend Shared Function Press(ByVal sButton As String) As Action(Of Form)
-        Return Sub(f) f.Controls.Cast(Of Control)().OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = sButton).PerformClick()
+        Return Sub(f) CardFilingTests.AllControls(f).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = sButton).PerformClick()
     End Function
 
     ''' <summary>Types the answer into the window's text box and presses OK.</summary>
     Friend Shared Function Type(ByVal sText As String) As Action(Of Form)
         Return Sub(f)
-                   f.Controls.Cast(Of Control)().OfType(Of TextBox)().First().Text = sText
+                   CardFilingTests.AllControls(f).OfType(Of TextBox)().First().Text = sText
                    Press("OK")(f)
                End Sub
     End Function
@@ -144,6 +355,7 @@ Friend Class Answers
                 ' Mono keeps a message box's text in this field of its form.
                 Dim fiText As Reflection.FieldInfo = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
                 Texts.Add(f.Text & ": " & If(fiText Is Nothing, "", CStr(fiText.GetValue(f))))
+                Console.WriteLine("DEBUG " & f.GetType().Name & " " & Texts.Last())
                 If queue.Count > 0 Then queue.Dequeue()(f) Else f.Close()
             End If
         Next
