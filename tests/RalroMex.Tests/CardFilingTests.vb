@@ -130,7 +130,7 @@ Public Class CardFilingTests
             PressWizard(wiz.wizLoadCard, "Next >")
             Assert.Equal("Copy  2 images from: " & sCard & " to: Shoot Herons", wiz.lblLoadAction.Text)
             PressWizard(wiz.wizLoadCard, "Next >")
-            PressWizard(wiz.wizLoadCard, "Finish")
+            PressWizard(wiz.wizLoadCard, "Start")
             boxes.AssertNone()
             Assert.False(wiz.Visible)
         End Using
@@ -162,7 +162,7 @@ Public Class CardFilingTests
             PressWizard(wiz.wizLoadCard, "Next >")
             wiz.btnCustomCaption.PerformClick()
             PressWizard(wiz.wizLoadCard, "Next >")
-            PressWizard(wiz.wizLoadCard, "Finish")
+            PressWizard(wiz.wizLoadCard, "Start")
             Assert.Single(boxes.Texts) ' the caption window
         End Using
         Dim sLoaded As String = Path.Combine(Program.Root, "shoots", "Egrets", "IMG_0001.jpg")
