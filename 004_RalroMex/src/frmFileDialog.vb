@@ -381,7 +381,7 @@ Public Class frmFileDialog
 						lSequenceNumber = lSequenceNumber + 1
 					Loop While System.IO.File.Exists(sNewName)
 				ElseIf optRename4.Checked Then
-					cLclImage.MetaLoad(DpDB.dbSession, False, True, False, False)
+					cLclImage.MetaLoad(DpDB.dbSession, False, True, False, True)
 					sNewName = System.IO.Path.Combine(sDest, fileCode.fileNamePattern(txtImageRename.Text, cLclImage.Meta, cLclImage.sFullPath) & System.IO.Path.GetExtension(cLclImage.sFullPath))
 				Else
 					sNewName = System.IO.Path.Combine(sDest, System.IO.Path.GetFileName(cLclImage.sFullPath))
