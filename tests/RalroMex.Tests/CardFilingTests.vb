@@ -40,6 +40,11 @@ Public Class CardFilingTests
         Application.DoEvents()
     End Sub
 
+    ''' <summary>The tool bar's Quick File button.</summary>
+    Private Shared Function QuickFile() As ToolStripSplitButton
+        Return AllControls(resCode.fMain).OfType(Of ToolStrip)().SelectMany(Function(m) m.Items.OfType(Of ToolStripSplitButton)()).First(Function(i) i.Text = "Quick File")
+    End Function
+
     Private Shared Function MenuItems(ByVal items As ToolStripItemCollection) As IEnumerable(Of ToolStripItem)
         Return items.Cast(Of ToolStripItem)().SelectMany(Function(i) New ToolStripItem() {i}.Concat(If(TypeOf i Is ToolStripDropDownItem, MenuItems(CType(i, ToolStripDropDownItem).DropDownItems), Enumerable.Empty(Of ToolStripItem)())))
     End Function
@@ -230,6 +235,7 @@ Public Class CardFilingTests
         Directory.CreateDirectory(sDest)
         Dim byPattern As Action(Of Form) = Sub(f)
                                                Dim fd As frmFileDialog = CType(f, frmFileDialog)
+                                               fd._optDest_0.Checked = True
                                                fd._optMoveCopy_0.Checked = True
                                                fd.txtImageRename.Text = "%Y-%F"
                                                fd.OKButton.PerformClick()
@@ -291,15 +297,15 @@ Public Class CardFilingTests
                                             fd.OKButton.PerformClick()
                                         End Sub
         Using boxes As New Answers(Answers.Press("OK"), Answers.Press("OK"), byName)
-            ClickMenu("Quick File")
+            QuickFile().PerformButtonClick()
             Assert.Contains("Quick File remembers", boxes.Texts(0))
             resCode.fMain.listRecentFolders.Strings.Add(sGone)
             resCode.fMain.listRecentFolders.Strings.Add(sDest)
             imgCode.pubImages.DisplayFolder(sShown, True)
             imgCode.pubImages.SelectAll()
-            ClickMenu(sGone)
+            QuickFile().DropDownItems.Cast(Of ToolStripItem)().First(Function(i) i.Text.EndsWith(sGone)).PerformClick()
             Assert.Contains(sGone & " no longer exists", boxes.Texts(1))
-            ClickMenu(sDest)
+            QuickFile().DropDownItems.Cast(Of ToolStripItem)().First(Function(i) i.Text.EndsWith(sDest)).PerformClick()
             Assert.Equal(3, boxes.Texts.Count)
         End Using
         Assert.Equal(New String() {"IMG_0001.jpg"}, Names(sDest, "*.jpg"))
