@@ -21,6 +21,9 @@ Public Class CardFilingTests
             If settings(add.@key) Is Nothing Then settings.Add(add.@key, add.@value)
         Next
         Directory.CreateDirectory(sCabinet)
+        Directory.CreateDirectory(Path.Combine(Program.Root, "layouts"))
+        Directory.CreateDirectory(Path.Combine(Program.Root, "Archives"))
+        SaveSetting(DP.dpLicense_Renamed.AppName, "Settings", "image_backup_folder", Path.Combine(Program.Root, "Archives"))
         Directory.CreateDirectory(Path.Combine(Program.Root, "shoots", "Egrets"))
         SaveSetting(DP.dpLicense_Renamed.AppName, "Settings", "disable_update_check", "True")
         Using boxes As New Answers
@@ -64,7 +67,9 @@ Public Class CardFilingTests
         Return CType(resCode.fMain.ctlDirTree.Controls(0), TreeView)
     End Function
 
-    Private Shared Function SelectFolder(ByVal sDir As String) As TreeNode
+    Private Function SelectFolder(ByVal sDir As String) As TreeNode
+        ' The tree reads the folders again (it does not watch for new ones).
+        resCode.fMain.ctlDirTree.BaseFolder.PathName = sCabinet
         resCode.fMain.ctlDirTree.SelectedFolder.PathName = sDir
         Application.DoEvents()
         Return Tree().SelectedNode
@@ -312,6 +317,167 @@ Public Class CardFilingTests
         Assert.Empty(Names(sShown))
     End Sub
 
+    ''' <summary>Waits (pumping the window's messages) until the condition holds or ten seconds pass.</summary>
+    Private Shared Function WaitFor(ByVal condition As Func(Of Boolean)) As Boolean
+        Dim until As Date = Now.AddSeconds(10)
+        Do Until condition() OrElse Now > until
+            Application.DoEvents()
+            Threading.Thread.Sleep(50)
+        Loop
+        Return condition()
+    End Function
+
+    ''' <summary>The catalog row of a file as a new session reads it (the cataloguing thread writes it).</summary>
+    Private Shared Function Reread(ByVal sFile As String) As imageDB.ImageMetaData
+        Dim session As New Session With {.ConnectionString = DP.DPDB.dbSession.ConnectionString}
+        Return session.FindObject(GetType(imageDB.ImageMetaData), New BinaryOperator("FullPath", sFile))
+    End Function
+
+    <Fact>
+    Public Sub NewFilingFolderAndTreeSubFolderAreMadeInTheSelectedFolderAndNeedOne()
+        Dim sDir As String = Path.Combine(sCabinet, "Parent")
+        Directory.CreateDirectory(sDir)
+        Using boxes As New Answers
+            SelectFolder(sDir)
+            ClickMenu("New Filing Folder")
+            TreeCommand(SelectFolder(sDir), "Create New Sub-Folder")
+            boxes.AssertNone()
+            Tree().SelectedNode = Nothing
+            ClickMenu("New Filing Folder")
+            Assert.Contains("Unable to create new folder in", boxes.Texts.Single())
+        End Using
+        Assert.Equal(New String() {"New Folder", "New Folder (2)"}, Directory.GetDirectories(sDir).Select(Function(d) Path.GetFileName(d)).OrderBy(Function(d) d).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub TreeCatalogFolderAddsTheImagesAndForceReCatalogReadsThemAgain()
+        Dim sDir As String = Card(Path.Combine("cabinet", "ToCatalog"), "IMG_0001.jpg")
+        Dim sFile As String = Path.Combine(sDir, "IMG_0001.jpg")
+        Using boxes As New Answers(Answers.Press("Yes"))
+            TreeCommand(SelectFolder(sDir), "Catalog Folder")
+            Assert.True(WaitFor(Function() Reread(sFile) IsNot Nothing))
+            Assert.Contains("About to catalog all images in", boxes.Texts.Single())
+        End Using
+        Dim row As imageDB.ImageMetaData = Catalogued(sFile)
+        row.IPTC.Caption = "changed in the catalog only"
+        row.IPTC.Save()
+        Assert.Equal("changed in the catalog only", Reread(sFile).IPTC.Caption)
+        Using boxes As New Answers
+            TreeCommand(SelectFolder(sDir), "Force Re-Catalog Folder")
+            Assert.True(WaitFor(Function() Reread(sFile).IPTC.Caption = "Heron at dawn"))
+            boxes.AssertNone()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TreeGenerateThumbnailsMakesTheFoldersPreviews()
+        Dim sDir As String = Card(Path.Combine("cabinet", "Thumbs"), "IMG_0001.jpg")
+        Dim sCache As String = DP.dpSettings_Renamed.sPreviewDir
+        Dim before As Integer = Directory.GetFiles(sCache, "*", SearchOption.AllDirectories).Length
+        Using boxes As New Answers
+            TreeCommand(SelectFolder(sDir), "Generate Thumbnails for Folder")
+            Assert.True(WaitFor(Function() Directory.GetFiles(sCache, "*", SearchOption.AllDirectories).Length > before))
+            boxes.AssertNone()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TreeCreateStockFileListWritesTheFolderTreeIntoAWordDocument()
+        Dim sDir As String = Path.Combine(sCabinet, "Stock")
+        Directory.CreateDirectory(Path.Combine(sDir, "Birds", "Herons"))
+        Dim sDocs As String = Environment.GetFolderPath(Environment.SpecialFolder.Personal)
+        If Directory.Exists(Path.Combine(sDocs, "Documents")) Then sDocs = Path.Combine(sDocs, "Documents")
+        Dim started As Date = Now.AddSeconds(-1)
+        Using boxes As New Answers
+            TreeCommand(SelectFolder(sDir), "Create Stock File List")
+            boxes.AssertNone()
+        End Using
+        Dim sDoc As String = Directory.GetFiles(sDocs, "Document*.txt").Single(Function(f) File.GetLastWriteTime(f) >= started)
+        Dim sText As String = File.ReadAllText(sDoc)
+        File.Delete(sDoc)
+        Assert.Contains("Birds", sText)
+        Assert.Contains("Herons", sText)
+    End Sub
+
+    <Fact>
+    Public Sub RenameImagesInFolderNumbersThemWithThePrefixAndSaysWhenThereAreNone()
+        Dim sDir As String = Card("rename", "IMG_0001.jpg", "IMG_0002.jpg")
+        Using boxes As New Answers(Answers.Press("Yes"), Answers.Type("Egret_"), Answers.Type("0010"))
+            imgCode.pubImages.DisplayFolder(sDir, True)
+            ClickMenu("Rename images in folder")
+            Assert.Equal(3, boxes.Texts.Count)
+        End Using
+        Assert.Equal(New String() {"Egret_0010.jpg", "Egret_0011.jpg"}, Names(sDir, "*.jpg"))
+        Assert.Contains("SequenceNumber=0012", File.ReadAllText(Path.Combine(sDir, "dpinfo.txt")))
+        Dim sEmpty As String = Path.Combine(Program.Root, "rename-empty")
+        Directory.CreateDirectory(sEmpty)
+        Using boxes As New Answers
+            imgCode.pubImages.DisplayFolder(sEmpty, True)
+            ClickMenu("Rename images in folder")
+            Assert.Contains("No images to rename", boxes.Texts.Single())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OpenExternalFolderShowsTheChosenFolderAndKeepsIt()
+        Dim sDir As String = Card("external", "IMG_0001.jpg")
+        Dim choose As EventHandler = Sub() resCode.fMain.ctlFolderBrowser.SelectedFolder.PathName = sDir
+        AddHandler resCode.fMain.ctlFolderBrowser.OnFormShow, choose
+        Using boxes As New Answers(Answers.Press("OK"))
+            ClickMenu("Open External Folder")
+            Assert.Single(boxes.Texts)
+        End Using
+        RemoveHandler resCode.fMain.ctlFolderBrowser.OnFormShow, choose
+        Assert.Equal(sDir, GetSetting(DP.dpLicense_Renamed.AppName, "Settings", "ExternalFolder", ""))
+        Assert.Equal(New String() {"IMG_0001.jpg"}, Shown())
+    End Sub
+
+    <Fact>
+    Public Sub WatchForImagesShowsANewImageInTheShootFolderOnlyWhenAgreed()
+        Dim sShots As String = DP.DefaultShootFolder
+        Using boxes As New Answers(Answers.Press("No"))
+            ClickMenu("Watch for Images (Wireless or Tethered)")
+            Assert.Contains("for new images?", boxes.Texts.Single())
+        End Using
+        Assert.Equal("", resCode.fMain.fsWatchImages.Path)
+        ClickMenu("Watch for Images (Wireless or Tethered)")
+        Using boxes As New Answers(Answers.Press("Yes"))
+            ClickMenu("Watch for Images (Wireless or Tethered)")
+            Assert.True(WaitFor(Function() boxes.Texts.Count = 1))
+        End Using
+        Program.CopyData("IMG_0001.jpg", sShots, "IMG_0100.jpg")
+        Assert.True(WaitFor(Function() Shown().Contains("IMG_0100.jpg")))
+        ClickMenu("Watch for Images (Wireless or Tethered)")
+        Assert.False(resCode.fMain.fsWatchImages.EnableRaisingEvents)
+    End Sub
+
+    <Fact>
+    Public Sub ConvertRawConvertsTheSelectionCountsItAndKeepsItsSettings()
+        Dim sDir As String = Card("convert", "IMG_0001.jpg", "IMG_0002.jpg")
+        Using boxes As New Answers
+            imgCode.pubImages.DisplayFolder(sDir, True)
+            imgCode.pubImages.SelectAll()
+            ClickMenu("Convert Raw Images using PS CS")
+            Dim wiz As frmConvertRaw = Application.OpenForms.OfType(Of frmConvertRaw)().Single()
+            wiz.chkJPEG.Checked = True
+            wiz.chkSubFolder.Checked = True
+            wiz.txtSubFolder.Text = "converted"
+            PressWizard(wiz.wizConvertRaw, "Next >")
+            PressWizard(wiz.wizConvertRaw, "Next >")
+            PressWizard(wiz.wizConvertRaw, "Next >")
+            PressWizard(wiz.wizConvertRaw, "Next >")
+            Assert.Equal("2 images converted.", wiz.lblCount.Text)
+            PressWizard(wiz.wizConvertRaw, "Finish")
+            boxes.AssertNone()
+            Assert.True(wiz.IsDisposed)
+        End Using
+        Assert.Equal(2, Directory.GetFiles(Path.Combine(sDir, "converted")).Length)
+        Dim again As New frmConvertRaw
+        Assert.True(again.chkSubFolder.Checked)
+        Assert.Equal("converted", again.txtSubFolder.Text)
+        again.Dispose()
+    End Sub
+
     <Fact>
     Public Sub FolderTreeDoubleClickShowsTheFolderAndKeepsItInQuickFile()
         Dim sDir As String = Card(Path.Combine("cabinet", "Herons"), "IMG_0001.jpg", "IMG_0002.jpg")
@@ -333,7 +499,7 @@ End Class
 Friend Class Answers
     Implements IDisposable
     Friend ReadOnly Texts As New List(Of String)
-    Private ReadOnly queue As Queue(Of Action(Of Form))
+    Private queue As Queue(Of Action(Of Form))
     Private ReadOnly seen As New HashSet(Of Form)
     Private WithEvents tmrWatch As New Timer With {.Interval = 100}
 
@@ -361,8 +527,19 @@ Friend Class Answers
                 ' Mono keeps a message box's text in this field of its form.
                 Dim fiText As Reflection.FieldInfo = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
                 Texts.Add(f.Text & ": " & If(fiText Is Nothing, "", CStr(fiText.GetValue(f))))
-                Console.WriteLine("DEBUG " & f.GetType().Name & " " & Texts.Last())
-                If queue.Count > 0 Then queue.Dequeue()(f) Else f.Close()
+                If queue.Count = 0 Then
+                    f.Close()
+                    Continue For
+                End If
+                Dim answer As Action(Of Form) = queue.Dequeue()
+                Try
+                    answer(f)
+                Catch ex As InvalidOperationException
+                    ' A window still being built has no buttons yet: answered at a later tick.
+                    seen.Remove(f)
+                    Texts.RemoveAt(Texts.Count - 1)
+                    queue = New Queue(Of Action(Of Form))(New Action(Of Form)() {answer}.Concat(queue))
+                End Try
             End If
         Next
     End Sub
