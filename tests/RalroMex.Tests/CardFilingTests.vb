@@ -503,6 +503,7 @@ Friend Class Answers
     Friend ReadOnly Texts As New List(Of String)
     Private queue As Queue(Of Action(Of Form))
     Private ReadOnly seen As New HashSet(Of Form)
+    Private iRetries As Integer
     Private WithEvents tmrWatch As New Timer With {.Interval = 100}
 
     Public Sub New(ByVal ParamArray answers() As Action(Of Form))
@@ -548,12 +549,18 @@ Friend Class Answers
                 Dim answer As Action(Of Form) = queue.Dequeue()
                 Try
                     answer(f)
-                Catch ex As InvalidOperationException
-                    ' A window still being built has no buttons yet: answered at a later tick.
+                Catch ex As InvalidOperationException When iRetries < 50
+                    ' A window still being built has no buttons yet: answered at a later tick
+                    ' (a window the answer never fits is closed after five seconds).
+                    iRetries += 1
                     seen.Remove(f)
                     Texts.RemoveAt(Texts.Count - 1)
                     queue = New Queue(Of Action(Of Form))(New Action(Of Form)() {answer}.Concat(queue))
+                    Continue For
+                Catch ex As InvalidOperationException
+                    f.Close()
                 End Try
+                iRetries = 0
             End If
         Next
     End Sub
