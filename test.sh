@@ -8,11 +8,15 @@ runner="$(ls -d "${NUGET_PACKAGES:-$HOME/.nuget/packages}"/xunit.runner.console/
 mapfile -t dlls < <(ls tests/*/bin/Release/net48/*.Tests.dll 2>/dev/null || true)
 if [ ${#dlls[@]} -eq 0 ]; then echo "0 passed, 0 failed"; exit 0; fi
 out="$(mktemp -d)"
-run=(mono "$runner")
-if [ -z "${DISPLAY:-}" ]; then run=(xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner"); fi
+run=(timeout 600 mono "$runner")
+if [ -z "${DISPLAY:-}" ]; then run=(timeout 600 xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner"); fi
 status=0
 for dll in "${dlls[@]}"; do
-  ( cd "$(dirname "$dll")" && "${run[@]}" "$(basename "$dll")" -noappdomain -parallel none -xml "$out/$(basename "$dll").xml" ) || status=1
+  # RalroMex's tests drive one program whose background threads and windows are process-wide: a process per class.
+  classes=(""); [[ $dll == */RalroMex.Tests.dll ]] && mapfile -t classes < <(grep -l "<Fact>" tests/RalroMex.Tests/*.vb | xargs grep -ho "^Public Class \w*" | sed 's/Public Class /-class RalroMex.Tests./')
+  for c in "${classes[@]}"; do
+    ( cd "$(dirname "$dll")" && "${run[@]}" "$(basename "$dll")" $c -noappdomain -parallel none -xml "$out/$(basename "$dll")${c##*.}.xml" ) || status=1
+  done
 done
 python3 - "$out" <<'PY'
 import glob, sys, xml.etree.ElementTree as ET
