@@ -524,11 +524,11 @@ Public Class clICache
                 Exit Function
             End If
 
-            ' Each source path becomes one flat file name: "\" turns into "-+-", ":" into
+            ' Each source path becomes one flat file name: the separator ("\") turns into "-+-", ":" into
             ' "-++-" and "." into "-+++-", then ".cmp" is added. C:\Pics\a.jpg gives
             ' C-++--+-Pics-+-a-+++-jpg.cmp. cacheTargetExists undoes this mapping, so both
             ' must change together.
-            sTempImagePath = Replace(sImagePath, "\", "-+-", 1, Len(sImagePath), CompareMethod.Text)
+            sTempImagePath = Replace(sImagePath, System.IO.Path.DirectorySeparatorChar, "-+-", 1, Len(sImagePath), CompareMethod.Text)
             sTempImagePath = Replace(sTempImagePath, ":", "-++-", 1, Len(sTempImagePath), CompareMethod.Text)
             sTempImagePath = Replace(sTempImagePath, ".", "-+++-", 1, Len(sTempImagePath), CompareMethod.Text)
 
@@ -655,7 +655,7 @@ Public Class clICache
             ' cachePath.
             sChk = Replace(sChk, "-+++-", ".", 1, Len(sChk), CompareMethod.Text)
             sChk = Replace(sChk, "-++-", ":", 1, Len(sChk), CompareMethod.Text)
-            sChk = Replace(sChk, "-+-", "\", 1, Len(sChk), CompareMethod.Text)
+            sChk = Replace(sChk, "-+-", System.IO.Path.DirectorySeparatorChar, 1, Len(sChk), CompareMethod.Text)
 
             If File.Exists(sChk) Then
                 Return True
