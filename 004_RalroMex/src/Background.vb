@@ -1049,7 +1049,8 @@ Keep_Looping:
     ''' </summary>
     Public Sub backSetStatus(ByVal sLeft As String, ByVal sMiddle As String, ByVal sRight As String, ByVal bBackground As Boolean, Optional ByVal bRefresh As Boolean = False)
         Static bInSetStatus As Boolean = False
-        If bBackground AndAlso resCode.fMain.bInPreview Then
+        ' Before the main window exists (the setup wizard catalogs from IniInit) there is no status bar.
+        If resCode.fMain Is Nothing OrElse (bBackground AndAlso resCode.fMain.bInPreview) Then
             Exit Sub
         End If
 

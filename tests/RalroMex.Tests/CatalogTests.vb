@@ -34,4 +34,24 @@ Public Class CatalogTests
         Assert.NotNull(Find(DP.DPDB.dbSession, row.FullPath))
         Assert.Single(Directory.GetFiles(Path.Combine(Program.Root, "Catalogs"), "RalroMex_Catalog-*.mdb"))
     End Sub
+    <Fact>
+    Public Sub SetupWizardsCatalogingBeforeTheMainWindowCatalogsEachImage()
+        ' The setup wizard queues the folder from IniInit, before Main makes the main window.
+        Assert.Null(resCode.fMain)
+        Dim sImage As String = Program.CopyData("IMG_0001.jpg", "wizard-catalog")
+        DP.DPDB.CatalogFolder(Path.GetDirectoryName(sImage), True, True, False)
+        Dim until As Date = Now.AddSeconds(20)
+        Dim bFound As Boolean
+        While Not bFound AndAlso Now < until
+            Threading.Thread.Sleep(100)
+            SyncLock DP.MetaSaveLock
+                bFound = Find(DP.DPDB.dbSession, sImage) IsNot Nothing
+            End SyncLock
+        End While
+        Assert.True(bFound)
+        Threading.Thread.Sleep(500)
+        Using s As New FileStream(Path.Combine(Program.Root, "dpevent.log"), FileMode.Open, FileAccess.Read, FileShare.ReadWrite), r As New StreamReader(s)
+            Assert.DoesNotContain("Failed to catalog image", r.ReadToEnd())
+        End Using
+    End Sub
 End Class
