@@ -25,6 +25,8 @@ Public Class StartProcessTests
             End Try
         End Using
         Assert.Equal(DP.DP_DK_SHORT, Setting("options", "zoom_string_2"))
+        ' With the trial's start date, encoded.
+        Assert.NotEqual("", Setting("options", "zoom2_time_2"))
     End Sub
 
     <Fact>
