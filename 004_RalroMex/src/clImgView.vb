@@ -575,9 +575,8 @@ Public Class clImgView
                     End If
                 Else
                     Try
-                        ' A zero handle paints the caption and key with no bitmap and no glyphs. A cell that
-                        ' the preview thread has painted in the meantime keeps its thumbnail and glyphs.
-                        If bForce OrElse Not ImgList.HasImage(cell) Then PaintCell(cell, 0, tmpImage, tmpImage.lIndex, True)
+                        ' A zero handle paints the caption and key with no bitmap and no glyphs.
+                        PaintCell(cell, 0, tmpImage, tmpImage.lIndex, True)
                         DP.dpLog("SETCELL AFTER ELSE PAINTCELL: ", tmpImage.sFullPath, False)
                     Catch ex As Exception
                         dpEx(ex, "setting no bitmap in cell for image file: " + tmpImage.sFullPath, True)
