@@ -452,6 +452,7 @@ Partial Friend Class frmSubmission
                 ' Entries are filled in directory listing order starting at 0; SetSubmission
                 ' indexes them the same way.
                 i = UBound(SubmissionTemplateArray)
+                SubmissionTemplateArray(i) = New DP_Submission_Settings
 
                 With SubmissionTemplateArray(i)
                     .sName = iniCode.iniGet(tempFullFileName, "Name", "(un-named)")

@@ -128,4 +128,50 @@ Public Class TreesAndTemplatesTests
         End Using
         Assert.Equal(New String() {"Egret"}, picked)
     End Sub
+    ''' <summary>File > Submit Images on a folder of the test image, the form as it opens.</summary>
+    Private Shared Function OpenSubmission(ByVal sFolder As String) As frmSubmission
+        MainWindow.ShowFolder(Path.GetDirectoryName(Program.CopyData("IMG_0001.jpg", sFolder)))
+        MainWindow.Click(resCode.fMain.btnSubmitImages)
+        Return Application.OpenForms.OfType(Of frmSubmission)().Single(Function(f) f.Visible)
+    End Function
+
+    <Fact>
+    Public Sub SubmissionTemplateSavedIsListedAndLoadsItsSettingsBack()
+        Dim sTemplate As String = Path.Combine(Program.Root, "templates", "submissions", "Agency.sub")
+        Dim sAppName As String = DP.dpLicense_Renamed.AppName
+        Using boxes As New Dialogs
+            ' The program reads its templates in the section of its own name (the one they are saved in), fixed at the first read.
+            DP.dpLicense_Renamed.AppName = "RalroMex"
+            Dim fSub As frmSubmission
+            Try
+                fSub = OpenSubmission("template")
+            Finally
+                DP.dpLicense_Renamed.AppName = sAppName
+            End Try
+            fSub.chkResize.Checked = True
+            fSub.txtMaxSize.Text = "1600"
+            fSub.txtWatermark.Text = "Heron Press"
+            fSub.chkWebPages.Checked = False
+            boxes.Files.Enqueue(sTemplate)
+            fSub.btnSaveSubmission.PerformClick()
+            Assert.Equal("Save Submission Template as...", boxes.Texts.Single())
+            fSub.CancelButton_Renamed.PerformClick()
+            Dim sIni As String() = File.ReadAllLines(sTemplate)
+            Assert.Contains("ImageSize=1600", sIni)
+            Assert.Contains("Watermark=Heron Press", sIni)
+            ' Opened again, the form lists it; the shipped template and then it are picked.
+            fSub = OpenSubmission("template2")
+            Dim items As String() = fSub.cmbSubmissions.Items.Cast(Of Object)().Select(Function(o) CStr(o)).ToArray()
+            Assert.Equal(New String() {"Agency", "Web"}, items.OrderBy(Function(x) x).ToArray())
+            fSub.cmbSubmissions.SelectedIndex = Array.IndexOf(items, "Web")
+            Assert.Equal("800", fSub.txtMaxSize.Text)
+            Assert.True(fSub.chkWebPages.Checked)
+            fSub.cmbSubmissions.SelectedIndex = Array.IndexOf(items, "Agency")
+            Assert.Equal("1600", fSub.txtMaxSize.Text)
+            Assert.Equal("Heron Press", fSub.txtWatermark.Text)
+            Assert.False(fSub.chkWebPages.Checked)
+            fSub.Dispose()
+            Assert.Single(boxes.Texts)
+        End Using
+    End Sub
 End Class
