@@ -13,11 +13,6 @@ Public Class CaptionsFindTests
         Program.EndMain()
     End Sub
 
-    ''' <summary>Raises a bar item's click as the menu or tool bar does.</summary>
-    Private Shared Sub Click(ByVal item As DevExpress.XtraBars.BarItem)
-        GetType(DevExpress.XtraBars.BarItem).GetMethod("OnViewClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(item, Nothing)
-    End Sub
-
     ''' <summary>Runs act on the dialog of type T once the program shows it (while its ShowDialog waits).</summary>
     Private Shared Function OnDialog(Of T As Form)(ByVal act As Action(Of T)) As Timer
         Dim tmr As New Timer With {.Interval = 100}
@@ -107,7 +102,7 @@ Public Class CaptionsFindTests
                                                        f.btnApply.PerformClick()
                                                        f.OKButton.PerformClick()
                                                    End Sub)
-                Click(resCode.fMain.btnImagePropertiesIPTC)
+                Ui.Click(resCode.fMain.btnImagePropertiesIPTC)
             End Using
             Assert.Empty(Said(boxes))
         End Using
@@ -128,7 +123,7 @@ Public Class CaptionsFindTests
                                                        f.btnApply.PerformClick()
                                                        f.OKButton.PerformClick()
                                                    End Sub)
-                Click(resCode.fMain.btnImagePropertiesIPTC)
+                Ui.Click(resCode.fMain.btnImagePropertiesIPTC)
             End Using
             Assert.Empty(Said(boxes))
         End Using
@@ -147,7 +142,7 @@ Public Class CaptionsFindTests
                                             f.txtValue.Text = "120"
                                             f.btnCreate.PerformClick()
                                         End Sub)
-                Click(resCode.fMain.btnRecordEvent)
+                Ui.Click(resCode.fMain.btnRecordEvent)
             End Using
             Assert.Empty(Said(boxes))
         End Using
@@ -168,7 +163,7 @@ Public Class CaptionsFindTests
         newMeta.IPTC.Caption = "Osprey with fish"
         img.WriteIPTC(img.Meta, newMeta, False, True, False)
         Using boxes As New MessageBoxes
-            Click(resCode.fMain.btnFind)
+            Ui.Click(resCode.fMain.btnFind)
             Dim f As frmFindImage = Application.OpenForms.OfType(Of frmFindImage)().Single()
             f.txtInCaption.Text = "Osprey"
             f.btnFind.PerformClick()
@@ -188,14 +183,14 @@ Public Class CaptionsFindTests
     Public Sub ShowOnlyPriorityImagesAfterTheWarningKeepsThePriorityOnes()
         ShowFolder("marked", 3)
         resCode.fMain.ImgList.SelectCell(1, 1)
-        Click(resCode.fMain.btnPriority3)
+        Ui.Click(resCode.fMain.btnPriority3)
         Using boxes As New MessageBoxes
             Using OnDialog(Of frmWarning)(Sub(f) f.btnOkay.PerformClick())
-                Click(resCode.fMain.btnShowMarked)
+                Ui.Click(resCode.fMain.btnShowMarked)
             End Using
             Assert.Equal(1, resCode.fMain.ImgList.CellTotal)
             Assert.Equal("IMG_0002.jpg", Path.GetFileName(imgCode.pubImages.GetImageObject(0).sFullPath))
-            Click(resCode.fMain.btnShowMarked)
+            Ui.Click(resCode.fMain.btnShowMarked)
             Assert.Equal(3, resCode.fMain.ImgList.CellTotal)
             Assert.Empty(Said(boxes))
         End Using
@@ -214,7 +209,7 @@ Public Class CaptionsFindTests
         Directory.CreateDirectory(Path.Combine(DP.dpSettings_Renamed.sTemplateDir, "memos"))
         File.Copy(Path.Combine(Path.GetDirectoryName(GetType(Program).Assembly.Location), "templates", "memos", "delivery.doc"), Path.Combine(DP.dpSettings_Renamed.sTemplateDir, "memos", "delivery.doc"), True)
         Using boxes As New MessageBoxes
-            Click(resCode.fMain.btnToolsDeliveryMemo)
+            Ui.Click(resCode.fMain.btnToolsDeliveryMemo)
             Dim f As frmDelivery = Application.OpenForms.OfType(Of frmDelivery)().Single()
             f.btnNew.PerformClick()
             f.txtOrganizationNameDB.Text = "Heron Press"
@@ -245,7 +240,7 @@ Public Class CaptionsFindTests
         KeysAndInstanceTests.ShowMain()
         Using boxes As New MessageBoxes
             Using OnDialog(Of frmImageProperties)(Sub(f) f.Close())
-                Click(resCode.fMain.btnImagePropertiesIPTC)
+                Ui.Click(resCode.fMain.btnImagePropertiesIPTC)
             End Using
             Assert.EndsWith(": No current image.", Said(boxes).Single())
         End Using
@@ -263,7 +258,7 @@ Public Class CaptionsFindTests
                                                        iItems = city.Items.Count
                                                        f.CancelButton_Renamed.PerformClick()
                                                    End Sub)
-                Click(resCode.fMain.btnImagePropertiesIPTC)
+                Ui.Click(resCode.fMain.btnImagePropertiesIPTC)
             End Using
             Assert.Contains("Please enter a term or phrase", Said(boxes).Single())
         End Using

@@ -21,7 +21,6 @@ Public Class CardFilingTests
             If settings(add.@key) Is Nothing Then settings.Add(add.@key, add.@value)
         Next
         Directory.CreateDirectory(sCabinet)
-        Directory.CreateDirectory(Path.Combine(Program.Root, "layouts"))
         Directory.CreateDirectory(Path.Combine(Program.Root, "Archives"))
         SaveSetting(DP.dpLicense_Renamed.AppName, "Settings", "image_backup_folder", Path.Combine(Program.Root, "Archives"))
         Directory.CreateDirectory(Path.Combine(Program.Root, "shoots", "Egrets"))

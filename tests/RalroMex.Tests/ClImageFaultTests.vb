@@ -8,9 +8,9 @@ Friend Module MainWindow
         If resCode.fMain.Visible Then Return
         imgCode.imgInit()
         dpImaging.Init()
-        ' The working folder holds the templates and layouts the program ships beside it.
+        ' The working folder holds the templates the program ships beside it.
         Dim sBin As String = Path.GetDirectoryName(GetType(MainWindow).Assembly.Location)
-        For Each sFile As String In Directory.GetFiles(Path.Combine(sBin, "templates"), "*", SearchOption.AllDirectories).Concat(Directory.GetFiles(Path.Combine(sBin, "layouts")))
+        For Each sFile As String In Directory.GetFiles(Path.Combine(sBin, "templates"), "*", SearchOption.AllDirectories)
             Dim sTo As String = Path.Combine(Program.Root, sFile.Substring(sBin.Length + 1))
             Directory.CreateDirectory(Path.GetDirectoryName(sTo))
             If Not File.Exists(sTo) Then File.Copy(sFile, sTo)
@@ -41,11 +41,6 @@ Friend Module MainWindow
             Next
         End Using
         imgCode.pubImages.SelectCells(-1, 1)
-    End Sub
-
-    ''' <summary>Raises a bar item's click, as a click on its menu entry or button does.</summary>
-    Friend Sub Click(ByVal item As DevExpress.XtraBars.BarItem)
-        item.GetType().GetMethod("OnViewClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(item, Nothing)
     End Sub
 
     ''' <summary>The program's log (dpevent.log in the working folder) so far.</summary>
@@ -87,7 +82,7 @@ Public Class ClImageFaultTests
         Directory.CreateDirectory(sDest)
         MainWindow.ShowFolder(Path.GetDirectoryName(sSource))
         Using boxes As New MessageBoxes
-            MainWindow.Click(resCode.fMain.btnSubmitImages)
+            Ui.Click(resCode.fMain.btnSubmitImages)
             Dim fSub As frmSubmission = Application.OpenForms.OfType(Of frmSubmission)().Single(Function(f) f.Visible)
             fSub._txtDestFolder_1.Text = sDest
             fSub.chkConvert.Checked = True

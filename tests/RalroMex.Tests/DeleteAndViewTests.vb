@@ -64,7 +64,7 @@ Public Class DeleteAndViewTests
 
     ''' <summary>Raises the bar item as a click on its menu entry or button does.</summary>
     Private Shared Sub Click(ByVal item As DevExpress.XtraBars.BarItem)
-        item.GetType().GetMethod("OnViewClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(item, Nothing)
+        Ui.Click(item)
         Application.DoEvents()
     End Sub
 

@@ -9,16 +9,15 @@ Public Class GlyphsAndRawTests
 
     Public Sub New()
         Program.StartMain()
-        ' What Main sets up and the working folder holds (the layouts and profiles shipped beside the program).
+        ' What Main sets up and the working folder holds (the profiles shipped beside the program).
         imgCode.imgInit()
-        For Each sData As String In {"layouts", "profiles"}
-            Dim sTo As String = Path.Combine(Program.Root, sData)
-            If Directory.Exists(sTo) Then Continue For
+        Dim sTo As String = Path.Combine(Program.Root, "profiles")
+        If Not Directory.Exists(sTo) Then
             Directory.CreateDirectory(sTo)
-            For Each sFile As String In Directory.GetFiles(Path.Combine(Path.GetDirectoryName(GetType(Program).Assembly.Location), sData))
+            For Each sFile As String In Directory.GetFiles(Path.Combine(Path.GetDirectoryName(GetType(Program).Assembly.Location), "profiles"))
                 File.Copy(sFile, Path.Combine(sTo, Path.GetFileName(sFile)))
             Next
-        Next
+        End If
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -99,11 +98,6 @@ Public Class GlyphsAndRawTests
         Return CType(cell.GetType().GetField("Glyphs").GetValue(cell), IList).Count
     End Function
 
-    ''' <summary>A bar item's click, as its menu entry or button gives it.</summary>
-    Private Shared Sub ClickItem(ByVal item As DevExpress.XtraBars.BarItem)
-        item.GetType().GetMethod("OnViewClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(item, Nothing)
-    End Sub
-
     ''' <summary>Runs act; the first form of type T it opens is looked at and closed.</summary>
     Private Shared Sub WhileOpen(Of T As Form)(ByVal act As Action, ByVal look As Action(Of T))
         Dim seen As Boolean
@@ -180,19 +174,19 @@ Public Class GlyphsAndRawTests
         Using boxes As New MessageBoxes
             ShowFolder("IMG_0001.jpg", "IMG_0002.jpg", "IMG_0003.jpg")
             ClickCell(0, 60, 50, MouseButtons.Left, 2)
-            ClickItem(Slideshow().btnBarNext)
+            Ui.Click(Slideshow().btnBarNext)
             Assert.Equal("Viewing: IMG_0002.jpg, # 2 of 3", Slideshow().Text)
             GetType(Form).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Slideshow(), {New KeyEventArgs(Keys.Right)})
             Assert.Equal("Viewing: IMG_0003.jpg, # 3 of 3", Slideshow().Text)
-            ClickItem(Slideshow().btnBarPrevious)
+            Ui.Click(Slideshow().btnBarPrevious)
             GetType(Form).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Slideshow(), {New KeyEventArgs(Keys.Left)})
             Assert.Equal("Viewing: IMG_0001.jpg, # 1 of 3", Slideshow().Text)
             boxes.AssertNone()
             ' Back at the first, Previous stays; past the last, Next says so.
-            ClickItem(Slideshow().btnBarPrevious)
-            ClickItem(Slideshow().btnBarNext)
-            ClickItem(Slideshow().btnBarNext)
-            ClickItem(Slideshow().btnBarNext)
+            Ui.Click(Slideshow().btnBarPrevious)
+            Ui.Click(Slideshow().btnBarNext)
+            Ui.Click(Slideshow().btnBarNext)
+            Ui.Click(Slideshow().btnBarNext)
             Assert.Equal("Viewing: IMG_0003.jpg, # 3 of 3", Slideshow().Text)
             Assert.Contains("Last image in slideshow", boxes.Texts.Single())
         End Using
@@ -231,11 +225,11 @@ Public Class GlyphsAndRawTests
             Using boxes As New MessageBoxes
                 Dim sDir As String = ShowFolder("IMG_0001.jpg", "IMG_0002.jpg")
                 ClickCell(0, 60, 50, MouseButtons.Left, 2)
-                ClickItem(Slideshow().btnBarDelete)
+                Ui.Click(Slideshow().btnBarDelete)
                 Assert.False(File.Exists(Path.Combine(sDir, "IMG_0001.jpg")))
                 Assert.Equal("Viewing: IMG_0002.jpg, # 1 of 1", Slideshow().Text)
                 boxes.AssertNone()
-                ClickItem(Slideshow().btnBarDelete)
+                Ui.Click(Slideshow().btnBarDelete)
                 Assert.Empty(Directory.GetFiles(sDir, "*.jpg"))
                 Assert.Contains("Last image in slideshow", boxes.Texts.Single())
                 Assert.False(Slideshow().Visible)
@@ -251,10 +245,10 @@ Public Class GlyphsAndRawTests
         Using boxes As New MessageBoxes
             Dim sDir As String = ShowFolder("IMG_0001.jpg")
             ClickCell(0, 60, 50, MouseButtons.Left, 2)
-            ClickItem(Slideshow().btnBarRotate)
+            Ui.Click(Slideshow().btnBarRotate)
             Assert.Equal({300, 400}, {Slideshow().ctlImageViewer.Image.Width, Slideshow().ctlImageViewer.Image.Height})
             Assert.Equal(90, Cataloged(Path.Combine(sDir, "IMG_0001.jpg")).Rotation)
-            ClickItem(Slideshow().btnBarRotateRight)
+            Ui.Click(Slideshow().btnBarRotateRight)
             Assert.Equal(0, Cataloged(Path.Combine(sDir, "IMG_0001.jpg")).Rotation)
             boxes.AssertNone()
         End Using
@@ -265,13 +259,13 @@ Public Class GlyphsAndRawTests
         Using boxes As New MessageBoxes
             Dim sFile As String = Path.Combine(ShowFolder("IMG_0001.jpg"), "IMG_0001.jpg")
             ClickCell(0, 60, 50, MouseButtons.Left, 2)
-            ClickItem(Slideshow().btnPriority3)
+            Ui.Click(Slideshow().btnPriority3)
             Assert.Equal(3, Cataloged(sFile).Priority)
             Assert.NotEqual(SystemColors.Window, Slideshow().barButtons.Appearance.BackColor)
-            ClickItem(Slideshow().btnBarSelect)
+            Ui.Click(Slideshow().btnBarSelect)
             Assert.Equal(5, Cataloged(sFile).Priority)
             ' Select again takes the selection back: no priority.
-            ClickItem(Slideshow().btnBarSelect)
+            Ui.Click(Slideshow().btnBarSelect)
             Assert.Equal(0, Cataloged(sFile).Priority)
             Assert.Equal(SystemColors.Window, Slideshow().barButtons.Appearance.BackColor)
             boxes.AssertNone()
@@ -283,7 +277,7 @@ Public Class GlyphsAndRawTests
         Using boxes As New MessageBoxes
             ShowFolder("IMG_0001.jpg", "IMG_0002.jpg")
             ClickCell(1, 60, 50, MouseButtons.Left, 2)
-            ClickItem(Slideshow().btnStartSlideshow)
+            Ui.Click(Slideshow().btnStartSlideshow)
             Assert.Contains("auto-display timer on", boxes.Texts.Single())
             Assert.Equal(FormBorderStyle.None, Slideshow().FormBorderStyle)
             Assert.False(Slideshow().barButtons.Visible)
@@ -318,20 +312,20 @@ Public Class GlyphsAndRawTests
             ' Soft-proof with no printer profile chosen says so and keeps the mode.
             DP.dpSettings_Renamed.sICC_PRINTER = ""
             DP.dpSettings_Renamed.sColorCorrect = "Off"
-            ClickItem(f.btnColorMgmtProof)
+            Ui.Click(f.btnColorMgmtProof)
             Assert.Contains("Please set your printer profile", boxes.Texts.Single())
             Assert.Equal("Off", DP.dpSettings_Renamed.sColorCorrect)
             DP.dpSettings_Renamed.sICC_PRINTER = Path.Combine(Program.Root, "profiles", "sRGB Color Space Profile.icm")
-            ClickItem(f.btnColorMgmtProof)
+            Ui.Click(f.btnColorMgmtProof)
             Assert.Contains("soft-proofed through your printer profile", boxes.Texts.Last())
             Assert.Equal("Proof", DP.dpSettings_Renamed.sColorCorrect)
             Assert.True(f.comImagePreview.ColorManage)
             Assert.NotNull(f.comImagePreview.DisplayProfile)
             Assert.Equal(Atalasoft.Imaging.ColorManagement.RenderingIntent.RelativeColorimetric, f.comImagePreview.RenderingIntent)
-            ClickItem(f.btnColorMgmtMonitor)
+            Ui.Click(f.btnColorMgmtMonitor)
             Assert.Equal("ICC", GetSetting(DP.dpLicense_Renamed.AppName, "ICC", "ColorCorrectMode", ""))
             Assert.Equal(Atalasoft.Imaging.ColorManagement.RenderingIntent.Perceptual, f.comImagePreview.RenderingIntent)
-            ClickItem(f.btnColorMgmtOff)
+            Ui.Click(f.btnColorMgmtOff)
             Assert.Equal("Off", GetSetting(DP.dpLicense_Renamed.AppName, "ICC", "ColorCorrectMode", ""))
             Assert.False(f.comImagePreview.ColorManage)
             Assert.Equal(3, boxes.Texts.Count)

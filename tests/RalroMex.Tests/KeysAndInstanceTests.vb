@@ -12,13 +12,6 @@ Public Class KeysAndInstanceTests
 
     ''' <summary>The main window as Main shows it: light-table areas set up, layouts in the working folder.</summary>
     Friend Shared Sub ShowMain()
-        Dim sLayouts As String = Path.Combine(Program.Root, "layouts")
-        If Not Directory.Exists(sLayouts) Then
-            Directory.CreateDirectory(sLayouts)
-            For Each sFile As String In Directory.GetFiles(Path.Combine(Path.GetDirectoryName(GetType(Program).Assembly.Location), "layouts"))
-                File.Copy(sFile, Path.Combine(sLayouts, Path.GetFileName(sFile)))
-            Next
-        End If
         ' As Options leaves it when the update check is turned off: no network is asked.
         SaveSetting(DP.dpLicense_Renamed.AppName, "Settings", "disable_update_check", "True")
         imgCode.imgInit()

@@ -16,12 +16,6 @@ Public Class LightTableTests
             bInit = True
             imgCode.imgInit()
             dpImaging.Init()
-            ' The layouts the window loads lie in the program's working folder.
-            Dim sLayouts As String = Path.Combine(Program.Root, "layouts")
-            Directory.CreateDirectory(sLayouts)
-            For Each sFile As String In Directory.GetFiles(Path.Combine(Path.GetDirectoryName(GetType(Program).Assembly.Location), "layouts"))
-                File.Copy(sFile, Path.Combine(sLayouts, Path.GetFileName(sFile)), True)
-            Next
         End If
         fMain = resCode.fMain
         Using boxes As New MessageBoxes

@@ -15,7 +15,7 @@ Public Class OutputTests
         Dim sFirst As String = Program.CopyData("IMG_0001.jpg", sFolder)
         Program.CopyData("IMG_0001.jpg", sFolder, "IMG_0002.jpg")
         MainWindow.ShowFolder(Path.GetDirectoryName(sFirst))
-        MainWindow.Click(resCode.fMain.btnSubmitImages)
+        Ui.Click(resCode.fMain.btnSubmitImages)
         Return Application.OpenForms.OfType(Of frmSubmission)().Single(Function(f) f.Visible)
     End Function
 
@@ -70,7 +70,7 @@ Public Class OutputTests
     <Fact>
     Public Sub ProductPageItemOpensItsAddress()
         Using boxes As New MessageBoxes
-            MainWindow.Click(resCode.fMain.btnRalroMexProductPage)
+            Ui.Click(resCode.fMain.btnRalroMexProductPage)
             Assert.Empty(MainWindow.Said(boxes))
         End Using
         Assert.Contains("Error launching file: http://www.softwarevendor.example/dp with explanation", MainWindow.Log())
@@ -79,7 +79,7 @@ Public Class OutputTests
     <Fact>
     Public Sub CheckForUpdatesWithoutANetworkSaysSo()
         Using boxes As New MessageBoxes
-            MainWindow.Click(resCode.fMain.btnHelpCheckUpdates)
+            Ui.Click(resCode.fMain.btnHelpCheckUpdates)
             Assert.Contains("An error occurred when checking for a new version.", MainWindow.Said(boxes).Single())
         End Using
     End Sub
@@ -90,7 +90,7 @@ Public Class OutputTests
         MainWindow.ShowFolder(Path.GetDirectoryName(sFirst))
         Dim sPreview As String = ""
         Using boxes As New MessageBoxes, closer As New Timer With {.Interval = 200}
-            MainWindow.Click(resCode.fMain.btnPrintProofSheets)
+            Ui.Click(resCode.fMain.btnPrintProofSheets)
             Dim fPrint As frmPrintDialog = Application.OpenForms.OfType(Of frmPrintDialog)().Single(Function(f) f.Visible)
             Assert.Equal(New String() {"IMG_0001.jpg", "IMG_0002.jpg"}, fPrint.lstPrintImages.Items.Cast(Of String)().ToArray())
             ' The preview is a dialog (the page form: no printer here); closed as a user would.

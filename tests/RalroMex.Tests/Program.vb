@@ -43,6 +43,14 @@ Friend Module Program
     Friend Sub StartMain()
         Start()
         If resCode.fMain IsNot Nothing Then Return
+        ' The working folder holds the layouts the program ships beside it, which the window loads.
+        Dim sLayouts As String = Path.Combine(Root, "layouts")
+        If Not Directory.Exists(sLayouts) Then
+            Directory.CreateDirectory(sLayouts)
+            For Each sFile As String In Directory.GetFiles(Path.Combine(Path.GetDirectoryName(GetType(Program).Assembly.Location), "layouts"))
+                File.Copy(sFile, Path.Combine(sLayouts, Path.GetFileName(sFile)))
+            Next
+        End If
         Using boxes As New MessageBoxes
             imgCode.pubImages = New clImgView
             imgCode.pubCache = New clICache

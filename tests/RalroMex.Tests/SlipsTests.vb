@@ -26,23 +26,10 @@ Public Class SlipsTests
         If strays IsNot Nothing Then strays.Dispose()
     End Sub
 
-    ''' <summary>Raises a bar item's click as its menu entry does.</summary>
-    Private Shared Sub Click(ByVal item As DevExpress.XtraBars.BarItem)
-        item.GetType().GetMethod("OnViewClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(item, Nothing)
-    End Sub
-
     ''' <summary>Shows the main window as Main does, and on its light table a new folder of copies of the test image.</summary>
     Private Function Table(ByVal sFolder As String, ByVal ParamArray sNames() As String) As String
         strays = New ButtonAnswers(Nothing)
         imgCode.imgInit()
-        ' The layouts RalroMex ships beside its program, in the working folder.
-        Dim sLayouts As String = Path.Combine(Program.Root, "layouts")
-        If Not Directory.Exists(sLayouts) Then
-            Directory.CreateDirectory(sLayouts)
-            For Each sFile As String In Directory.GetFiles(Path.Combine(Path.GetDirectoryName(GetType(Program).Assembly.Location), "layouts"))
-                File.Copy(sFile, Path.Combine(sLayouts, Path.GetFileName(sFile)))
-            Next
-        End If
         Using boxes As New MessageBoxes
             resCode.fMain.Show()
             boxes.AssertNone()
@@ -81,7 +68,7 @@ Public Class SlipsTests
             Program.CopyData("IMG_0001.jpg", Path.Combine("stats", "submissions", "Agency"))
             Program.CopyData("IMG_0001.jpg", Path.Combine("stats", "submissions", "Agency"), "IMG_0002.jpg")
             Directory.CreateDirectory(Path.Combine(Program.Root, "stats", "submissions", "Magazine"))
-            Click(resCode.fMain.btnStatisticsWindow)
+            Ui.Click(resCode.fMain.btnStatisticsWindow)
             Dim fStats As frmStats = frmStats.DefInstance
             Assert.True(fStats.Visible)
             fStats.btnUpdate.PerformClick()
@@ -118,7 +105,7 @@ Public Class SlipsTests
         File.WriteAllText(sTarget, "an older file")
         SelectOnly(0)
         Using dialogs As New ButtonAnswers("OK", Sub(f) SaveAs(f, "Heron.jpg"))
-            Click(resCode.fMain.btnFileCopyImage)
+            Ui.Click(resCode.fMain.btnFileCopyImage)
             Assert.Contains("already exists", dialogs.Texts.Single())
         End Using
         Assert.Equal(File.ReadAllBytes(Path.Combine(sDir, "IMG_0001.jpg")), File.ReadAllBytes(sTarget))
@@ -133,10 +120,10 @@ Public Class SlipsTests
                                               SaveAs(f, Nothing)
                                           End Sub)
             imgCode.pubImages.SelectCells(-1, 0)
-            Click(resCode.fMain.btnFileCopyImage)
+            Ui.Click(resCode.fMain.btnFileCopyImage)
             Assert.False(bAsked)
             SelectOnly(0)
-            Click(resCode.fMain.btnFileCopyImage)
+            Ui.Click(resCode.fMain.btnFileCopyImage)
             Assert.True(bAsked)
             Assert.Empty(dialogs.Texts)
         End Using
@@ -186,7 +173,7 @@ Public Class SlipsTests
     ''' <summary>Tools > Prepare Delivery Memo for one selected image, to an organization, then Create Memo.</summary>
     Private Shared Sub Deliver(ByVal iCell As Short, ByVal sOrganization As String)
         SelectOnly(iCell)
-        Click(resCode.fMain.btnToolsDeliveryMemo)
+        Ui.Click(resCode.fMain.btnToolsDeliveryMemo)
         Dim fDelivery As frmDelivery = Application.OpenForms.OfType(Of frmDelivery)().Single(Function(f) f.Visible)
         fDelivery.lookOrganizationDB.Text = sOrganization
         Using dialogs As New ButtonAnswers("OK")
@@ -233,7 +220,7 @@ Public Class SlipsTests
                                               sTexts.AddRange(PageTexts(f))
                                               f.Close()
                                           End Sub)
-            Click(resCode.fMain.btnReportEventList)
+            Ui.Click(resCode.fMain.btnReportEventList)
             Assert.Empty(dialogs.Texts)
         End Using
         Assert.Contains("List Heron.jpg", sTexts)
@@ -249,7 +236,7 @@ Public Class SlipsTests
             eventList.Delete()
         Next
         Using dialogs As New ButtonAnswers("OK", Sub(f) f.Close())
-            Click(resCode.fMain.btnReportEventList)
+            Ui.Click(resCode.fMain.btnReportEventList)
             Assert.EndsWith(": No events to report on.", dialogs.Texts.Single())
         End Using
     End Sub
@@ -307,7 +294,7 @@ Public Class SlipsTests
                                               fPages.Add(fSetup.wizSetup.SelectedPage.Name)
                                               Press(fSetup, "Cancel")
                                           End Sub)
-            Click(resCode.fMain.btnRunSetupWizard)
+            Ui.Click(resCode.fMain.btnRunSetupWizard)
             Assert.Equal(3, dialogs.Texts.Count)
             Assert.Contains("Please Select a filing option", dialogs.Texts(0))
             Assert.Contains("Parent Folder location does not exist", dialogs.Texts(1))
@@ -332,7 +319,7 @@ Public Class SlipsTests
     Public Sub MailImagesHandsTheSelectedFilesToTheMailComposer()
         Dim sDir As String = Table("mail", "IMG_0001.jpg", "Heron at dawn.jpg")
         imgCode.pubImages.SelectAll()
-        Click(resCode.fMain.btnMailImages)
+        Ui.Click(resCode.fMain.btnMailImages)
         Dim sTarget As String = Launched().Last()
         Assert.StartsWith("mailto:?attach=", sTarget)
         Assert.Equal({Path.Combine(sDir, "Heron at dawn.jpg"), Path.Combine(sDir, "IMG_0001.jpg")},
@@ -345,7 +332,7 @@ Public Class SlipsTests
         SelectOnly(0)
         File.Delete(Path.Combine(sDir, "IMG_0001.jpg"))
         Dim iLaunched As Integer = Launched().Count
-        Click(resCode.fMain.btnMailImages)
+        Ui.Click(resCode.fMain.btnMailImages)
         Assert.Equal(iLaunched, Launched().Count)
     End Sub
 

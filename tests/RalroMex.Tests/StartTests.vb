@@ -154,13 +154,6 @@ Friend Module Ui
     ''' <summary>The main window shown (its Load runs) on the layouts the program ships, with its pending events handled.</summary>
     Friend Sub ShowMain(Optional ByVal boxes As Dialogs = Nothing)
         Program.StartMain()
-        Dim sLayouts As String = Path.Combine(Program.Root, "layouts")
-        If Not Directory.Exists(sLayouts) Then
-            Directory.CreateDirectory(sLayouts)
-            For Each sFile As String In Directory.GetFiles(Path.Combine(Path.GetDirectoryName(GetType(frmMain).Assembly.Location), "layouts"))
-                File.Copy(sFile, Path.Combine(sLayouts, Path.GetFileName(sFile)))
-            Next
-        End If
         SaveSetting(DP.dpLicense_Renamed.AppName, "Settings", "disable_update_check", "True")
         ' What Main does between creating the window and running it.
         imgCode.imgInit()

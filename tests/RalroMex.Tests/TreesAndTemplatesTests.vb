@@ -122,7 +122,7 @@ Public Class TreesAndTemplatesTests
                                    fProps.CancelButton_Renamed.PerformClick()
                                End If
                            End Sub
-            MainWindow.Click(resCode.fMain.btnImagePropertiesIPTC)
+            Ui.Click(resCode.fMain.btnImagePropertiesIPTC)
             Assert.Empty(boxes.Texts)
             Assert.IsType(Of frmTree)(boxes.Seen(1))
         End Using
@@ -131,7 +131,7 @@ Public Class TreesAndTemplatesTests
     ''' <summary>File > Submit Images on a folder of the test image, the form as it opens.</summary>
     Private Shared Function OpenSubmission(ByVal sFolder As String) As frmSubmission
         MainWindow.ShowFolder(Path.GetDirectoryName(Program.CopyData("IMG_0001.jpg", sFolder)))
-        MainWindow.Click(resCode.fMain.btnSubmitImages)
+        Ui.Click(resCode.fMain.btnSubmitImages)
         Return Application.OpenForms.OfType(Of frmSubmission)().Single(Function(f) f.Visible)
     End Function
 
