@@ -426,10 +426,19 @@ Public Class clImage
         End Try
     End Function
 
-    Public Function DeleteRaw() As Short
+    ''' <summary>
+    ''' Removes the raw partner as Delete removes an image: to the Recycle Bin when the user setting
+    ''' says so, with its cell and catalog record (its preview is the JPEG's, which stays). Returns
+    ''' the index of the cell removed, or -1.
+    ''' </summary>
+    Public Function DeleteRaw() As Integer
         Dim sRaw As String = HasRaw(False)
-        If sRaw = "" Then Return 0
-        Return fileCode.fileRecycle(sRaw, False)
+        If sRaw = "" Then Return -1
+        If dpSettings_Renamed.bUseRecycleBin Then fileCode.fileRecycle(sRaw, False) Else File.Delete(sRaw)
+        Dim tRaw As New clImage
+        tRaw.Init(sRaw)
+        tRaw.DeleteCleanup(Nothing, True, False)
+        Return imgCode.imgDeleteAllDisplayed(sRaw, "")
     End Function
 
     ''' <summary>
@@ -477,9 +486,12 @@ Public Class clImage
             ' The callers open the name they built, so a camera's ".JPG" is kept as it is.
             Dim sOut As String = sDest
             If LCase(Path.GetExtension(sDest)) <> ".jpg" Then sOut = Path.ChangeExtension(sDest, ".jpg")
-            ws.Save(sOut, New JpegEncoder(lQuality))
+            ' The copy carries the image's caption, as an offline proxy does.
+            Dim jpOut As New JpegEncoder(lQuality)
+            PreserveMetaData(jpOut, True)
+            ws.Save(sOut, jpOut)
             If pSettings.sWatermark <> "" OrElse pSettings.eFormat <> Submissions.DP_Image_Format.DP_EXIF_JPEG Then
-                sOut = ProcessOutput(sOut, pSettings, fontWatermark, fontColor, lQuality)
+                sOut = ProcessOutput(sOut, pSettings, fontWatermark, fontColor, jpOut)
             End If
             Return sOut
         Catch ex As Exception
@@ -489,7 +501,7 @@ Public Class clImage
     End Function
 
     ' Draws the watermark into the written copy and converts it to the chosen format.
-    Private Function ProcessOutput(ByVal sOut As String, ByVal pSettings As Submissions.DP_Submission_Settings, ByVal fontWatermark As Font, ByVal fontColor As Object, ByVal lQuality As Integer) As String
+    Private Function ProcessOutput(ByVal sOut As String, ByVal pSettings As Submissions.DP_Submission_Settings, ByVal fontWatermark As Font, ByVal fontColor As Object, ByVal jpOut As JpegEncoder) As String
         Dim bmp As Bitmap
         Using src As Image = Image.FromFile(sOut)
             bmp = New Bitmap(src)
@@ -515,11 +527,9 @@ Public Class clImage
                 sFinal = Path.ChangeExtension(sOut, ".tif")
                 bmp.Save(sFinal, Imaging.ImageFormat.Tiff)
             Case Else
-                Dim enc As Imaging.ImageCodecInfo = Array.Find(Imaging.ImageCodecInfo.GetImageEncoders(), Function(e As Imaging.ImageCodecInfo) e.MimeType = "image/jpeg")
-                Dim prm As New Imaging.EncoderParameters(1)
-                prm.Param(0) = New Imaging.EncoderParameter(Imaging.Encoder.Quality, CLng(lQuality))
                 File.Delete(sOut)
-                bmp.Save(sFinal, enc, prm)
+                Dim wsOut As New dpWorkspace With {.Image = AtalaImage.FromBitmap(bmp)}
+                wsOut.Save(sFinal, jpOut)
         End Select
         bmp.Dispose()
         If sFinal <> sOut Then File.Delete(sOut)

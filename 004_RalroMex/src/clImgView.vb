@@ -1197,7 +1197,7 @@ Public Class clImgView
                     dpEx(ex, "Unable to turn on cell requests", False)
                 End Try
 
-                fMain.Text = dpLicense_Renamed.AppName & ": Image files of " & dpLicense_Renamed.UserName & " in folder: " & sDir
+                fMain.Text = dpLicense_Renamed.AppName & ": Image files of " & dpLicense_Renamed.UserName & " in folder: " & FileFolder.FullName
 
                 ' load Some Image's data up into the combo box
                 InitImageGotoButton(m_mainform.btnGoto)

@@ -701,7 +701,13 @@ Partial Public Class frmMain
 
     Private Sub btnToolsClearPreviewCache_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnToolsClearPreviewCache.ItemClick
         Windows.Forms.Cursor.Current = Windows.Forms.Cursors.WaitCursor
-        pubCache.CleanCache()
+        ' The previews (imgPreviewPath) are made again from the images when they are shown.
+        Dim sFiles() As String = {}
+        If IO.Directory.Exists(DP.dpSettings_Renamed.sPreviewDir) Then sFiles = IO.Directory.GetFiles(DP.dpSettings_Renamed.sPreviewDir, "*.CMP", IO.SearchOption.AllDirectories)
+        For Each sFile As String In sFiles
+            IO.File.Delete(sFile)
+        Next
+        Background.backSetStatus("Preview cache cleared: " & sFiles.Length.ToString & " previews deleted", "", "", False, False)
         Windows.Forms.Cursor.Current = Windows.Forms.Cursors.Default
     End Sub
 End Class

@@ -270,7 +270,7 @@ Partial Friend Class frmSubmission
                     DP.dpLog("Unable to load shooting data during web page generation for: ", m.sFullPath, True)
                 End If
 
-                sFile = Path.GetFileNameWithoutExtension(sFiles(i)) & "." & DP.dpExt(sFiles(i))
+                sFile = Path.GetFileName(sFiles(i))
                 ' The thumbnail name inserts "-thumb" between the base name and the extension
                 ' dpExt returns.
                 sThumb = Path.GetFileNameWithoutExtension(sFiles(i)) & "-thumb." & DP.dpExt(sFiles(i))

@@ -407,7 +407,11 @@ vbErrorHandler:
             For Each tImage In oldImages.Values
                 If Not tImage.IsRaw Then
                     If tImage.HasRaw(False) <> "" Then
-                        tImage.DeleteRaw()
+                        Dim iGone As Integer = tImage.DeleteRaw()
+                        ' The cells after the raw's moved up by one.
+                        For Each tOther As clImage In oldImages.Values
+                            If iGone >= 0 AndAlso tOther.lDisplayIndex > iGone Then tOther.lDisplayIndex -= 1
+                        Next
                         pubImages.SetCell(tImage.lDisplayIndex, tImage, True)
                     End If
                 End If
