@@ -49,7 +49,6 @@ Public Class rptEventLists
 	Private WithEvents XrLabel1 As DevExpress.XtraReports.UI.XRLabel
 	Private WithEvents XrLabel2 As DevExpress.XtraReports.UI.XRLabel
 	Private WithEvents lblListName As DevExpress.XtraReports.UI.XRLabel
-	Private WithEvents lblEvents As DevExpress.XtraReports.UI.XRLabel
     Private WithEvents grpEvent As DevExpress.XtraReports.UI.GroupHeaderBand
 
 #End Region
@@ -59,7 +58,6 @@ Public Class rptEventLists
 	<System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
 		Me.Detail = New DevExpress.XtraReports.UI.DetailBand()
 		Me.lblListName = New DevExpress.XtraReports.UI.XRLabel()
-		Me.lblEvents = New DevExpress.XtraReports.UI.XRLabel()
 		Me.eListAdapter = New DevExpress.Xpo.XtraData.XpoXtraDataAdapter()
 		Me.eListCollection = New DevExpress.Xpo.XPCollection()
 		Me.XrLabel2 = New DevExpress.XtraReports.UI.XRLabel()
@@ -73,7 +71,7 @@ Public Class rptEventLists
 		'
 		'Detail
 		'
-		Me.Detail.Controls.AddRange(New DevExpress.XtraReports.UI.XRControl() {Me.lblListName, Me.XrLabel2, Me.lblEvents})
+		Me.Detail.Controls.AddRange(New DevExpress.XtraReports.UI.XRControl() {Me.lblListName, Me.XrLabel2})
 		Me.Detail.Height = 60
 		Me.Detail.Name = "Detail"
 		'
@@ -84,13 +82,6 @@ Public Class rptEventLists
 		Me.lblListName.Name = "lblListName"
 		Me.lblListName.Size = New System.Drawing.Size(171, 21)
 		Me.lblListName.Text = "lblListName"
-		'
-		'lblEvents
-		'
-		Me.lblEvents.Location = New System.Drawing.Point(153, 21)
-		Me.lblEvents.Name = "lblEvents"
-		Me.lblEvents.Size = New System.Drawing.Size(500, 39)
-		Me.lblEvents.Text = "lblEvents"
 		'
 		'eListAdapter
 		'
@@ -150,17 +141,5 @@ Public Class rptEventLists
 	Public Sub SetCollection(ByVal pCollection As DevExpress.Xpo.XPCollection)
 		eListCollection = pCollection
 		eListAdapter.Collection = eListCollection
-	End Sub
-
-	''' <summary>
-	''' The events of the list being printed, each with the image it was for.
-	''' </summary>
-	Private Sub lblEvents_BeforePrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs) Handles lblEvents.BeforePrint
-		Dim tList As EventList = DPDB.dbSession.GetObjectByKey(GetType(EventList), GetCurrentColumnValue("Oid"))
-		Dim sEvents As String = ""
-		For Each tEvent As DPEvent In tList.Events
-			sEvents &= If(sEvents = "", "", "; ") & tEvent.EventName & If(tEvent.ImageUsed Is Nothing, "", ": " & tEvent.ImageUsed.FileTitle)
-		Next
-		lblEvents.Text = sEvents
 	End Sub
 End Class

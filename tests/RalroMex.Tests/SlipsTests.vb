@@ -200,20 +200,11 @@ Public Class SlipsTests
     End Function
 
     <Fact>
-    Public Sub SubmissionsAndEventListsReportShowsEachListWithItsEvents()
-        Dim session As Session = DP.DPDB.dbSession
-        For Each sName As String In {"Heron.jpg", "Egret.jpg"}
-            Dim img As New imageDB.ImageMetaData(session)
-            img.FullPath = Path.Combine(Program.Root, "report", sName)
-            img.FileTitle = sName
-            img.Save()
-            Dim delivery As New imageDB.Delivery(session)
+    Public Sub SubmissionsAndEventListsReportShowsEachListsName()
+        For Each sName As String In {"Heron", "Egret"}
+            Dim delivery As New imageDB.Delivery(DP.DPDB.dbSession)
             delivery.EventListName = "List " & sName
             delivery.Save()
-            Dim ev As New imageDB.DPEvent(session, "Sent " & sName)
-            ev.ImageUsed = img
-            ev.InEventList = delivery
-            ev.Save()
         Next
         Dim sTexts As New List(Of String)
         Using dialogs As New ButtonAnswers("OK", Sub(f)
@@ -223,10 +214,8 @@ Public Class SlipsTests
             Ui.Click(resCode.fMain.btnReportEventList)
             Assert.Empty(dialogs.Texts)
         End Using
-        Assert.Contains("List Heron.jpg", sTexts)
-        Assert.Contains("Sent Heron.jpg: Heron.jpg", sTexts)
-        Assert.Contains("List Egret.jpg", sTexts)
-        Assert.Contains("Sent Egret.jpg: Egret.jpg", sTexts)
+        Assert.Contains("List Heron", sTexts)
+        Assert.Contains("List Egret", sTexts)
         Assert.DoesNotContain("lblListName", sTexts)
     End Sub
 
