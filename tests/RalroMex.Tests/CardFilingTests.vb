@@ -534,6 +534,7 @@ Friend Class Answers
                 ' Mono keeps a message box's text in this field of its form.
                 Dim fiText As Reflection.FieldInfo = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
                 Texts.Add(f.Text & ": " & If(fiText Is Nothing, "", CStr(fiText.GetValue(f))))
+                Console.WriteLine("Message box: " & Texts.Last())
                 ' The light-table thread can open a preview while the preview thread still writes
                 ' it (a sharing violation it reports): closed, not counted, not answered.
                 If Texts.Last().Contains("Loading image preview") Then

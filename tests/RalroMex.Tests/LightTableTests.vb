@@ -121,6 +121,7 @@ Public Class LightTableTests
                 Dim fiText As Reflection.FieldInfo = f.GetType().GetField("msgbox_text", Flags)
                 Dim sText As String = If(fiText Is Nothing, "", CStr(fiText.GetValue(f)))
                 Texts.Add(f.Text & ": " & sText)
+                Console.WriteLine("Message box: " & f.Text & ": " & sText)
                 Dim controls As IEnumerable(Of Control) = f.Controls.Cast(Of Control)()
                 For Each t As TextBox In controls.OfType(Of TextBox)()
                     t.Text = sReply

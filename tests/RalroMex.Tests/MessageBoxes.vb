@@ -30,6 +30,7 @@ Friend Class MessageBoxes
     Private Sub tmrWatch_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles tmrWatch.Tick
         For Each box As KeyValuePair(Of Form, String) In Shown()
             Texts.Add(box.Value)
+            Console.WriteLine("Message box: " & box.Value)
             box.Key.Close()
         Next
     End Sub

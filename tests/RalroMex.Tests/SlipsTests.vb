@@ -381,6 +381,7 @@ Friend Class ButtonAnswers
                 ElseIf sAnswer IsNot Nothing Then
                     seen.Add(f)
                     Texts.Add(f.Text & ": " & sText)
+                    Console.WriteLine("Message box: " & f.Text & ": " & sText)
                     Dim answer As Button = f.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text = sAnswer)
                     If answer Is Nothing Then f.Close() Else answer.PerformClick()
                 End If

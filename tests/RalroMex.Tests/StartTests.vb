@@ -34,6 +34,7 @@ Friend Class Dialogs
             Select Case f.GetType().Name
                 Case "MessageBoxForm"
                     Texts.Add(f.Text & ": " & CStr(Field(f, "msgbox_text")))
+                    Console.WriteLine("Message box: " & Texts.Last())
                     f.DialogResult = If(CType(Field(f, "msgbox_buttons"), MessageBoxButtons) = MessageBoxButtons.OK, DialogResult.OK, If(Answers.Count > 0, Answers.Dequeue(), Answer))
                 Case "DialogForm" ' a file dialog: its owner keeps the name box and the Open/Save button
                     Dim dlg As Object = Field(f, "owner")
