@@ -76,7 +76,7 @@ Public Class ClImageFaultTests
     End Sub
 
     <Fact>
-    Public Sub SubmitsCameraFilesKeepingTheirUpperCaseNames()
+    Public Sub SubmitsCameraFilesKeepingTheirUpperCaseNamesWithTheirCaptionsAndGallery()
         Dim sSource As String = Program.CopyData("IMG_0001.jpg", "camera", "DSC_0001.JPG")
         Dim sDest As String = Path.Combine(Program.Root, "client")
         Directory.CreateDirectory(sDest)
@@ -88,7 +88,8 @@ Public Class ClImageFaultTests
             fSub.chkConvert.Checked = True
             fSub.chkResize.Checked = True
             fSub.txtMaxSize.Text = "200"
-            fSub.chkWebPages.Checked = False
+            fSub.chkWebPages.Checked = True
+            fSub.lstWebTemplates.SelectedItem = "Plain"
             fSub.OKButton.PerformClick()
             fSub.Dispose()
             Assert.Empty(MainWindow.Said(boxes))
@@ -98,6 +99,9 @@ Public Class ClImageFaultTests
             Assert.Equal(New Size(200, 150), bmp.Size)
         End Using
         Assert.Equal(sSource, MainWindow.Record(sOut).OriginalImage.FullPath)
+        Assert.Equal("Heron at dawn", MainWindow.Record(sOut).IPTC.Caption)
+        Assert.Contains("<img src=""DSC_0001.JPG""", File.ReadAllText(Path.Combine(sDest, "DSC_0001.htm")))
+        Assert.True(File.Exists(Path.Combine(sDest, "DSC_0001-thumb.jpg")))
         Assert.Contains(MainWindow.Record(sSource).EventLog.Cast(Of imageDB.DPEvent)(), Function(ev) ev.EventName = "client" AndAlso ev.EventType = "Submission")
     End Sub
 

@@ -161,23 +161,27 @@ Public Class DeleteAndViewTests
     End Sub
 
     <Fact>
-    Public Sub DeleteRawFilesTrashesTheRawPartnerAndKeepsTheJpeg()
-        Dim sDir As String = Shown("pair.jpg", "pair.NEF", "single.jpg")
-        Dim sJpeg As String = Path.Combine(sDir, "pair.jpg")
+    Public Sub DeleteRawFilesRemovesTheRawPartnersWithTheirCellsAndRecordsAndKeepsTheJpegs()
+        Dim sDir As String = Shown("a.jpg", "a.NEF", "b.jpg", "b.NEF", "c.jpg")
         WaitCataloged(sDir)
-        Click(resCode.fMain.btnViewJPEGRAW)
-        Assert.Equal(New String() {"pair.jpg", "single.jpg"}, Cells())
-        SelectCell("pair.jpg")
-        Click(resCode.fMain.btnImageDeleteRaw)
-        Assert.False(File.Exists(Path.Combine(sDir, "pair.NEF")))
-        Assert.True(File.Exists(Path.Combine(sTrash, "pair.NEF")))
-        Assert.True(File.Exists(sJpeg))
-        Assert.True(Cataloged(sJpeg))
-        Assert.Equal(New String() {"pair.jpg", "single.jpg"}, Cells())
-        ' The JPEG's cell still leads to its image.
+        Click(resCode.fMain.btnEditSelectAll)
+        ' With the recycle-bin option off the raw files are deleted, not trashed.
+        DP.dpSettings_Renamed.bUseRecycleBin = False
+        Try
+            Click(resCode.fMain.btnImageDeleteRaw)
+        Finally
+            DP.dpSettings_Renamed.bUseRecycleBin = True
+        End Try
+        Assert.Empty(dialogs.Texts)
+        Assert.Equal(New String() {"a.jpg", "b.jpg", "c.jpg"}, Directory.GetFiles(sDir).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f).ToArray())
+        Assert.False(Directory.Exists(sTrash) AndAlso Directory.GetFiles(sTrash, "*.NEF").Any())
+        Assert.False(Cataloged(Path.Combine(sDir, "a.NEF")))
+        Assert.True(Cataloged(Path.Combine(sDir, "a.jpg")))
+        Assert.Equal(New String() {"a.jpg", "b.jpg", "c.jpg"}, Cells())
+        ' Each JPEG's cell still leads to its image.
         Dim selected As New SortedList
         imgCode.pubImages.GetSelected(selected)
-        Assert.Equal(sJpeg, CType(selected.GetByIndex(0), clImage).sFullPath)
+        Assert.Equal(Cells(), selected.Values.Cast(Of clImage)().OrderBy(Function(i) i.lDisplayIndex).Select(Function(i) Path.GetFileName(i.sFullPath)).ToArray())
     End Sub
 
     <Fact>
@@ -192,13 +196,26 @@ Public Class DeleteAndViewTests
     End Sub
 
     <Fact>
-    Public Sub FixedStyleLaysOutAsManyTwoHundredPixelColumnsAsFit()
-        Shown("a.jpg")
+    Public Sub FixedStyleLaysOutAsManyTwoHundredPixelColumnsAsFitAndKeepsTheFolderInTheTitle()
+        Dim sDir As String = Shown("a.jpg")
         Dim lt As AxIMGLISTLib.AxImgList = resCode.fMain.ImgList
         Click(resCode.fMain.btnLightTableStyleFixed200)
         Assert.Equal(Math.Max(1, lt.Width \ 200), lt.Width \ (lt.CellWidth + lt.CellSpacing))
         Assert.Equal(lt.CellWidth, lt.CellHeight)
         Assert.Equal("8", GetSetting(DP.dpLicense_Renamed.AppName, "Options", "light_table_style", ""))
+        Assert.EndsWith(" in folder: " & sDir, resCode.fMain.Text)
+    End Sub
+
+    <Fact>
+    Public Sub ClearPreviewCacheDeletesThePreviewsThatShowingTheFolderMakesAgain()
+        Dim sDir As String = Shown("a.jpg", "b.jpg")
+        MainWindow.ShowFolder(sDir)
+        Dim sPreviews() As String = Directory.GetFiles(sDir).Select(Function(f) imgCode.imgPreviewPath(f)).ToArray()
+        Assert.True(sPreviews.All(Function(f) File.Exists(f)))
+        Click(resCode.fMain.btnToolsClearPreviewCache)
+        Assert.Empty(Directory.GetFiles(DP.dpSettings_Renamed.sPreviewDir, "*.CMP", SearchOption.AllDirectories))
+        MainWindow.ShowFolder(sDir)
+        Assert.True(sPreviews.All(Function(f) File.Exists(f)))
     End Sub
 
     <Fact>
@@ -207,7 +224,7 @@ Public Class DeleteAndViewTests
         Program.CopyData("IMG_0001.jpg", Path.GetFileName(sDir), "b.jpg")
         Click(resCode.fMain.btnViewRefresh)
         Assert.Equal(New String() {"a.jpg", "b.jpg"}, Cells())
-        Assert.EndsWith(" in folder: " & sDir & Path.DirectorySeparatorChar, resCode.fMain.Text)
+        Assert.EndsWith(" in folder: " & sDir, resCode.fMain.Text)
     End Sub
 
     <Fact>

@@ -90,6 +90,13 @@ Public Class ImageTests
                 Next
                 Assert.True(iDiffer > 20, "watermark pixels: " & iDiffer)
             End Using
+            ' Both copies carry the image's caption.
+            For Each sCopy As String In {sPlain, sMarked}
+                Dim copy As New clImage
+                copy.Init(sCopy, True)
+                Assert.Equal(0, copy.MetaLoad(DP.DPDB.dbSession, True, False, False, True))
+                Assert.Equal("Heron at dawn", copy.Meta.IPTC.Caption)
+            Next
             boxes.AssertNone()
         End Using
     End Sub

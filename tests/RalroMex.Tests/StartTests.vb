@@ -422,20 +422,6 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub ClearPreviewCacheDropsPreviewsOfGoneImagesOnly()
-        Dim img As clImage = Catalogued("cached")
-        Directory.CreateDirectory(DP.dpSettings_Renamed.sCacheDir)
-        ' A cache file is named after its image's path, each separator as -+- and each dot as -+++-.
-        Dim sKept As String = Path.Combine(DP.dpSettings_Renamed.sCacheDir, img.sFullPath.Replace("/", "-+-").Replace(".", "-+++-") & ".cmp")
-        Dim sGone As String = Path.Combine(DP.dpSettings_Renamed.sCacheDir, "-+-gone-+-IMG_0009-+++-jpg.cmp")
-        File.WriteAllText(sKept, "preview")
-        File.WriteAllText(sGone, "preview")
-        Ui.Click(resCode.fMain.btnToolsClearPreviewCache)
-        Assert.True(File.Exists(sKept))
-        Assert.False(File.Exists(sGone))
-    End Sub
-
-    <Fact>
     Public Sub OptionsDeclinedCacheCleanAndCancelledTrackLogChangeNothing()
         Dim sDir As String = Path.Combine(Program.Root, "image_previews", "declined")
         Directory.CreateDirectory(sDir)
