@@ -481,14 +481,23 @@ Public Class clImage
                 ws.ApplyCommand(New ImageProcessing.ResampleCommand(New Size(CInt(Math.Max(1, lWidth * fScale)), CInt(Math.Max(1, lHeight * fScale))), ImageProcessing.ResampleMethod.BiCubic))
             End If
             If pSettings.lSharpenAmount > 0 Then ws.SharpenNormal(imgCode.imageType.dp_image_full)
+            If pSettings.sConvertToProfile <> "" Then ws.ConvertToSRGB()
             Dim lQuality As Integer = pSettings.lQuality
             If lQuality <= 0 OrElse lQuality > 100 Then lQuality = dpSettings_Renamed.JPEGQuality
             ' The callers open the name they built, so a camera's ".JPG" is kept as it is.
             Dim sOut As String = sDest
             If LCase(Path.GetExtension(sDest)) <> ".jpg" Then sOut = Path.ChangeExtension(sDest, ".jpg")
-            ' The copy carries the image's caption, as an offline proxy does.
+            ' The copy carries the image's EXIF and caption when Options says to preserve them.
             Dim jpOut As New JpegEncoder(lQuality)
-            PreserveMetaData(jpOut, True)
+            If Val(GetSetting(dpLicense_Renamed.AppName, "Settings", "preserve_tags", "0")) = 1 Then PreserveMetaData(jpOut, True)
+            If pSettings.iEXIF > 0 Then
+                ' "Add EXIF info as IPTC": the shooting data follows the caption, in the copy only.
+                If Meta Is Nothing Then MetaLoad(DPDB.dbSession, False, True, False, True)
+                Dim sCaption As String = ""
+                If Meta.IPTC IsNot Nothing Then sCaption = Meta.IPTC.Caption
+                If jpOut.Iptc Is Nothing Then jpOut.Iptc = New Atalasoft.Imaging.Metadata.IptcCollection
+                exifCode.iptcUpdateATag(jpOut.Iptc, exifCode.IPTC_CAPTION, sCaption & exifCode.exifShowInfo(Meta, True))
+            End If
             ws.Save(sOut, jpOut)
             If pSettings.sWatermark <> "" OrElse pSettings.eFormat <> Submissions.DP_Image_Format.DP_EXIF_JPEG Then
                 sOut = ProcessOutput(sOut, pSettings, fontWatermark, fontColor, jpOut)
@@ -536,8 +545,12 @@ Public Class clImage
         Return sFinal
     End Function
 
-    ''' <summary>Copies the catalog's IPTC record of this image into the encoder's metadata.</summary>
+    ''' <summary>
+    ''' Copies this image's metadata into the encoder: the EXIF of its JPEG file and, with bIPTC,
+    ''' the catalog's IPTC record.
+    ''' </summary>
     Public Sub PreserveMetaData(ByVal encoder As JpegEncoder, ByVal bIPTC As Boolean)
+        encoder.Exif = ExifRecord()
         If Not bIPTC Then Return
         If Meta Is Nothing Then MetaLoad(DPDB.dbSession, False, True, False, True)
         ' A record made from a file without captions has no IPTC record to copy.
@@ -546,6 +559,23 @@ Public Class clImage
         exifCode.exifTransferMetaData(Me, tIptc)
         encoder.Iptc = tIptc
     End Sub
+
+    ' The EXIF record of this image's JPEG file (its APP1 "Exif" segment, less that name), or Nothing.
+    Private Function ExifRecord() As Byte()
+        Using fs As New FileStream(sFullPath, FileMode.Open, FileAccess.Read, FileShare.ReadWrite), br As New BinaryReader(fs)
+            If br.ReadByte() <> &HFF OrElse br.ReadByte() <> &HD8 Then Return Nothing
+            Do While fs.Position + 4 <= fs.Length
+                Dim bHead As Byte() = br.ReadBytes(4)
+                ' The image data starts at SOS; no metadata segment follows it.
+                If bHead(0) <> &HFF OrElse bHead(1) = &HDA Then Return Nothing
+                Dim bBody As Byte() = br.ReadBytes(bHead(2) * 256 + bHead(3) - 2)
+                If bHead(1) = &HE1 AndAlso bBody.Length > 6 AndAlso Text.Encoding.ASCII.GetString(bBody, 0, 6) = "Exif" & vbNullChar & vbNullChar Then
+                    Return bBody.Skip(6).ToArray()
+                End If
+            Loop
+        End Using
+        Return Nothing
+    End Function
 
     ''' <summary>Writes the image's caption data as a text sidecar beside sDest for the Liberty archive.</summary>
     Public Function WriteLibertySideCar(ByVal sDest As String) As Boolean

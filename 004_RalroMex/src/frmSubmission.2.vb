@@ -394,7 +394,7 @@ Partial Friend Class frmSubmission
             ' Generate reports success as nonzero, unlike LoadFile and MetaLoad above, where 0
             ' means success.
             If b Then
-                If Not chkWebPages.CheckState = CheckState.Unchecked Then
+                If Not chkPreview.CheckState = CheckState.Unchecked Then
                     ' 2004-12-14: We want this function just to open web browser in DP1.
                     webCode.webBrowseURL(Path.Combine(sDestination, pWebOptions.sStartPage))
 

@@ -186,6 +186,9 @@ namespace Atalasoft.Imaging.Codec
         /// <summary>The IPTC record written into the file (APP13), or Nothing.</summary>
         public IptcCollection Iptc { get; set; }
 
+        /// <summary>The EXIF record written into the file (APP1, after "Exif\0\0": a TIFF header and its IFDs), or Nothing.</summary>
+        public byte[] Exif { get; set; }
+
         internal override void Save(AtalaImage image, Stream stream)
         {
             ImageCodecInfo codec = ImageCodecInfo.GetImageEncoders().First(c => c.FormatID == ImageFormat.Jpeg.Guid);
@@ -202,6 +205,8 @@ namespace Atalasoft.Imaging.Codec
             int at = 2;
             if (jpeg[2] == 0xFF && jpeg[3] == 0xE0) at += 2 + (jpeg[4] << 8 | jpeg[5]);
             stream.Write(jpeg, 0, at);
+            if (Exif != null)
+                WriteSegment(stream, 0xE1, Encoding.ASCII.GetBytes("Exif\0\0"), Exif);
             if (image.ColorProfile != null)
             {
                 byte[] profile = image.ColorProfile.GetProfileBytes();
