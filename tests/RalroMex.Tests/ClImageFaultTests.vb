@@ -75,12 +75,12 @@ Public Class ClImageFaultTests
         Program.EndMain()
     End Sub
 
-    <Fact>
-    Public Sub SubmitsCameraFilesKeepingTheirUpperCaseNamesWithTheirCaptionsAndGallery()
-        Dim sSource As String = Program.CopyData("IMG_0001.jpg", "camera", "DSC_0001.JPG")
-        Dim sDest As String = Path.Combine(Program.Root, "client")
+    ''' <summary>
+    ''' Submits the selected images to sDest, resized, with the Plain web gallery: the browser is
+    ''' handed the gallery only with bPreview. With bPhotoInfo, "Add EXIF info as IPTC" is checked.
+    ''' </summary>
+    Private Shared Sub Submit(ByVal sDest As String, ByVal bPreview As Boolean, Optional ByVal bPhotoInfo As Boolean = False)
         Directory.CreateDirectory(sDest)
-        MainWindow.ShowFolder(Path.GetDirectoryName(sSource))
         Using boxes As New MessageBoxes
             Ui.Click(resCode.fMain.btnSubmitImages)
             Dim fSub As frmSubmission = Application.OpenForms.OfType(Of frmSubmission)().Single(Function(f) f.Visible)
@@ -88,21 +88,75 @@ Public Class ClImageFaultTests
             fSub.chkConvert.Checked = True
             fSub.chkResize.Checked = True
             fSub.txtMaxSize.Text = "200"
+            fSub.chkPhotoInfo.Checked = bPhotoInfo
             fSub.chkWebPages.Checked = True
             fSub.lstWebTemplates.SelectedItem = "Plain"
+            fSub.chkPreview.Checked = bPreview
             fSub.OKButton.PerformClick()
-            fSub.Dispose()
             Assert.Empty(MainWindow.Said(boxes))
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub SubmitsCameraFilesKeepingTheirUpperCaseNamesWithTheirCaptionsAndGallery()
+        Dim sSource As String = Program.CopyData("IMG_0001.jpg", "camera", "DSC_0001.JPG")
+        Dim sDest As String = Path.Combine(Program.Root, "client")
+        MainWindow.ShowFolder(Path.GetDirectoryName(sSource))
+        ' As Options starts: the copy carries neither the camera's EXIF nor the caption.
+        Submit(Path.Combine(Program.Root, "plain"), False)
+        Dim plain As imageDB.ImageMetaData = MainWindow.Record(Path.Combine(Program.Root, "plain", "DSC_0001.JPG"))
+        Assert.True(plain.IPTC Is Nothing OrElse plain.IPTC.Caption = "")
+        Assert.True(plain.EXIF Is Nothing OrElse plain.EXIF.Model = "")
+        Assert.DoesNotContain("Error launching file: " & Path.Combine(Program.Root, "plain", "index.htm"), MainWindow.Log())
+        Using boxes As New Dialogs
+            boxes.OnForm = Sub(f)
+                               Dim fOptions As frmOptions = CType(f, frmOptions)
+                               Ui.ShowTab(fOptions.chkPreserveTags)
+                               fOptions.chkPreserveTags.Checked = True
+                               fOptions.cmdOK.PerformClick()
+                           End Sub
+            Ui.Click(resCode.fMain.btnToolsOptions)
+        End Using
+        Try
+            Submit(sDest, True)
+        Finally
+            SaveSetting(DP.dpLicense_Renamed.AppName, "Settings", "preserve_tags", "0")
+        End Try
         Dim sOut As String = Path.Combine(sDest, "DSC_0001.JPG")
         Using bmp As New Bitmap(sOut)
             Assert.Equal(New Size(200, 150), bmp.Size)
         End Using
         Assert.Equal(sSource, MainWindow.Record(sOut).OriginalImage.FullPath)
         Assert.Equal("Heron at dawn", MainWindow.Record(sOut).IPTC.Caption)
+        Assert.Equal("Canon EOS 20D", MainWindow.Record(sOut).EXIF.Model)
         Assert.Contains("<img src=""DSC_0001.JPG""", File.ReadAllText(Path.Combine(sDest, "DSC_0001.htm")))
         Assert.True(File.Exists(Path.Combine(sDest, "DSC_0001-thumb.jpg")))
+        ' "Preview in Browser" hands the gallery to the browser (which this machine can't start).
+        Assert.Contains("Error launching file: " & Path.Combine(sDest, "index.htm"), MainWindow.Log())
         Assert.Contains(MainWindow.Record(sSource).EventLog.Cast(Of imageDB.DPEvent)(), Function(ev) ev.EventName = "client" AndAlso ev.EventType = "Submission")
+    End Sub
+
+    <Fact>
+    Public Sub AddExifInfoPutsTheShootingDataIntoTheCopysCaptionOnly()
+        Dim sSource As String = Program.CopyData("IMG_0001.jpg", "shooting", "DSC_0001.JPG")
+        Dim sDest As String = Path.Combine(Program.Root, "agency")
+        MainWindow.ShowFolder(Path.GetDirectoryName(sSource))
+        ' The check box is there for the Pro edition.
+        Dim eVersion As DP.dpVersion = DP.dpLicense_Renamed.Version
+        DP.dpLicense_Renamed.Version = DP.dpVersion.DP_VERSION_PRO
+        Try
+            Submit(sDest, False, True)
+        Finally
+            DP.dpLicense_Renamed.Version = eVersion
+        End Try
+        Dim sCaption As String = MainWindow.Record(Path.Combine(sDest, "DSC_0001.JPG")).IPTC.Caption
+        Assert.StartsWith("Heron at dawn ", sCaption)
+        Assert.Contains(" || Camera: Canon EOS 20D", sCaption)
+        Assert.Equal("Heron at dawn", MainWindow.Record(sSource).IPTC.Caption)
+        Dim original As New clImage
+        original.Init(sSource, True)
+        Assert.Equal(0, original.MetaLoad(DP.DPDB.dbSession, True, False, False, True))
+        Assert.Equal("Heron at dawn", original.Meta.IPTC.Caption)
     End Sub
 
     <Fact>

@@ -69,6 +69,7 @@ Public Class ImageTests
 
     <Fact>
     Public Sub ProcessesAResizedWatermarkedCopyForASubmission()
+        SaveSetting(DP.dpLicense_Renamed.AppName, "Settings", "preserve_tags", "1")
         Using boxes As New MessageBoxes
             Dim img As clImage = Loaded("submit")
             Dim settings As New Submissions.DP_Submission_Settings
@@ -90,7 +91,8 @@ Public Class ImageTests
                 Next
                 Assert.True(iDiffer > 20, "watermark pixels: " & iDiffer)
             End Using
-            ' Both copies carry the image's caption.
+            SaveSetting(DP.dpLicense_Renamed.AppName, "Settings", "preserve_tags", "0")
+            ' With Options' "Preserve EXIF & IPTC Tags", both copies carry the image's caption.
             For Each sCopy As String In {sPlain, sMarked}
                 Dim copy As New clImage
                 copy.Init(sCopy, True)
