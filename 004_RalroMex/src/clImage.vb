@@ -499,8 +499,9 @@ Public Class clImage
                 exifCode.iptcUpdateATag(jpOut.Iptc, exifCode.IPTC_CAPTION, sCaption & exifCode.exifShowInfo(Meta, True))
             End If
             ws.Save(sOut, jpOut)
-            If pSettings.sWatermark <> "" OrElse pSettings.eFormat <> Submissions.DP_Image_Format.DP_EXIF_JPEG Then
-                sOut = ProcessOutput(sOut, pSettings, fontWatermark, fontColor, jpOut)
+            ' Without "Convert to Format" the format is -1: the copy stays the JPEG written here.
+            If pSettings.sWatermark <> "" OrElse pSettings.eFormat > Submissions.DP_Image_Format.DP_EXIF_JPEG Then
+                sOut = ProcessOutput(sOut, pSettings, fontWatermark, fontColor, jpOut, ws.Image.ColorProfile)
             End If
             Return sOut
         Catch ex As Exception
@@ -510,7 +511,7 @@ Public Class clImage
     End Function
 
     ' Draws the watermark into the written copy and converts it to the chosen format.
-    Private Function ProcessOutput(ByVal sOut As String, ByVal pSettings As Submissions.DP_Submission_Settings, ByVal fontWatermark As Font, ByVal fontColor As Object, ByVal jpOut As JpegEncoder) As String
+    Private Function ProcessOutput(ByVal sOut As String, ByVal pSettings As Submissions.DP_Submission_Settings, ByVal fontWatermark As Font, ByVal fontColor As Object, ByVal jpOut As JpegEncoder, ByVal profile As Atalasoft.Imaging.ColorManagement.ColorProfile) As String
         Dim bmp As Bitmap
         Using src As Image = Image.FromFile(sOut)
             bmp = New Bitmap(src)
@@ -538,6 +539,7 @@ Public Class clImage
             Case Else
                 File.Delete(sOut)
                 Dim wsOut As New dpWorkspace With {.Image = AtalaImage.FromBitmap(bmp)}
+                wsOut.Image.ColorProfile = profile
                 wsOut.Save(sFinal, jpOut)
         End Select
         bmp.Dispose()

@@ -141,14 +141,7 @@ Public Class ClImageFaultTests
         Dim sSource As String = Program.CopyData("IMG_0001.jpg", "shooting", "DSC_0001.JPG")
         Dim sDest As String = Path.Combine(Program.Root, "agency")
         MainWindow.ShowFolder(Path.GetDirectoryName(sSource))
-        ' The check box is there for the Pro edition.
-        Dim eVersion As DP.dpVersion = DP.dpLicense_Renamed.Version
-        DP.dpLicense_Renamed.Version = DP.dpVersion.DP_VERSION_PRO
-        Try
-            Submit(sDest, False, True)
-        Finally
-            DP.dpLicense_Renamed.Version = eVersion
-        End Try
+        Submit(sDest, False, True)
         Dim sCaption As String = MainWindow.Record(Path.Combine(sDest, "DSC_0001.JPG")).IPTC.Caption
         Assert.StartsWith("Heron at dawn ", sCaption)
         Assert.Contains(" || Camera: Canon EOS 20D", sCaption)
