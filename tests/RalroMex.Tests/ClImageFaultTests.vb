@@ -9,12 +9,7 @@ Friend Module MainWindow
         imgCode.imgInit()
         dpImaging.Init()
         ' The working folder holds the templates the program ships beside it.
-        Dim sBin As String = Path.GetDirectoryName(GetType(MainWindow).Assembly.Location)
-        For Each sFile As String In Directory.GetFiles(Path.Combine(sBin, "templates"), "*", SearchOption.AllDirectories)
-            Dim sTo As String = Path.Combine(Program.Root, sFile.Substring(sBin.Length + 1))
-            Directory.CreateDirectory(Path.GetDirectoryName(sTo))
-            If Not File.Exists(sTo) Then File.Copy(sFile, sTo)
-        Next
+        Program.CopyShipped("templates")
         Using boxes As New MessageBoxes
             resCode.fMain.Show()
             Application.DoEvents()

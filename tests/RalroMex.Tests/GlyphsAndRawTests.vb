@@ -11,13 +11,7 @@ Public Class GlyphsAndRawTests
         Program.StartMain()
         ' What Main sets up and the working folder holds (the profiles shipped beside the program).
         imgCode.imgInit()
-        Dim sTo As String = Path.Combine(Program.Root, "profiles")
-        If Not Directory.Exists(sTo) Then
-            Directory.CreateDirectory(sTo)
-            For Each sFile As String In Directory.GetFiles(Path.Combine(Path.GetDirectoryName(GetType(Program).Assembly.Location), "profiles"))
-                File.Copy(sFile, Path.Combine(sTo, Path.GetFileName(sFile)))
-            Next
-        End If
+        Program.CopyShipped("profiles")
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

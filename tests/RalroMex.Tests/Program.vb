@@ -31,6 +31,19 @@ Friend Module Program
         AddHandler AppDomain.CurrentDomain.ProcessExit, AddressOf Finish
     End Sub
 
+    ''' <summary>
+    ''' Copies a folder the program ships beside it (with its sub-folders) into the working folder,
+    ''' leaving the files already there.
+    ''' </summary>
+    Friend Sub CopyShipped(ByVal sFolder As String)
+        Dim sBin As String = Path.GetDirectoryName(GetType(Program).Assembly.Location)
+        For Each sFile As String In Directory.GetFiles(Path.Combine(sBin, sFolder), "*", SearchOption.AllDirectories)
+            Dim sTo As String = Path.Combine(Root, sFile.Substring(sBin.Length + 1))
+            Directory.CreateDirectory(Path.GetDirectoryName(sTo))
+            If Not File.Exists(sTo) Then File.Copy(sFile, sTo)
+        Next
+    End Sub
+
     Private Sub Finish(ByVal sender As Object, ByVal e As EventArgs)
         Try
             DeleteSetting(DP.dpLicense_Renamed.AppName)
@@ -44,13 +57,7 @@ Friend Module Program
         Start()
         If resCode.fMain IsNot Nothing Then Return
         ' The working folder holds the layouts the program ships beside it, which the window loads.
-        Dim sLayouts As String = Path.Combine(Root, "layouts")
-        If Not Directory.Exists(sLayouts) Then
-            Directory.CreateDirectory(sLayouts)
-            For Each sFile As String In Directory.GetFiles(Path.Combine(Path.GetDirectoryName(GetType(Program).Assembly.Location), "layouts"))
-                File.Copy(sFile, Path.Combine(sLayouts, Path.GetFileName(sFile)))
-            Next
-        End If
+        CopyShipped("layouts")
         Using boxes As New MessageBoxes
             imgCode.pubImages = New clImgView
             imgCode.pubCache = New clICache
