@@ -1,6 +1,6 @@
 // Stand-in for Atalasoft DotImage's colour management (Atalasoft.Imaging.ColorManagement) as RalroMex calls it.
 // A profile keeps the bytes of an ICC profile (read from a profile file or from a JPEG's APP2 segments);
-// no colour-matching engine is here, so a transform changes the pixel format and the profile tag only.
+// a transform converts the pixels with Little CMS (LittleCms.cs), an image without a profile taken as sRGB.
 using System;
 using System.Collections.Generic;
 using System.IO;
@@ -84,17 +84,22 @@ namespace Atalasoft.Imaging.ColorManagement
 
     public class ColorTransform
     {
-        private readonly ColorProfile target;
+        private readonly ColorProfile source, target;
 
         public ColorTransform(ColorProfile source, ColorProfile destination)
         {
+            this.source = source;
             target = destination;
         }
 
-        /// <summary>A copy of the image in the pixel format asked, tagged with the destination profile (pixel values unchanged).</summary>
+        /// <summary>A copy of the image in the pixel format asked, its pixels converted from the source profile (the
+        /// screen's sRGB when it has none) to the destination, and tagged with the destination.</summary>
         public AtalaImage ConvertColorSpace(AtalaImage image, PixelFormat pixelFormat)
         {
             AtalaImage converted = image.GetChangedPixelFormat(pixelFormat);
+            ColorProfile from = source ?? ColorProfile.GetProfileFromScreen();
+            if (from != null && target != null && !converted.IsIndexed && converted.BytesPerPixel == 4)
+                LittleCms.Transform(converted.Bitmap, from.GetProfileBytes(), null, target.GetProfileBytes(), (int)RenderingIntent.Perceptual);
             converted.ColorProfile = target;
             return converted;
         }

@@ -1,6 +1,7 @@
 // Stand-in for Atalasoft DotImage's WorkspaceViewer and Magnifier (Atalasoft.Imaging.WinControls) as RalroMex
 // calls them: a scrolling control that paints its image at the zoom asked (or fitted), reports the image pixel
-// under the mouse (MouseMovePixel) and shows a magnifier loupe while the left button is down.
+// under the mouse (MouseMovePixel) and shows a magnifier loupe while the left button is down. With ColorManage it
+// paints the image converted by Little CMS from its profile to the display's, soft-proofed through OutputProfile.
 using System;
 using System.Drawing;
 using System.Drawing.Drawing2D;
@@ -51,6 +52,10 @@ namespace Atalasoft.Imaging.WinControls
         private AutoZoomMode autoZoom;
         private bool centered;
         private Point? loupeAt;
+        private bool colorManage;
+        private ColorProfile displayProfile, outputProfile;
+        private RenderingIntent renderingIntent;
+        private Bitmap managed;
 
         public WorkspaceViewer()
         {
@@ -70,6 +75,7 @@ namespace Atalasoft.Imaging.WinControls
                 if (image != null) image.Changed -= ImageChanged;
                 image = value;
                 if (image != null) image.Changed += ImageChanged;
+                Unmanage();
                 Relayout();
             }
         }
@@ -119,11 +125,31 @@ namespace Atalasoft.Imaging.WinControls
         /// <summary>Repaints when the image's pixels change in place.</summary>
         public bool AutoUpdate { get; set; } = true;
 
-        // No colour-matching engine is here: the image is shown as it is, whatever these say.
-        public bool ColorManage { get; set; }
-        public ColorProfile DisplayProfile { get; set; }
-        public ColorProfile OutputProfile { get; set; }
-        public RenderingIntent RenderingIntent { get; set; }
+        // With ColorManage the image is painted converted from its profile (sRGB without one) to DisplayProfile (the
+        // screen's when none is set), through OutputProfile where one is set, with RenderingIntent.
+        public bool ColorManage
+        {
+            get { return colorManage; }
+            set { colorManage = value; Unmanage(); }
+        }
+
+        public ColorProfile DisplayProfile
+        {
+            get { return displayProfile; }
+            set { displayProfile = value; Unmanage(); }
+        }
+
+        public ColorProfile OutputProfile
+        {
+            get { return outputProfile; }
+            set { outputProfile = value; Unmanage(); }
+        }
+
+        public RenderingIntent RenderingIntent
+        {
+            get { return renderingIntent; }
+            set { renderingIntent = value; Unmanage(); }
+        }
 
         public void ApplyCommand(ImageCommand command)
         {
@@ -132,7 +158,34 @@ namespace Atalasoft.Imaging.WinControls
 
         private void ImageChanged(object sender, EventArgs e)
         {
-            if (AutoUpdate) Invalidate();
+            Unmanage(AutoUpdate);
+        }
+
+        /// <summary>Drops the converted copy, so that the next paint makes it again.</summary>
+        private void Unmanage(bool repaint = true)
+        {
+            if (managed != null) managed.Dispose();
+            managed = null;
+            if (repaint) Invalidate();
+        }
+
+        /// <summary>What is painted: the image, or with ColorManage its converted copy (as it is where the profiles can't be joined).</summary>
+        private Bitmap Shown()
+        {
+            if (!colorManage) return image.Bitmap;
+            if (managed == null)
+            {
+                ColorProfile from = image.ColorProfile ?? ColorProfile.GetProfileFromScreen(), to = displayProfile ?? ColorProfile.GetProfileFromScreen();
+                managed = new Bitmap(image.Bitmap);
+                try
+                {
+                    LittleCms.Transform(managed, from.GetProfileBytes(), outputProfile?.GetProfileBytes(), to.GetProfileBytes(), (int)renderingIntent);
+                }
+                catch (Exception)
+                {
+                }
+            }
+            return managed;
         }
 
         private bool HasImage
@@ -175,7 +228,7 @@ namespace Atalasoft.Imaging.WinControls
             Graphics g = e.Graphics;
             g.InterpolationMode = AntialiasDisplay == AntialiasDisplayMode.None ? InterpolationMode.NearestNeighbor : InterpolationMode.HighQualityBicubic;
             g.PixelOffsetMode = PixelOffsetMode.Half;
-            g.DrawImage(image.Bitmap, bounds, new RectangleF(0, 0, image.Width, image.Height), GraphicsUnit.Pixel);
+            g.DrawImage(Shown(), bounds, new RectangleF(0, 0, image.Width, image.Height), GraphicsUnit.Pixel);
             if (loupeAt.HasValue) PaintLoupe(g, loupeAt.Value);
         }
 
@@ -188,7 +241,7 @@ namespace Atalasoft.Imaging.WinControls
             float w = (float)(size.Width / scale), h = (float)(size.Height / scale);
             using (SolidBrush back = new SolidBrush(Magnifier.BackColor)) g.FillRectangle(back, loupe);
             g.InterpolationMode = InterpolationMode.NearestNeighbor;
-            g.DrawImage(image.Bitmap, loupe, new RectangleF(centre.X - w / 2, centre.Y - h / 2, w, h), GraphicsUnit.Pixel);
+            g.DrawImage(Shown(), loupe, new RectangleF(centre.X - w / 2, centre.Y - h / 2, w, h), GraphicsUnit.Pixel);
             if (Magnifier.BorderWidth > 0)
                 using (Pen border = new Pen(Magnifier.BorderColor, Magnifier.BorderWidth)) g.DrawRectangle(border, loupe);
         }

@@ -6,8 +6,8 @@
 // 5 maker note, 6 NEF raw sub-IFD, 7 Nikon maker-note preview, 8 NEF JPEG sub-IFD.
 // Byte order values (GetTagByteOrder, GetMakerNoteByteOrder, the order argument of
 // GetTagData*): 1 Motorola (big-endian), 0 Intel (little-endian).
-// Open and SaveAs return nonzero on success. Colour: there is no colour engine here, so a colour
-// transform that is set converts as identity; GetNEFBitmap gives the NEF's embedded JPEG.
+// Open and SaveAs return nonzero on success. Colour: a colour transform that is set converts with
+// Little CMS (LittleCms.cs); GetNEFBitmap gives the NEF's embedded JPEG.
 using System;
 using System.Collections.Generic;
 using System.Drawing;
@@ -57,6 +57,7 @@ namespace DPEXIFLib {
 		byte[] icc;
 		bool iccChanged;
 		bool colorTransform, matrixEnabled;
+		byte[] transformInput, transformProof, transformOutput;
 		readonly double[,] matrix = new double[3, 3];
 
 		#region open and close
@@ -563,15 +564,30 @@ namespace DPEXIFLib {
 		#endregion
 
 		#region colour and NEF
-		/// <summary>Nonzero for a space other than 0 with existing input and output profiles; the transform
-		/// is identity here.</summary>
+		/// <summary>Nonzero for a space other than 0 with existing input and output profiles, which (with
+		/// the proof profile where that exists) ConvertColor then converts through.</summary>
 		public int SetColorTransform(DP_COLORSPACE space, string inputProfile, string proofProfile, string outputProfile) {
 			colorTransform = space != DP_COLORSPACE.dp_colorspace_none && File.Exists(inputProfile ?? "") && File.Exists(outputProfile ?? "");
+			if (colorTransform) {
+				transformInput = File.ReadAllBytes(inputProfile);
+				transformProof = File.Exists(proofProfile ?? "") ? File.ReadAllBytes(proofProfile) : null;
+				transformOutput = File.ReadAllBytes(outputProfile);
+			}
 			return colorTransform ? 1 : 0;
 		}
-		/// <summary>The converted bitmap (the same handle: identity), or 0 when no transform is set.</summary>
+		/// <summary>A new bitmap, the one behind the handle converted by the transform set (perceptual), or 0
+		/// when no transform is set or it fails.</summary>
 		public int ConvertColor(int hBitmap, string inputProfile, string proofProfile, string outputProfile) {
-			return colorTransform ? hBitmap : 0;
+			if (!colorTransform) return 0;
+			using (Bitmap bitmap = AxIMGLISTLib.BitmapHandle.ToBitmap(hBitmap)) {
+				if (bitmap == null) return 0;
+				try {
+					Atalasoft.Imaging.ColorManagement.LittleCms.Transform(bitmap, transformInput, transformProof, transformOutput, 0);
+				} catch (Exception) {
+					return 0;
+				}
+				return bitmap.GetHbitmap().ToInt32();
+			}
 		}
 		public void SetDisplayProfilePaths(string monitorProfile, string workingProfile) {
 		}

@@ -72,9 +72,9 @@ Public Class ClImageFaultTests
 
     ''' <summary>
     ''' Submits the selected images to sDest, resized, with the Plain web gallery: the browser is
-    ''' handed the gallery only with bPreview. With bPhotoInfo, "Add EXIF info as IPTC" is checked.
+    ''' handed the gallery only with bPreview. With bPhotoInfo, "Add EXIF info as IPTC" is checked, with bSRGB "Convert to sRGB / Web".
     ''' </summary>
-    Private Shared Sub Submit(ByVal sDest As String, ByVal bPreview As Boolean, Optional ByVal bPhotoInfo As Boolean = False)
+    Private Shared Sub Submit(ByVal sDest As String, ByVal bPreview As Boolean, Optional ByVal bPhotoInfo As Boolean = False, Optional ByVal bSRGB As Boolean = False)
         Directory.CreateDirectory(sDest)
         Using boxes As New MessageBoxes
             Ui.Click(resCode.fMain.btnSubmitImages)
@@ -84,6 +84,7 @@ Public Class ClImageFaultTests
             fSub.chkResize.Checked = True
             fSub.txtMaxSize.Text = "200"
             fSub.chkPhotoInfo.Checked = bPhotoInfo
+            fSub.chkConvertsRGB.Checked = bSRGB
             fSub.chkWebPages.Checked = True
             fSub.lstWebTemplates.SelectedItem = "Plain"
             fSub.chkPreview.Checked = bPreview
@@ -145,6 +146,34 @@ Public Class ClImageFaultTests
         original.Init(sSource, True)
         Assert.Equal(0, original.MetaLoad(DP.DPDB.dbSession, True, False, False, True))
         Assert.Equal("Heron at dawn", original.Meta.IPTC.Caption)
+    End Sub
+
+    <Fact>
+    Public Sub ConvertToSRGBConvertsTheCopysColoursFromItsAdobeRGBProfile()
+        Program.CopyShipped("profiles")
+        Dim sSource As String = Path.Combine(Program.Root, "wide", "DSC_0001.JPG")
+        Directory.CreateDirectory(Path.GetDirectoryName(sSource))
+        ' A flat patch of Adobe RGB (200, 60, 40), the shipped profile embedded as one APP2 segment.
+        Using b As New Bitmap(120, 90), g As Graphics = Graphics.FromImage(b), m As New MemoryStream
+            g.Clear(Color.FromArgb(200, 60, 40))
+            b.Save(m, Imaging.ImageFormat.Jpeg)
+            Dim icc As Byte() = File.ReadAllBytes(Path.Combine(Program.Root, "profiles", "AdobeRGB1998.icc"))
+            Dim app2 As Byte() = New Byte() {&HFF, &HE2, CByte((icc.Length + 16) >> 8), CByte((icc.Length + 16) And 255)}.Concat(Text.Encoding.ASCII.GetBytes("ICC_PROFILE" & vbNullChar)).Concat({1, 1}).Concat(icc).ToArray()
+            File.WriteAllBytes(sSource, m.ToArray().Take(2).Concat(app2).Concat(m.ToArray().Skip(2)).ToArray())
+        End Using
+        Dim sDest As String = Path.Combine(Program.Root, "web")
+        MainWindow.ShowFolder(Path.GetDirectoryName(sSource))
+        Submit(sDest, False, False, True)
+        Dim sOut As String = Path.Combine(sDest, "DSC_0001.JPG")
+        Assert.Equal(File.ReadAllBytes(Path.Combine(Program.Root, "profiles", "sRGB Color Space Profile.icm")), New Atalasoft.Imaging.ColorManagement.ColorProfile(sOut).GetProfileBytes())
+        ' (200, 60, 40) in Adobe RGB is (230.8, 60.0, 38.9) in the shipped sRGB profile, by the two profiles' matrices and gammas.
+        Using copy As New Bitmap(sOut), source As New Bitmap(sSource)
+            Dim c As Color = copy.GetPixel(copy.Width \ 2, copy.Height \ 2)
+            Assert.InRange(c.R, 228, 234)
+            Assert.InRange(c.G, 57, 63)
+            Assert.InRange(c.B, 36, 42)
+            Assert.InRange(source.GetPixel(60, 45).R, 197, 203)
+        End Using
     End Sub
 
     <Fact>

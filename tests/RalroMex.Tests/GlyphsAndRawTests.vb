@@ -302,6 +302,10 @@ Public Class GlyphsAndRawTests
     <Fact>
     Public Sub ColourManagementOffMonitorAndSoftProof()
         Dim f As frmMain = resCode.fMain
+        ' A name starting with "_" is read as Adobe RGB (the working space that ships).
+        ShowFolder("_DSC0001.jpg")
+        ClickCell(0, 60, 50)
+        WaitFor(Function() f.comImagePreview.Image IsNot Nothing AndAlso f.comImagePreview.Image.Width > 1)
         Using boxes As New MessageBoxes
             ' Soft-proof with no printer profile chosen says so and keeps the mode.
             DP.dpSettings_Renamed.sICC_PRINTER = ""
@@ -319,12 +323,29 @@ Public Class GlyphsAndRawTests
             Ui.Click(f.btnColorMgmtMonitor)
             Assert.Equal("ICC", GetSetting(DP.dpLicense_Renamed.AppName, "ICC", "ColorCorrectMode", ""))
             Assert.Equal(Atalasoft.Imaging.ColorManagement.RenderingIntent.Perceptual, f.comImagePreview.RenderingIntent)
+            Dim corrected As Color = PaintedCentre(f.comImagePreview)
             Ui.Click(f.btnColorMgmtOff)
             Assert.Equal("Off", GetSetting(DP.dpLicense_Renamed.AppName, "ICC", "ColorCorrectMode", ""))
             Assert.False(f.comImagePreview.ColorManage)
+            ' Off paints the image's own pixel; the monitor's correction from Adobe RGB to sRGB paints another.
+            Dim pixel As Point
+            AddHandler f.comImagePreview.MouseMovePixel, Sub(s, e) pixel = e.Location
+            Raise(f.comImagePreview, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, f.comImagePreview.ClientSize.Width \ 2, f.comImagePreview.ClientSize.Height \ 2, 0))
+            Dim own As Color = f.comImagePreview.Image.GetPixelColor(pixel.X, pixel.Y)
+            Dim plain As Color = PaintedCentre(f.comImagePreview)
+            Assert.InRange(Math.Abs(CInt(plain.R) - own.R) + Math.Abs(CInt(plain.G) - own.G) + Math.Abs(CInt(plain.B) - own.B), 0, 6)
+            Assert.InRange(Math.Abs(CInt(corrected.R) - own.R) + Math.Abs(CInt(corrected.G) - own.G) + Math.Abs(CInt(corrected.B) - own.B), 12, 765)
             Assert.Equal(3, boxes.Texts.Count)
         End Using
     End Sub
+
+    ''' <summary>The colour the viewer paints at its centre.</summary>
+    Private Shared Function PaintedCentre(ByVal viewer As Control) As Color
+        Using b As New Bitmap(viewer.ClientSize.Width, viewer.ClientSize.Height)
+            viewer.DrawToBitmap(b, New Rectangle(0, 0, b.Width, b.Height))
+            Return b.GetPixel(b.Width \ 2, b.Height \ 2)
+        End Using
+    End Function
 
     <Fact>
     Public Sub PreviewEyedropperShowsThePixelAndRightClickAutoLevels()
