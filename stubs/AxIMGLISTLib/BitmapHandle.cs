@@ -1,5 +1,5 @@
 // Part of the stand-in for AxIMGLISTLib.AxImgList: turns the Integer bitmap handles that the
-// program passes (GetHbitmap().ToInt32) back into images (linked into the Atalasoft stand-in too). Under Mono a handle is a GDI+ image
+// program passes (GetHbitmap().ToInt32) back into images (linked into the Atalasoft and DPEXIFLib stand-ins too). Under Mono a handle is a GDI+ image
 // pointer, and on a 64-bit process ToInt32 keeps only its low 32 bits; the full pointer is found
 // again among this process's writable memory mappings (/proc/self/maps) as the one address with
 // those low bits that holds a GDI+ bitmap (its first field, the image type, is 1). A handle that
