@@ -98,7 +98,7 @@ namespace Atalasoft.Imaging.ColorManagement
         {
             AtalaImage converted = image.GetChangedPixelFormat(pixelFormat);
             ColorProfile from = source ?? ColorProfile.GetProfileFromScreen();
-            if (from != null && target != null && !converted.IsIndexed && converted.BytesPerPixel == 4)
+            if (from != null)
                 LittleCms.Transform(converted.Bitmap, from.GetProfileBytes(), null, target.GetProfileBytes(), (int)RenderingIntent.Perceptual);
             converted.ColorProfile = target;
             return converted;

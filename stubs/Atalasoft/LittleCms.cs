@@ -22,7 +22,7 @@ namespace Atalasoft.Imaging.ColorManagement
         [DllImport(Library)] private static extern void cmsDoTransform(IntPtr transform, IntPtr input, IntPtr output, uint pixels);
         [DllImport(Library)] private static extern void cmsDeleteTransform(IntPtr transform);
 
-        /// <summary>Converts the bitmap's pixels in place from the source profile to the destination, through the
+        /// <summary>Converts the 32-bit bitmap's pixels in place from the source profile to the destination, through the
         /// proof profile (a soft proof) when one is given. The intent is 0 perceptual, 1 relative colorimetric.</summary>
         public static void Transform(Bitmap bitmap, byte[] source, byte[] proof, byte[] destination, int intent)
         {
@@ -36,8 +36,7 @@ namespace Atalasoft.Imaging.ColorManagement
                     ? cmsCreateTransform(input, Bgra8, output, Bgra8, (uint)intent, 0)
                     : cmsCreateProofingTransform(input, Bgra8, output, Bgra8, proofing, (uint)intent, RelativeColorimetric, SoftProofing);
                 if (transform == IntPtr.Zero) throw new ArgumentException("Little CMS could not join these profiles.");
-                System.Drawing.Imaging.PixelFormat format = Image.GetPixelFormatSize(bitmap.PixelFormat) == 32 ? bitmap.PixelFormat : System.Drawing.Imaging.PixelFormat.Format32bppArgb;
-                BitmapData bd = bitmap.LockBits(new Rectangle(0, 0, bitmap.Width, bitmap.Height), ImageLockMode.ReadWrite, format);
+                BitmapData bd = bitmap.LockBits(new Rectangle(0, 0, bitmap.Width, bitmap.Height), ImageLockMode.ReadWrite, bitmap.PixelFormat);
                 for (int y = 0; y < bitmap.Height; y++)
                     cmsDoTransform(transform, bd.Scan0 + y * bd.Stride, bd.Scan0 + y * bd.Stride, (uint)bitmap.Width);
                 bitmap.UnlockBits(bd);

@@ -56,7 +56,7 @@ namespace DPEXIFLib {
 		byte[] photoshopResources;   // the APP13 8BIM resources other than IPTC and its digest
 		byte[] icc;
 		bool iccChanged;
-		bool colorTransform, matrixEnabled;
+		bool matrixEnabled;
 		byte[] transformInput, transformProof, transformOutput;
 		readonly double[,] matrix = new double[3, 3];
 
@@ -567,18 +567,16 @@ namespace DPEXIFLib {
 		/// <summary>Nonzero for a space other than 0 with existing input and output profiles, which (with
 		/// the proof profile where that exists) ConvertColor then converts through.</summary>
 		public int SetColorTransform(DP_COLORSPACE space, string inputProfile, string proofProfile, string outputProfile) {
-			colorTransform = space != DP_COLORSPACE.dp_colorspace_none && File.Exists(inputProfile ?? "") && File.Exists(outputProfile ?? "");
-			if (colorTransform) {
-				transformInput = File.ReadAllBytes(inputProfile);
-				transformProof = File.Exists(proofProfile ?? "") ? File.ReadAllBytes(proofProfile) : null;
-				transformOutput = File.ReadAllBytes(outputProfile);
-			}
-			return colorTransform ? 1 : 0;
+			bool set = space != DP_COLORSPACE.dp_colorspace_none && File.Exists(inputProfile ?? "") && File.Exists(outputProfile ?? "");
+			transformInput = set ? File.ReadAllBytes(inputProfile) : null;
+			transformProof = set && File.Exists(proofProfile ?? "") ? File.ReadAllBytes(proofProfile) : null;
+			transformOutput = set ? File.ReadAllBytes(outputProfile) : null;
+			return set ? 1 : 0;
 		}
 		/// <summary>A new bitmap, the one behind the handle converted by the transform set (perceptual), or 0
 		/// when no transform is set or it fails.</summary>
 		public int ConvertColor(int hBitmap, string inputProfile, string proofProfile, string outputProfile) {
-			if (!colorTransform) return 0;
+			if (transformInput == null) return 0;
 			using (Bitmap bitmap = AxIMGLISTLib.BitmapHandle.ToBitmap(hBitmap)) {
 				if (bitmap == null) return 0;
 				try {
