@@ -11,10 +11,10 @@ namespace DevExpress.Xpo.Exceptions {
 			criteriaString = info.GetString("CriteriaString");
 		}
 		/// <summary>
-		/// The criteria string itself is the format pattern, so braces inside it can make Format
-		/// throw; the inner exception is not part of the text.
+		/// The criteria string is the message as it is, braces included; the inner exception is
+		/// not part of the text.
 		/// </summary>
-		public InvalidCriteriaFormatException(string criteriaString, Exception innerException) : base(string.Format(CultureInfo.InvariantCulture, criteriaString), innerException) { this.criteriaString = criteriaString; }
+		public InvalidCriteriaFormatException(string criteriaString, Exception innerException) : base(criteriaString, innerException) { this.criteriaString = criteriaString; }
 		public string CriteriaString{ get { return criteriaString;}} 
 	}
 }
