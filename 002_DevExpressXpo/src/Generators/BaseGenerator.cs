@@ -314,7 +314,7 @@ namespace DevExpress.Xpo.Generators {
             // An aggregate on the right adds its subquery parameters here, before the other side's
             // parameter is added in the loop below. Remember where they start so the last added
             // parameter can be moved in front of them.
-            int fixIndex = second is AggregateOperand ? parameters.Count : -1;
+            int fixIndex = second is AggregateOperand && left is DevExpress.Xpo.DB.Helpers.Parameter ? parameters.Count : -1;
             object right = second.Process(this);
             PropertyAlias def = new PropertyAlias(null);
             if(left is PropertyAlias)
@@ -468,7 +468,7 @@ namespace DevExpress.Xpo.Generators {
         }
         object ICriteriaProcessor.ProcessOperator(NullOperator theOperator) {
             XPMemberInfo m;
-            AssociationNode nd = GetPropertyNode(theOperator.Operand.PropertyName, true, out m);
+            AssociationNode nd = GetPropertyNode(theOperator.Operand.PropertyName, false, out m);
             string result = string.Empty;
             // For a composite key, every column must be null.
             foreach(MemberRecord property in GetMembers(m))
