@@ -40,6 +40,7 @@ namespace DevExpress.Xpo.Generators {
                 // Only persistent classes with their own table get a statement; a null query means
                 // no listed column maps to that table and is skipped.
                 if (ci.IsPersistent && ci.TableMapType == MapInheritanceType.OwnTable) {
+                    ClassInfo = ci;
                     Query query = GenerateSql(criteria);
                     if (query != null)
                         result.Add(query);
@@ -225,7 +226,7 @@ namespace DevExpress.Xpo.Generators {
                 // parameters that carry no object, so references among the rows being deleted do
                 // not block the delete.
                 foreach (XPMemberInfo mi in classInfo.ObjectProperties) {
-                    if (mi.ReferenceType.IsAssignableTo(classInfo))
+                    if (classInfo.IsAssignableTo(mi.ReferenceType))
                         properties.Add(mi);
                 }
 
