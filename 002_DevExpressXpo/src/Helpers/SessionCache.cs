@@ -12,6 +12,7 @@ namespace DevExpress.Xpo.Helpers {
 		public ObjectCache loadedObjects = new ObjectCache();
 		public void Clear() {
 			savedInTransaction.Clear();
+			deletedInTransaction.Clear();
 			newObjects.Clear();
 			collections.Clear();
 			loadedObjects.Clear();
