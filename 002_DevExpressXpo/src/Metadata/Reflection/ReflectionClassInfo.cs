@@ -42,7 +42,7 @@ namespace DevExpress.Xpo.Metadata.Reflection {
 					if ((getter != null && getter.IsVirtual || setter != null && setter.IsVirtual) && BaseClass != null && BaseClass.GetMember(info.Name) != null)
 						continue;
 					if (GetOwnMember(info.Name) == null) {
-						bool isPublic = info.GetAccessors().Length > 0 && ClassType.IsPublic;
+						bool isPublic = info.GetAccessors().Length == info.GetAccessors(true).Length && ClassType.IsPublic;
 						XPMemberInfo newMember = isPublic ? new ReflectionEmitPropertyInfo(this, info, currentValueParent) : new ReflectionPropertyInfo(this, info, currentValueParent);
 						if (newMember.IsStruct && newMember.HasAttribute(typeof(PersistentAttribute))) {
 							InternalCollectMembers(newMember.MemberType, newMember);

@@ -173,7 +173,7 @@ namespace DevExpress.Xpo.Metadata.Reflection
 		protected string ClassKeyString(string assemblyName, string typeName) {
 			// The assembly part is upper-cased so lookups ignore its case, e.g.
 			// "[MYAPP].Ns.Order"; the type name keeps its case.
-			return String.Format(CultureInfo.InvariantCulture, "[{0}].{1}", assemblyName.ToUpper(CultureInfo.InvariantCulture), typeName);
+			return String.Format(CultureInfo.InvariantCulture, "[{0}].{1}", assemblyName == null ? string.Empty : assemblyName.ToUpper(CultureInfo.InvariantCulture), typeName);
 		}
         public override ICollection Classes { 
 			get { 
