@@ -59,6 +59,7 @@ namespace DevExpress.Xpo.Metadata.Reflection {
 		}
 		public override XPClassInfo ReferenceType {
 			get {
+				Init();
 				if (isReference && referenceType == null)
 					referenceType = Owner.Dictionary.GetClassInfo(MemberType);
 				return referenceType;
@@ -85,7 +86,7 @@ namespace DevExpress.Xpo.Metadata.Reflection {
 				// Null is written as the configured null value, so DateTime null becomes the zero
 				// DateTime.
 				if (theValue == null)
-					theValue = nullValue;
+					theValue = NullValue;
 				if (valueParent != null) {
 					// The parent is a value type, so a boxed copy is changed and then written back
 					// into the owning object.
