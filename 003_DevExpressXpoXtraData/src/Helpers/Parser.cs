@@ -31,13 +31,20 @@ namespace DevExpress.Xpo.XtraData.Helpers {
 		
 		/// <summary>
 		/// Splits on NOT, AND, OR and parentheses, only while brackets and single quotes are
-		/// balanced, so operator words inside [..] or '..' stay part of an operand.
+		/// balanced, so operator words inside [..] or '..' stay part of an operand. A word that goes
+		/// on in a letter, digit or '_', as in Order or Notes, is a name and not an operator.
 		/// </summary>
 		private void CreateSource(string s) {
 			string newS="", operation="";
-			foreach(char c in s) {
+			for(int k=0; k<s.Length; k++) {
+				char c = s[k];
 				newS += c;
+				string prevS = newS;
 				operation = LexParser(ref newS);
+				if(operation.Length > 1 && k+1 < s.Length && (char.IsLetterOrDigit(s[k+1]) || s[k+1] == '_')) {
+					newS = prevS;
+					operation = "";
+				}
 				if(operation != "") {
 					newS = newS.Trim();
 					if(newS != "") {
@@ -99,6 +106,7 @@ namespace DevExpress.Xpo.XtraData.Helpers {
 		}
 		private void CreateDestination(ArrayList arr) {
 			ArrayList tempArr = new ArrayList();
+			ArrayList notParens = new ArrayList();
 			string s = "";
 			int notToken=0;
 			for(int i=0; i<arr.Count; i++) {
@@ -111,10 +119,12 @@ namespace DevExpress.Xpo.XtraData.Helpers {
 					StackAdd(tempArr,s,notToken);
 				} else if(s == "(") {
 					tempArr.Add(s);
+					notParens.Add(i > 0 && arr[i-1].ToString() == operators[0]);
 				} else if(s == ")") {
-					if (notToken > 0) {
+					if (notToken > 0 && (bool)notParens[notParens.Count-1]) {
 						notToken--;
 					}
+					notParens.RemoveAt(notParens.Count-1);
 
 					while(tempArr[tempArr.Count-1].ToString() != "(") 
 						AddStackToDestination(tempArr);
