@@ -41,15 +41,15 @@ namespace DevExpress.Xpo.XtraData.Helpers {
 		}
 		/// <summary>
 		/// The first operator in list order with a match wins, so "a&gt;=b" splits on "&gt;="
-		/// before "=" or "&gt;" are tried. A match at position 0 or 1 is ignored; if nothing
-		/// matches, Left and Right stay empty.
+		/// before "=" or "&gt;" are tried. The search starts at position 2, so LIKE at the start of
+		/// "[Likes] LIKE 'a%'" is passed over; if nothing matches, Left and Right stay empty.
 		/// </summary>
 		private void CreateExpression(string expression,bool notToken) {
 			for(int i = 0; i < operators.Length; i++) {
 				string s=operators[i];
 				// Only the search is upper-cased; Left and Right are cut from the original text,
 				// so their case is kept.
-				int pos = expression.ToUpper().IndexOf(s);
+				int pos = expression.ToUpper().IndexOf(s, 2);
 				if(pos > 1) {
 					left = expression.Substring(0,pos).Trim();
 					right = expression.Substring(pos+s.Length,expression.Length-pos-s.Length).Trim();
