@@ -102,6 +102,13 @@ namespace DevExpress.Xpo.XtraData.Tests {
 			ArrayList names = new ArrayList();
 			foreach(Keyword k in (IList)adapter) names.Add(k.KeywordName);
 			Assert.Equal(new object[] { "birds", "bird of prey" }, names.ToArray());
+
+			// NOT covers its whole group, also when the group starts with a bracketed part; a null
+			// test through a reference keeps the rows whose reference is itself null.
+			((IXtraRowFilter)adapter).RowFilter = "NOT (([KeywordName] LIKE 'bird%') OR [KeywordName] = 'cats')";
+			Assert.Equal("animals", ((Keyword)Assert.Single((IList)adapter)).KeywordName);
+			((IXtraRowFilter)adapter).RowFilter = "[Parent.Parent] IS NULL";
+			Assert.Equal(5, ((IList)adapter).Count);
 			s.Disconnect();
 		}
 	}
