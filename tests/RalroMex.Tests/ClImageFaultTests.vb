@@ -58,7 +58,7 @@ Friend Module MainWindow
     End Function
 End Module
 
-''' <summary>Faults of clImage seen by use (issue 22): the jobs that showed them.</summary>
+''' <summary>Faults of clImage seen by use: the jobs that showed them.</summary>
 Public Class ClImageFaultTests
     Implements IDisposable
 
