@@ -260,7 +260,7 @@ Partial Public Module exifCode
         Friend Seconds As New eRational ' EXIF Tag 7 
     End Class
 
-#If False Then ' BiasArray is built from its Structure in exifcode.5.vb
+#If False Then ' BiasArray is built from its Structure in exifCode.IPTCAndColorBias.vb
     Public Class BiasArray
         Friend RBias As Single
         Friend GBias As Single

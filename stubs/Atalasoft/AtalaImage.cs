@@ -128,7 +128,7 @@ namespace Atalasoft.Imaging
             g.DrawImage(bmp, destination);
         }
 
-        /// <summary>Flips the pixels in place: 0 top to bottom, 1 left to right (frmMain.8.vb:183-185).</summary>
+        /// <summary>Flips the pixels in place: 0 top to bottom, 1 left to right (frmMain.MenuBarProcedures.vb:183-185).</summary>
         public void Flip(int direction)
         {
             using (Bitmap b = GetBitmap())

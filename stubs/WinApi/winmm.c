@@ -1,4 +1,4 @@
-/* Stand-in for winmm.dll: PlaySound of a .wav file (dpcode..vb SoundClass), played by ALSA's aplay.
+/* Stand-in for winmm.dll: PlaySound of a .wav file (DP.vb SoundClass), played by ALSA's aplay.
    Built as libwinmm.so beside RalroMex.exe. */
 #include <sys/wait.h>
 #include <unistd.h>
