@@ -707,11 +707,12 @@ Module Background
                                                         Dim ipriority As Integer = curPriority.Color
                                                         Dim ccolor As Color = System.Drawing.Color.FromArgb(curPriority.Color)
                                                         If ccolor.R = 0 AndAlso ccolor.G = 0 AndAlso ccolor.B = 0 Then
+                                                            reflectSetCellColorArgs(1) = 0
                                                             dpLog("Setting Light Table to Black in Display Light Table", "", False)
                                                         Else
                                                             reflectSetCellColorArgs(1) = RGB(ccolor.R, ccolor.G, ccolor.B)
-                                                            reflectSetCellColorArgs(0) = shortCell
                                                         End If
+                                                        reflectSetCellColorArgs(0) = shortCell
                                                         If CheckLTGeneration(myGeneration) Then
                                                             Try
                                                                 cSetCellTextBackgroundColor.Invoke(m_LightTable, reflectSetCellColorArgs)
@@ -728,6 +729,11 @@ Module Background
 
                                             Catch ex As Exception
                                                 dpEx(ex, "Cell failure. Continuing.", False)
+                                            Finally
+                                                If iBitmap <> 0 Then
+                                                    winCode.DeleteObject(iBitmap)
+                                                    iBitmap = 0
+                                                End If
                                             End Try
                                         End If
 
@@ -761,6 +767,7 @@ Module Background
                                     cSetCellUserString = .GetMethod("SetCellUserString")
                                 End With
                                 iDisplayFailures += 1
+                                backLightTableThread = Nothing
                                 Exit Sub
                             End Try
 
@@ -883,7 +890,9 @@ Module Background
                     ' The queue is checked again after waking, so one Set can wake the thread for
                     ' several queued items.
                     zBackNeedPreviews.Reset()
-                    zBackNeedPreviews.WaitOne()
+                    If cFolders Is Nothing OrElse cFolders.Count = 0 Then
+                        zBackNeedPreviews.WaitOne()
+                    End If
                     zBackNeedPreviews.Reset()
                 End If
             Catch ex As Exception
@@ -977,7 +986,9 @@ Module Background
                 End If
                 zBackNeedLoad.Reset()
                 If Not threadDead() Then
-                    zBackNeedLoad.WaitOne()
+                    If m_LoadImageDesired Is Nothing OrElse m_LoadImageDesired = "" OrElse m_LoadImageDesired = m_LoadImageCurrent Then
+                        zBackNeedLoad.WaitOne()
+                    End If
                 Else
                     Exit While
                 End If
@@ -999,13 +1010,15 @@ Load_NOW:
                     Exit While
                 End If
                 Dim myImageSizeReal As imageDB.ImageMetaData = Nothing
-                iError = tmpLoadImage.LoadFile(m_LoadImage, -1, imgCode.imageType.dp_image, ImageDisplayInfo, False, False, myImageSizeReal, False)
+                Dim myLoadWorkspace As New dpWorkspace
+                iError = tmpLoadImage.LoadFile(myLoadWorkspace, -1, imgCode.imageType.dp_image, ImageDisplayInfo, False, False, myImageSizeReal, False)
                 If threadDead() Then
                     Exit While
                 End If
                 ' The result is published only if the requested image did not change during the
                 ' load. Otherwise the loop sees desired <> current and loads the newer request.
                 If iError = 0 AndAlso sTempTmpImageName = m_LoadImageDesired Then
+                    m_LoadImage = myLoadWorkspace
                     If Not imgCode.imgIsValid(m_LoadImage.Image) AndAlso dpIsGALNORIA() Then
                         MsgBox("Panic: invalid Image loaded")
                     End If
@@ -1038,7 +1051,7 @@ Keep_Looping:
         m_LoadImageDesired = ""
     End Sub
     ''' <summary>
-    ''' Returns the shared workspace that the load thread writes into; it holds the image named by
+    ''' Returns the workspace that the load thread last published; it holds the image named by
     ''' backGetImageCurrent.
     ''' </summary>
     Public Function backGetImageBitmap() As dpWorkspace
@@ -1274,7 +1287,9 @@ Keep_Looping:
                                         iNewItem.bDisplay = curitem.bDisplay
                                         iNewItem.bForce = curitem.bForce
                                         iNewItem.iGeneration = curitem.iGeneration + 1
-                                        cCatalogFolders.Add(iNewItem)
+                                        SyncLock cCatalogFolders.SyncRoot
+                                            cCatalogFolders.Add(iNewItem)
+                                        End SyncLock
                                     Next
 
                                 End If
@@ -1305,7 +1320,7 @@ Keep_Looping:
                                         backSetStatus("", "", "Cataloged: " & cfile.Name, True)
 
                                     Catch ex As Exception
-
+                                        dpLog("Failed to catalog image: ", cfile.FullName, True)
                                     End Try
                                 End If
                             Catch ex As Exception
@@ -1322,7 +1337,9 @@ Keep_Looping:
                     End SyncLock
                 Else
                     zBackNeedCatalog.Reset()
-                    zBackNeedCatalog.WaitOne()
+                    If cCatalogFolders Is Nothing OrElse cCatalogFolders.Count = 0 Then
+                        zBackNeedCatalog.WaitOne()
+                    End If
                     zBackNeedCatalog.Reset()
                 End If
             Catch ex As Exception
