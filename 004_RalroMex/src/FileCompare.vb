@@ -182,7 +182,7 @@ Friend Class TitleComparer
         ' Lower-casing makes "A.jpg" and "a.jpg" compare equal.
         sTitle1 = LCase(filInfo1.Name)
         If filInfo2 Is Nothing Then  'null is less than anything
-            Return -1
+            Return 1
         End If
         sTitle2 = LCase(filInfo2.Name)
 
@@ -224,7 +224,7 @@ Friend Class TitleComparer
             End If
             iSize1 = filInfo1.Length
             If filInfo2 Is Nothing Then
-                Return -1
+                Return 1
             End If
             iSize2 = filInfo2.Length
 
