@@ -165,9 +165,9 @@ Public Module ICC
                                     Return -1
                                 End If
                                 Return 1
+                            Else
+                                dpLog("Unable to ICC tag: " & sImageName, " due to no Canon profile", True)
                             End If
-                        Else
-                            dpLog("Unable to ICC tag: " & sImageName, " due to no Canon profile", True)
                         End If
 
                     Case Else
@@ -640,7 +640,7 @@ TRANSFORM_ERR:
                 ' Saving profile to file
                 acp.Save(ICCFile)
 
-                If lReturn Then
+                If System.IO.File.Exists(ICCFile) Then
                     Return ICCFile
                 Else
                     ' Can't save the working profile.
