@@ -36,7 +36,7 @@ Module PSUtil
                             End If
 
                             If Not IO.File.Exists(m_PSPath) Then
-                                m_PSPath = IO.Path.Combine(p, "program files\adobe\Photoshop Elements 3.0\Photoshop Elemenets 3.0.exe")
+                                m_PSPath = IO.Path.Combine(p, "program files\adobe\Photoshop Elements 3.0\Photoshop Elements 3.0.exe")
                             End If
                             If Not IO.File.Exists(m_PSPath) Then
                                 m_PSPath = IO.Path.Combine(p, "program files\adobe\Photoshop Elements 2\PhotoshpElements.exe")
@@ -404,6 +404,7 @@ Module PSUtil
             Asconst = PSApp.CharIDToTypeID("As  ")
             Dim CameraRaw As Integer
             CameraRaw = PSApp.StringIDToTypeID("Adobe Camera Raw")
+            Dim psDoc As Photoshop.Document
 
             Try
                 Dim ImageFile As String
@@ -430,7 +431,6 @@ Module PSUtil
                 If Not dRawDialog Is Nothing Then d.PutObject(Asconst, CameraRaw, dRawDialog) 'return to tiff
 
                 Dim dRaw As Photoshop.ActionDescriptor
-                Dim psDoc As Photoshop.Document
 
                 'Open the image file
                 If tImage.IsRaw() OrElse tImage.HasRaw(False) <> "" Then
@@ -473,12 +473,13 @@ Module PSUtil
                                 .Quality = Conversion.lQuality
                             End With
                             psDoc.SaveAs(sTIFFFile, JPEGOptions)
-                        Case Submissions.DP_Image_Format.DP_TIFF_RGB, Submissions.DP_Image_Format.DP_TIFF_RGB_COMPRESSED
+                        Case Submissions.DP_Image_Format.DP_TIFF_RGB, Submissions.DP_Image_Format.DP_TIFF_RGB_COMPRESSED, Submissions.DP_Image_Format.DP_TIFF_CMYK, Submissions.DP_Image_Format.DP_TIFF_CMYK_COMPRESSED
                             Dim TIFFOptions As New Photoshop.TiffSaveOptions
+                            If Conversion.eFormat = Submissions.DP_Image_Format.DP_TIFF_CMYK OrElse Conversion.eFormat = Submissions.DP_Image_Format.DP_TIFF_CMYK_COMPRESSED Then psDoc.ChangeMode(Photoshop.PsChangeMode.psConvertToCMYK)
                             With TIFFOptions
                                 .EmbedColorProfile = True
                                 .Layers = False
-                                If Conversion.eFormat = Submissions.DP_Image_Format.DP_TIFF_RGB Then
+                                If Conversion.eFormat = Submissions.DP_Image_Format.DP_TIFF_RGB OrElse Conversion.eFormat = Submissions.DP_Image_Format.DP_TIFF_CMYK Then
                                     .ImageCompression = Photoshop.PsTiffEncodingType.psNoTIFFCompression
                                 Else
                                     .ImageCompression = Photoshop.PsTiffEncodingType.psTiffLZW
@@ -494,6 +495,12 @@ Module PSUtil
 
             Catch ex As Exception
                 dpEx(ex, "Failure in converting image: " & tImage.sFullPath, True)
+                If Not psDoc Is Nothing Then
+                    Try
+                        psDoc.Close(Photoshop.PsSaveOptions.psDoNotSaveChanges)
+                    Catch
+                    End Try
+                End If
                 Return -300
             End Try
 
@@ -523,6 +530,7 @@ Module PSUtil
                 dRaw = PSApp.ExecuteAction(PSApp.CharIDToTypeID("Opn "), d, Photoshop.PsDialogModes.psDisplayAllDialogs)
             Catch ex As Exception
                 dpEx(ex, "Failed getting sample image settings", True)
+                Return Nothing
             End Try
 
             If Not dRaw Is Nothing Then
@@ -589,7 +597,11 @@ Module PSUtil
             Dim fNewSize As Boolean
 
             'Compare the ratios... to see which is the larger scale factor...
-            If iHeight / iWidth > iMaxH / iMaxW Then 'MaxHeight is the controlling factor
+            If iMaxW <= 0 Then
+                fNewSize = True
+            ElseIf iMaxH <= 0 Then
+                fNewSize = False
+            ElseIf iHeight / iWidth > iMaxH / iMaxW Then 'MaxHeight is the controlling factor
                 fNewSize = True
             Else 'MaxWidth controls...
                 fNewSize = False
@@ -642,7 +654,7 @@ Module PSUtil
             Dim iPSVersion As Integer
             'Get the version of photoshop
             Try
-                iPSVersion = Val(Left(PSApp.Version, 1))
+                iPSVersion = Fix(Val(PSApp.Version))
             Catch ex As Exception
                 ' Returns 0 when the version cannot be read, so version checks treat an
                 ' unreachable editor as older than 8.
