@@ -93,8 +93,10 @@ Partial Public Module exifCode
 						eStruct.EXIF.lFocalMax.Numerator = iArray(23)
 						eStruct.EXIF.lFocalMax.Denominator = 1
 
-						eStruct.EXIF.lFocalMin.Numerator = iArray(24)
-						eStruct.EXIF.lFocalMin.Denominator = 1
+						If iTagCount > 24 Then
+							eStruct.EXIF.lFocalMin.Numerator = iArray(24)
+							eStruct.EXIF.lFocalMin.Denominator = 1
+						End If
 					End If
 
 				Case 4
@@ -340,7 +342,7 @@ Partial Public Module exifCode
 	Private Function exifGPSNumber(ByRef ctlEXIF As DPEXIFLib.DPEXIFCtrl, ByRef ifd As exifCode.IFD_Type, ByRef lArray As exifCode.GPSInfo) As Integer
 		' NOT using a recursive GPS value...
 
-		Dim bOrder As Integer = 1								'  always big-endian (1)
+		Dim bOrder As Integer = ctlEXIF.GetTagByteOrder		'  the tag's own byte order
 		Dim sTemp(8) As Byte
 
 		' using local bOrder... 
@@ -361,7 +363,7 @@ Partial Public Module exifCode
 	Private Function exifGPSTime(ByRef ctlEXIF As DPEXIFLib.DPEXIFCtrl, ByRef ifd As exifCode.IFD_Type, ByRef lArray As exifCode.GPSTime) As Integer
 		' NOT using a recursive GPS value...
 
-		Dim bOrder As Integer = 1								'  always big-endian (1)
+		Dim bOrder As Integer = ctlEXIF.GetTagByteOrder		'  the tag's own byte order
 		Dim sTemp(8) As Byte
 
 		' using local bOrder... 
@@ -383,7 +385,7 @@ Partial Public Module exifCode
 
 		Dim sTag As String = "none"							' what tag value will be filled into
 		Dim sTarget As String = Chr(&HFF)					' 255 characters are removed
-		Dim sSub As String = Chr(0)							' and replaced with 0
+		Dim sSub As String = ""								' and dropped
 		Dim sTemp As String
 		On Error GoTo ErrorMsg
 
@@ -397,8 +399,8 @@ Partial Public Module exifCode
 			sTag = ""
 		End If
 
-		' Chr(0) is not a space, so Trim leaves these characters in place and the returned length
-		' still counts them.
+		' The filler characters are dropped, so the returned length counts only the remaining
+		' characters.
 		sTemp = Replace(sTag, sTarget, sSub)			' a simple two element replace does the job
 		sString = Trim(sTemp)								' just in case - remove leading and trailing spaces.
 		Return Len(sString)
