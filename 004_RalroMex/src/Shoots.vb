@@ -34,7 +34,7 @@ Public Module Shoots
         fFolder.fName = sName
         fFolder.sPathName = fPath
         fElement = New DevExpress.XtraNavBar.NavBarItem
-        fElement.Caption = System.IO.Path.GetFileNameWithoutExtension(fPath)
+        fElement.Caption = System.IO.Path.GetFileName(fPath)
         fElement.SmallImageIndex = iIcon
         ' The key is the count before adding, so the Tag below matches it. For example, with 3
         ' entries the key is 3, the count becomes 4, and Tag is 3. This holds only while the keys
@@ -54,7 +54,7 @@ werr:
 
     ''' <summary>
     ''' Same as ItemCreateFast, but the name and path come from the DirectoryInfo.
-    ''' GetFileNameWithoutExtension trims dotted folder names, so "Trip.final" shows as "Trip".
+    ''' The caption is the folder's whole name, so "Trip.final" shows as "Trip.final".
     ''' </summary>
     Public Function ItemCreate(ByRef cBar As DevExpress.XtraNavBar.NavBarControl, ByVal gGroup As DevExpress.XtraNavBar.NavBarGroup, ByRef fFolder As System.IO.DirectoryInfo, ByRef iIcon As Integer) As DevExpress.XtraNavBar.NavBarItem
         On Error GoTo werr
@@ -71,7 +71,7 @@ werr:
         sName.fName = fFolder.Name
         sName.sPathName = fPath
         fElement = New DevExpress.XtraNavBar.NavBarItem
-        fElement.Caption = System.IO.Path.GetFileNameWithoutExtension(fPath)
+        fElement.Caption = fFolder.Name
         fElement.SmallImageIndex = iIcon
         fMain.folderCache.Add(fMain.folderCache.Count, sName)
         fElement.Tag = fMain.folderCache.Count - 1
