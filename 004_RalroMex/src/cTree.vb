@@ -483,7 +483,7 @@ Public Class cTree
                             Exit Sub
                         End If
 
-                        curKey = DirectCast(DPDB.dbSession.FindObject(GetType(imageDB.Category), New BinaryOperator("FullPath", keyName, BinaryOperatorType.Equal)), imageDB.Keyword)
+                        curKey = DirectCast(DPDB.dbSession.FindObject(GetType(imageDB.Keyword), New BinaryOperator("KeywordName", keyName, BinaryOperatorType.Equal)), imageDB.Keyword)
                         If curKey IsNot Nothing Then
                             Exit Sub
                         End If
@@ -761,6 +761,7 @@ Public Class cTree
         Try
             Dim obj As Object
             Dim objFiles() As String
+            objFiles = CType(drgevent.Data.GetData(DataFormats.FileDrop), String())
 
             If objFiles Is Nothing Then
                 MyBase.OnDragDrop(drgevent)
@@ -868,9 +869,9 @@ Public Class cTree
                     Dim scat As imageDB.Category
                     Dim prop_obj As ContainsOperator
                     scat = DirectCast(cat, imageDB.Category)
-                    ' The Like pattern matches every FullPath that begins with this one. For
-                    ' example, "Travel" matches both "Travel" and "Travel\Rome".
-                    prop_obj = New ContainsOperator("Categories", New BinaryOperator("FullPath", scat.FullPath & "%", BinaryOperatorType.Like))
+                    ' Matches this FullPath and every FullPath beneath it. For example, "Travel"
+                    ' matches both "Travel" and "Travel\Rome", but not "Travelogue".
+                    prop_obj = New ContainsOperator("Categories", New GroupOperator(GroupOperatorType.Or, New BinaryOperator("FullPath", scat.FullPath, BinaryOperatorType.Equal), New BinaryOperator("FullPath", scat.FullPath & "\%", BinaryOperatorType.Like)))
                     Dim xColl As XPCollection
                     xColl = New XPCollection(GetType(imageDB.ImageMetaData), prop_obj)
                     pubImages.DisplayImages(xColl)
