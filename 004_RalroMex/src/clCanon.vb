@@ -123,6 +123,7 @@ Public Class clCanon
                 End If
             Catch Ex As Exception
                 DP.dpEx(Ex, "Failed to open Canon Raw image: " & sFileName, False)
+                Return False
             End Try
 
             Try
@@ -275,7 +276,7 @@ Public Class clCanon
 			stgMedium.u.lpszFileName = sFileName
 			DevelopOption = 257
 
-			' init runs under this lock, which is separate from LoadMeta's.
+			' init also takes LoadMeta's lock, so the SDK is started only once.
 			If Not canonOK AndAlso Not init() Then Return ""
 
 			' Create an Image Item object from the specified media image
@@ -355,6 +356,7 @@ Public Class clCanon
 		' version.
 		stVersion.Size = Len(stVersion)
 
+		SyncLock CanonLoadMeta
 		If canonOK = False Then
 
 			Try
@@ -371,6 +373,7 @@ Public Class clCanon
 		Else
 			Return True
 		End If
+		End SyncLock
 	End Function
 
 	''' <summary>
@@ -391,9 +394,8 @@ Public Class clCanon
 	Friend Shared Function MakeInteger(ByVal pBuf() As Byte) As Integer
 		Try
 			' Little-endian read of the first four bytes, e.g. {&H10, &H27, 0, 0} gives 10000. If
-			' the fourth byte is 128 or more, the Integer arithmetic overflows; the exception is
-			' caught and logged and the function returns 0.
-			Return (pBuf(0) + pBuf(1) * 256 + pBuf(2) * 65536 + pBuf(3) * 16777216)
+			' the fourth byte is 128 or more, the result is negative.
+			Return System.BitConverter.ToInt32(pBuf, 0)
 		Catch e As Exception
 			DP.dpEx(e, "Error creating canon integer", False)
 		End Try
@@ -401,10 +403,9 @@ Public Class clCanon
 
 	Friend Shared Function MakeShort(ByVal pBuf() As Byte) As Short
 		Try
-			' Little-endian read of the first two bytes, e.g. {&HE8, &H03} gives 1000. Results
-			' above 32767 do not fit in a Short; the conversion throws, the exception is logged
-			' and the function returns 0.
-			Return (pBuf(0) + pBuf(1) * 256)
+			' Little-endian read of the first two bytes, e.g. {&HE8, &H03} gives 1000. Values
+			' above 32767 are read as negative Short values.
+			Return System.BitConverter.ToInt16(pBuf, 0)
 		Catch e As Exception
 			DP.dpEx(e, "Error creating canon integer", False)
 		End Try
@@ -431,7 +432,7 @@ Public Class clCanon
 		Select Case PropStruct.BaseImgPropID
 			Case CDTYPES.ImageProperty.cdBASE_IMG_PROP_WIDTH
 				' Width and height come from the first two bytes, so values above 32767 are stored
-				' as 0.
+				' as negative values.
 				pMeta.Width = MakeShort(cBuf)
 			Case CDTYPES.ImageProperty.cdBASE_IMG_PROP_HEIGHT
 				pMeta.Height = MakeShort(cBuf)
@@ -459,7 +460,7 @@ Public Class clCanon
 					' Value 0x8000000d is no info. Value 0x7fffffff is Automatic
 					' One would think this would be the shutter speed, but there are other properites suitable for that.  THis actually shows the bulb speed.
 					er = MakeInteger(cBuf)
-					nt = System.BitConverter.ToInt32(cBuf, 3)
+					nt = System.BitConverter.ToInt32(cBuf, 4)
 					lRational = New exifCode.eRational
 					lRational.Numerator = er
 					lRational.Denominator = nt
@@ -511,6 +512,7 @@ Public Class clCanon
 					pMeta.EXIF.lFStop = lRational
 				Case CDTYPES.ImageProperty.cdIMG_PROP_TV ' Shutter speed. 
 					lRational.FromFloat(BitConverter.ToSingle(cBuf, 0))
+					pMeta.EXIF.lShutter = lRational
 				Case CDTYPES.ImageProperty.cdIMG_PROP_AV_MAX ' Av (max.) Maximum aperture
 				Case CDTYPES.ImageProperty.cdIMG_PROP_BODY_ID ' Body ID. Camera model ID
 				Case CDTYPES.ImageProperty.cdIMG_PROP_BODY_ID_DESC ' Body ID description String property
