@@ -175,13 +175,14 @@ Public Class clContactSheet
                             img0 = printImages.GetByIndex(u - 1)
                             Dim ws As New dpWorkspace
                             Dim preferredSize As imgCode.imageType
-                            ' Loads the half-size rendition when the stored width is under half
-                            ' the cell width. Without metadata the full image is used.
-                            If Not img0.Meta Is Nothing AndAlso img0.Meta.Width < x / 2 Then preferredSize = imgCode.imageType.dp_image_half Else preferredSize = imgCode.imageType.dp_image_full
+                            ' Loads the half-size rendition when half the stored width still
+                            ' covers the cell width. Without metadata the full image is used.
+                            If Not img0.Meta Is Nothing AndAlso img0.Meta.Width / 2 >= x Then preferredSize = imgCode.imageType.dp_image_half Else preferredSize = imgCode.imageType.dp_image_full
                             iresult = img0.LoadFile(ws, -1, preferredSize, iccRequest, True, False, Nothing, False)
 
                             If iresult <> 0 OrElse ws.Image.Width <= 0 OrElse ws.Image.Height <= 0 Then
-                                dpError("Unable to print: " & img0.sFullPath & " with width: " & ws.Image.Width.ToString & ", height: " & ws.Image.Height.ToString)
+                                dpError("Unable to print: " & img0.sFullPath & " with width: " & If(ws.Image Is Nothing, 0, ws.Image.Width).ToString & ", height: " & If(ws.Image Is Nothing, 0, ws.Image.Height).ToString)
+                                ws.Dispose()
                                 Continue For
                             End If
                             img0.SizeToFit(CType(ws, dpWorkspace), CInt(x), CInt(y), True, False, imgCode.imageType.dp_image_full)
@@ -198,7 +199,7 @@ Public Class clContactSheet
                                 Dim img As ImageBrick, n As Single, o As Single
 
                                 ' calculate starting point of rectangle objects.
-                                n = 1 + ((iRow - 1) * (y + (tPrintTemplate.SpaceVertical * PrinterDPI)))
+                                n = 1 + ((iRow - 1) * (pageHeight / tPrintTemplate.ImagesDown))
                                 ' center image vertically in rectangle
                                 o = n + ((y - v) / 2)
 
@@ -224,7 +225,7 @@ Public Class clContactSheet
                                 v = y * (tIm.Width / tIm.Height)
                                 Dim img As ImageBrick, vert As Single, hor As Single, n As Single, o As Single
                                 ' calculate starting point of rectangle objects.
-                                n = 1 + ((iRow - 1) * (y + (tPrintTemplate.SpaceVertical * PrinterDPI)))
+                                n = 1 + ((iRow - 1) * (pageHeight / tPrintTemplate.ImagesDown))
                                 vert = n
 
                                 hor = 1 + ((iCol - 1) * (x + (tPrintTemplate.SpaceHorizontal * PrinterDPI)))
@@ -279,6 +280,7 @@ Public Class clContactSheet
                         PrintPageFooter(ps.Graph, ifont, sFooter)
                     End If
                 End If
+                PrintContactSheet = True
 
             Catch ex As Exception
                 dpEx(ex, "Printing Error", True)
@@ -308,7 +310,7 @@ Public Class clContactSheet
         ' Switches the shared graphics to the bottom margin. Later drawing on this graphics lands
         ' in the footer until the modifier is changed.
         gr.Modifier = DevExpress.XtraPrinting.BrickModifier.MarginalFooter
-        gr.Font = New Font("Arial", 8, FontStyle.Underline)
+        gr.Font = New Font(FooterFont, FontStyle.Underline)
         gr.BackColor = Color.Transparent
 
         Dim iStr, iCleft As Single
@@ -335,6 +337,7 @@ Public Class clContactSheet
             Dim iBrick As DevExpress.XtraPrinting.PageImageBrick : iBrick = gr.DrawPageImage(timage.Image.GetBitmap, New RectangleF(0, 0, timage.Image.Width, timage.Image.Height), DevExpress.XtraPrinting.BorderSide.None, Color.Transparent)
             iBrick.Alignment = DevExpress.XtraPrinting.BrickAlignment.Far
             iBrick.LineAlignment = DevExpress.XtraPrinting.BrickAlignment.Center
+            timage.Dispose()
 
 
         End If
