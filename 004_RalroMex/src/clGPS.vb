@@ -147,10 +147,10 @@ Public Class clGPS
                                     End If
 
                                 End If
-                                ' The current point starts the next range, even when this range
-                                ' already existed.
-                                sLastLine = sLine
                             End If
+                            ' The current point starts the next range, even when this range
+                            ' already existed.
+                            sLastLine = sLine
 
                         End If
                     Else
@@ -163,6 +163,8 @@ Public Class clGPS
 
             Catch ex As Exception
                 dpEx(ex, "Failure reading Track Log", True)
+            Finally
+                objReader.Close()
             End Try
         End If
     End Sub
