@@ -44,6 +44,9 @@ Friend Class comparePriority
             iImage1.MetaLoad(DPDB.dbSession, False, True, False, False)
             iImage2.MetaLoad(DPDB.dbSession, False, True, False, False)
 
+            If iImage1.Meta Is Nothing AndAlso iImage2.Meta Is Nothing Then
+                Return 0
+            End If
             If iImage1.Meta Is Nothing Then
                 Return 1
             End If
@@ -51,9 +54,9 @@ Friend Class comparePriority
                 Return -1
             End If
 
-            ' Priorities 0 and 10 sort after all others, and two images at 10 are equal. An
+            ' Priorities 0 and 10 sort after all others, and two images at 0 or 10 are equal. An
             ' image without Meta sorts after one that has it.
-            If iImage1.Meta.SortPriority = 10 And iImage2.Meta.SortPriority = 10 Then
+            If (iImage1.Meta.SortPriority = 0 OrElse iImage1.Meta.SortPriority = 10) And (iImage2.Meta.SortPriority = 0 OrElse iImage2.Meta.SortPriority = 10) Then
                 Return 0
             End If
             If iImage1.Meta.SortPriority = 0 OrElse iImage1.Meta.SortPriority = 10 Then
@@ -302,7 +305,7 @@ Public Class clICache
 
         ' Removal waits until the enumeration has ended, because changing a Hashtable while
         ' enumerating it makes MoveNext throw.
-        DeleteImage(DeleteThisEntry.CachedPath)
+        dpSafeDelete(DeleteThisEntry.CachedPath)
         PreviewCache.Remove(DeleteThisEntry.sName)
 
     End Sub
@@ -322,10 +325,9 @@ Public Class clICache
         ciNewCache = New clICache.CacheElement
 
         ciNewCache.CachedPath = cachePath(sPath)
-        ' An existing entry under the same name ends the store and returns 0 without writing
-        ' the file.
+        ' An existing entry under the same name is dropped and the file is written again.
         If Not PreviewCache.Item(ciNewCache.sName) Is Nothing Then
-            Exit Function
+            PreviewCache.Remove(ciNewCache.sName)
         End If
 
         Try
@@ -372,11 +374,11 @@ Public Class clICache
                         ' For thumbnail and other requests the recorded quality comes from the
                         ' image height; any height not listed counts as full.
                         Select Case ctlImage.Image.Height
-                            Case -199
+                            Case Is <= 199
                                 ciNewCache.iQuality = imgCode.imageType.dp_image_thumb_any
-                            Case -399
+                            Case Is <= 399
                                 ciNewCache.iQuality = imgCode.imageType.dp_image_thumb_large
-                            Case -678
+                            Case Is <= 678
                                 ciNewCache.iQuality = imgCode.imageType.dp_image_half
                             Case Else
                                 ciNewCache.iQuality = imgCode.imageType.dp_image_full
@@ -575,11 +577,20 @@ Public Class clICache
         If Not o Is Nothing Then
             ciNewCache = CType(o, CacheElement)
 
-            ' Only the index key changes. The cache file on disk is not renamed here, the
+            ' The index key and the cache file on disk both move to the new name. The
             ' stored dates stay as they were, and the function always returns False.
             PreviewCache.Remove(LCase(Path.GetFileName(sFromCache)))
 
             ciNewCache.CachedPath = cachePath(sTo)
+
+            Try
+                If System.IO.File.Exists(sFromCache) Then
+                    If System.IO.File.Exists(ciNewCache.CachedPath) Then System.IO.File.Delete(ciNewCache.CachedPath)
+                    System.IO.File.Move(sFromCache, ciNewCache.CachedPath)
+                End If
+            Catch ex As Exception
+                dpEx(ex, "Failed to rename cache file: " & sFromCache, False)
+            End Try
 
             Try
                 PreviewCache.Add(ciNewCache.sName, ciNewCache)
