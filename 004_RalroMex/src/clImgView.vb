@@ -914,8 +914,11 @@ Public Class clImgView
                                 DP.MetaSaveCount += 1
 
                                 SyncLock DP.MetaSaveLock
-                                    p_Images.Load()
-                                    DP.MetaSaveCount -= 1
+                                    Try
+                                        p_Images.Load()
+                                    Finally
+                                        DP.MetaSaveCount -= 1
+                                    End Try
                                 End SyncLock
                             Else
                                 DP.dpLog("p_images is nothing!", "", True)
@@ -1333,6 +1336,11 @@ Public Class clImgView
 
                 Next
 
+                For i = 0 To tmpCollection.Count - 1
+                    tmpImage = tmpCollection.GetByIndex(i)
+                    tmpImage.lDisplayIndex = i
+                Next
+
             End If
 
 
@@ -1377,7 +1385,7 @@ Public Class clImgView
 
                         'too far logically sorts head loop to next file
                         'The FileFolder array is sorted by PROPERTY, so sort Ascending by DATE
-                    ElseIf tmpImage.FileCreated >= objFile.CreationTime Then
+                    ElseIf tmpImage.FileModifiedUTC >= objFile.LastWriteTimeUtc Then
 
                         pImage.Cataloged = "No"
                         Exit For
@@ -1398,7 +1406,7 @@ Public Class clImgView
                         Exit For
 
                         'too far logically sorts head loop to next file
-                    ElseIf tmpImage.FileCreated <= objFile.CreationTime Then
+                    ElseIf tmpImage.FileModifiedUTC <= objFile.LastWriteTimeUtc Then
 
                         pImage.Cataloged = "No"
                         Exit For
@@ -1778,6 +1786,7 @@ Public Class clImgView
                         'pass
                     Else
                         MsgBox("Unable to load preview to rotate image")
+                        Continue While
                     End If
 
                 Else
@@ -1835,7 +1844,7 @@ Public Class clImgView
                     ' With +90 it goes 0 → 90 → 180 → 270 → 0, and with −90 it goes 0 → −90 → −180
                     ' → −270 → 0.
                     Select Case degrees
-                        Case 90
+                        Case 90, -270
                             'except if we're already at -90 we've gone below zero
                             'and need to go up
                             If tmpImage.Meta.Rotation = 270 Or tmpImage.Meta.Rotation = -90 Then
@@ -1843,12 +1852,14 @@ Public Class clImgView
                             Else
                                 tStrData = New System.Text.StringBuilder(Str(tmpImage.Meta.Rotation + 90))
                             End If
-                        Case -90 'CW 90 again
+                        Case -90, 270 'CW 90 again
                             If tmpImage.Meta.Rotation = 90 Or tmpImage.Meta.Rotation = -270 Then
                                 tStrData = New System.Text.StringBuilder("0")
                             Else
                                 tStrData = New System.Text.StringBuilder(Str(tmpImage.Meta.Rotation - 90))
                             End If
+                        Case 180
+                            tStrData = New System.Text.StringBuilder(Str((tmpImage.Meta.Rotation + 180) Mod 360))
                     End Select
 
                     tmpImage.WriteTag(imgCode.eExifTag.TAG_SEMA_ROTATION, CInt(Val(tStrData.ToString)), "", True, False)
@@ -2457,6 +2468,7 @@ None:
             ' entries.
             displayMode = "Virtual"
             imgCode.pubImages.DisplayCollection(tmpCollection, 0)
+            DisplayImages = True
         End If
     End Function
 
@@ -2781,6 +2793,7 @@ None:
                     iResult = MsgBoxResult.Yes
                 End If
                 If iResult = MsgBoxResult.Cancel Then
+                    objDelete.Dispose()
                     Return False
                 End If
                 If objDelete.radioViewAndFile.Checked Then
@@ -2867,7 +2880,7 @@ None:
                         Else
                             'collection view
                             DP.dpLog("Delete Selected: Before Cleanup", "", False)
-                            lErr = CShort(tmpImage.DeleteCleanup(oKey, True, False))
+                            lErr = CShort(tmpImage.DeleteCleanup(oKey, False, False))
 
                         End If
                         DP.dpLog("Delete Selected: After DELETE FILE", "", False)
@@ -2899,9 +2912,9 @@ None:
                     End If
 
                     DP.dpLog("Delete Selected: Before DELETE META", "", False)
-                    ' Runs for every entry once the file steps are done, so the catalog record
-                    ' goes even with bRawOnly.
-                    If Not tmpImage.Meta Is Nothing Then
+                    ' Runs once the file steps are done for entries whose file may be deleted, so
+                    ' the catalog record goes even with bRawOnly.
+                    If Not tmpImage.Meta Is Nothing AndAlso Not tmpTImage Is Nothing AndAlso tmpTImage.sFullPath = tmpImage.sFullPath AndAlso (displayMode = "Folder" OrElse bDispDelete) Then
                         tmpImage.Meta.CleanDelete(True)
                     End If
 
