@@ -60,7 +60,7 @@ Partial Public Class ctlIPTCEditor
 			For i = 0 To MyBase.Controls.Count - 1
 				If MyBase.Controls(i).TabIndex = dTab And MyBase.Controls(i).TabIndex < 20 Then
 					If TypeOf MyBase.Controls(i) Is System.Windows.Forms.Label Or TypeOf MyBase.Controls(i) Is System.Windows.Forms.TextBox Then
-						EditControl(MyBase.Controls(i), txtEdit.Text)
+						EditControlLabel(MyBase.Controls(i), txtEdit.Text)
 					Else
 						MyBase.Controls(i).Focus()
 					End If
