@@ -347,10 +347,13 @@ Public Class clsBrowseForFolder
         dlgF.Description = Me.mDescription
         dlgF.Style = Me.mStyle
         dlgF.StartLocation = Me.mStartLocation
-        dlgF.ShowDialog()
-        ' Filename is read from DirectoryPath after every close of the dialog, including a
-        ' cancel, since the dialog result is not checked.
-        Me.mFilename = dlgF.DirectoryPath
+        ' Filename is read from DirectoryPath only when the dialog is confirmed. A cancel
+        ' leaves Filename empty.
+        If dlgF.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+            Me.mFilename = dlgF.DirectoryPath
+        Else
+            Me.mFilename = ""
+        End If
     End Sub
 
 End Class
