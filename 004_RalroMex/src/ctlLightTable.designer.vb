@@ -50,7 +50,7 @@ Partial Class ctlLightTable
         '
         'barMgr
         '
-        Me.barMgr.Bars.AddRange(New DevExpress.XtraBars.Bar() {Me.Bar1})
+        Me.barMgr.Bars.AddRange(New DevExpress.XtraBars.Bar() {Me.barLightTable, Me.Bar1})
         Me.barMgr.DockControls.Add(Me.BarDockControl1)
         Me.barMgr.DockControls.Add(Me.BarDockControl2)
         Me.barMgr.DockControls.Add(Me.BarDockControl3)
