@@ -126,7 +126,9 @@ Public Class dpImaging
   End Function
   Friend Shared Function HBitmap(ByVal tWorkspace As dpWorkspace) As Integer
     ' GetHbitmap creates a new GDI bitmap that the caller owns and must release with DeleteObject.
-    Return tWorkspace.Image.GetBitmap.GetHbitmap.ToInt32()
+    Using tBitmap As System.Drawing.Bitmap = tWorkspace.Image.GetBitmap
+      Return tBitmap.GetHbitmap.ToInt32()
+    End Using
   End Function
   Friend Shared Function AutoWB(ByRef tImage As AtalaImage) As Integer
     ' Passes 1, 0, 0, but the zero arguments make WhiteBalance discard all three and compute its
@@ -258,7 +260,7 @@ Public Class dpImaging
         bytData(2) = AutoLevelsLUT(intData(2), Clip, 0, CONTRAST_HIGH_DEFAULT, Gamma)
         bytData(3) = AutoLevelsLUT(intData(3), Clip, 0, CONTRAST_HIGH_DEFAULT, Gamma)
 
-        tCmd = New ApplyLutCommand(bytData(0), bytData(1), bytData(2))
+        tCmd = New ApplyLutCommand(bytData(0), bytData(1), bytData(2), bytData(3))
 
       Case Else
         ' Other pixel formats are left untouched, with no message.
@@ -389,8 +391,9 @@ Public Class dpImaging
 
       Next
     Next
-    ' Both counts must be nonzero here, because integer division by a zero count throws and no
-    ' handler surrounds these lines.
+    ' Integer division by a zero count throws, so an image with no pixel at the high threshold
+    ' is left as it is.
+    If highCount = 0 Then Exit Sub
     Dim lowestPixel As Color = System.Drawing.Color.FromArgb(totalLowRGB(2) \ lowCount, totalLowRGB(1) \ lowCount, totalLowRGB(0) \ lowCount)
     Dim highestPixel As Color = System.Drawing.Color.FromArgb(totalHighRGB(2) \ highCount, totalHighRGB(1) \ highCount, totalHighRGB(0) \ highCount)
 
