@@ -34,32 +34,32 @@ Friend Class dpRaw
             ' level per 2, 3, 6, 8, 12, then 31 inputs, so low inputs rise fastest.
             v1 = 65
             C = mvar_NEFD1(v1)
-            For i = v1 + 1 To v1 + 1 + 123
+            For i = v1 + 1 To v1 + 123
                 mvar_NEFD1 = mvar_NEFD1.Append(Chr(Asc(C) + ((i - v1) \ 2)))
             Next i
             v2 = v1 + 123
             C = mvar_NEFD1(v2)
-            For i = v2 + 1 To v2 + 1 + 125
+            For i = v2 + 1 To v2 + 125
                 mvar_NEFD1 = mvar_NEFD1.Append(Chr(Asc(C) + ((i - v2) \ 3)))
             Next i
             v3 = v2 + 125
             C = mvar_NEFD1(v3)
-            For i = v3 + 1 To v3 + 1 + 132
+            For i = v3 + 1 To v3 + 132
                 mvar_NEFD1 = mvar_NEFD1.Append(Chr(Asc(C) + ((i - v3) \ 6)))
             Next i
             v4 = v3 + 132
             C = NEFD1(v4)
-            For i = v4 + 1 To v4 + 1 + 272
+            For i = v4 + 1 To v4 + 272
                 mvar_NEFD1 = mvar_NEFD1.Append(Chr(Asc(C) + ((i - v4) \ 8)))
             Next i
             v5 = v4 + 272
             C = mvar_NEFD1(v5)
-            For i = v5 + 1 To v5 + 1 + 431
+            For i = v5 + 1 To v5 + 431
                 mvar_NEFD1 = mvar_NEFD1.Append(Chr(Asc(C) + ((i - v5) \ 12)))
             Next i
             v6 = v5 + 431
             C = mvar_NEFD1(v6)
-            For i = v6 + 1 To v6 + 1 + 648
+            For i = v6 + 1 To v6 + 648
                 mvar_NEFD1 = mvar_NEFD1.Append(Chr(Asc(C) + ((i - v6) \ 31)))
             Next i
             v6 = v6 + 648
