@@ -27,7 +27,7 @@ Namespace dpUtil
             System.Windows.Forms.Help.ShowHelp(ParentControl, HelpFileName, HelpNavigator.Index)
         End Function
         Public Shared Function showSearch(ByVal ParentControl As Control)
-            System.Windows.Forms.Help.ShowHelp(ParentControl, HelpFileName, HelpNavigator.Index)
+            System.Windows.Forms.Help.ShowHelp(ParentControl, HelpFileName, HelpNavigator.Find, "")
         End Function
         Private Shared m_HelpFile As String
     End Class
