@@ -46,14 +46,13 @@ Namespace dpUtil
             End Get
 
             Set(ByVal value As String)
-                If IO.Directory.Exists(value) Or value <> "" Then
+                If IO.Directory.Exists(value) And value <> "" Then
                     m_Location = value
 
                     SaveSetting(dpLicense_Renamed.AppName, "Options", "file_cabinet_dir", value)
                 Else
                     MsgBox("You've tried to set your File Cabinet folder to: " & value & " which doesn't exist. Setting ignored.", MsgBoxStyle.Information)
                 End If
-                m_Location = value
             End Set
         End Property
         Private Shared Function DefaultLocation() As String
