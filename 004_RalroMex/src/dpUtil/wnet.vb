@@ -61,6 +61,7 @@ Namespace dpUtil
 
             Const NO_ERROR As Integer = 0
             Const ERROR_NOT_CONNECTED As Integer = 2250
+            Const ERROR_MORE_DATA As Integer = 234
             Dim Win32Status As Integer = NO_ERROR
             Dim RetryCount As Integer = 0
             Dim RemoteName As REMOTE_NAME_INFO
@@ -88,7 +89,7 @@ Retry:
                     GetUniversalName = True
                 ' BufferSize is passed ByRef, so each retry reallocates with whatever size the
                 ' last call left. RetryCount 0 to 3 allows four retries, five calls in all.
-                Case -1
+                Case ERROR_MORE_DATA
                     If RetryCount > 3 Then
                         GetUniversalName = False
                         Exit Select
