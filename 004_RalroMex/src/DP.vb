@@ -226,7 +226,7 @@ Done:
                     Dim tmpItem As Object = tmpCollect.Item(tmpCollect.count)
                     tmpItem = Nothing
                 End If
-                imgCode.pubImages.ImgCollection.Remove(tmpCollect.count)
+                tmpCollect.Remove(tmpCollect.count)
             End While
         Else
             tmpCollect.RemoveAll()
@@ -504,7 +504,10 @@ Done:
         Dim tempFile As String
         If sFolder = "" OrElse Not Directory.Exists(sFolder) Then
             tempFile = Path.GetTempFileName()
-        Else : tempFile = Path.Combine(sFolder, Path.GetFileName(Path.GetTempFileName()))
+        Else
+            Dim sSysTemp As String = Path.GetTempFileName()
+            tempFile = Path.Combine(sFolder, Path.GetFileName(sSysTemp))
+            File.Delete(sSysTemp)
         End If
 
         If sSuffix = "" Then
@@ -674,14 +677,14 @@ L0:
                 Dim dOffset As Double = (dpMakeDateFromIPTC.ToOADate())
                 dTime = CDate(Mid$(eStruct.IPTC.Creation_Time, 8, 2) & ":" & Mid$(eStruct.IPTC.Creation_Time, 10, 2))
                 dpMakeDateFromIPTC = Date.FromOADate((dOffset - dTime.ToOADate))
-            ElseIf Not eStruct.IPTC.Creation_Time Is Nothing Then
+            ElseIf Not eStruct.IPTC.Creation_Time Is Nothing AndAlso Len(eStruct.IPTC.Creation_Time) > 6 Then
                 'Time is positive offset
                 Dim dOffset As Double = (dpMakeDateFromIPTC.ToOADate())
                 dTime = CDate(Mid$(eStruct.IPTC.Creation_Time, 8, 2) & ":" & Mid$(eStruct.IPTC.Creation_Time, 10, 2))
                 dpMakeDateFromIPTC = Date.FromOADate((dOffset + dTime.ToOADate))
 
             Else
-                ' With no time, the date is kept at midnight; the OLE date round trip only drops
+                ' With no time or no offset, the parsed date is kept; the OLE date round trip only drops
                 ' sub-millisecond precision.
                 dpMakeDateFromIPTC = Date.FromOADate((dpMakeDateFromIPTC.ToOADate))
             End If
@@ -1012,7 +1015,7 @@ done:
     Public Function dpColor(ByVal iRed As Short, ByVal iGreen As Short, ByVal iBlue As Short) As UInteger
         Dim lResult As Color = Nothing
 
-        lResult.FromArgb(iRed, iGreen, iBlue, 0)
+        lResult = Color.FromArgb(0, iRed, iGreen, iBlue)
 
         Return Convert.ToUInt32(lResult.ToArgb)
     End Function
@@ -1091,13 +1094,13 @@ done:
     End Function
 
     ''' <summary>
-    ''' Duplicates are checked against the existing link captions, but new entries go into Strings.
+    ''' Duplicates are checked against the existing Strings, where new entries go.
     ''' </summary>
     Public Sub dpUniqueAdd(ByVal cList As DevExpress.XtraBars.BarListItem, ByVal sFolder As String)
         Dim bill As Boolean
 
-        For i As Integer = 0 To cList.ItemLinks.Count - 1
-            If cList.ItemLinks(i).Caption = sFolder Then
+        For i As Integer = 0 To cList.Strings.Count - 1
+            If cList.Strings(i) = sFolder Then
                 bill = True
                 Exit For
             End If
