@@ -59,11 +59,16 @@ Partial Public Module exifCode
 					Dim lTmp2 As New eRational
 					Try
 						iResult = exifRationalLoad(ctlEXIF, ifd, lTmp2)
-						eStruct.EXIF.lShutter.Numerator = 1
 						' The APEX shutter speed Tv becomes 1/2^Tv. For example, Tv 7/1 gives
 						' 1/128. This overwrites any lShutter stored by EXIF_TAG_EXPOSURE, so
 						' whichever of the two tags is parsed last wins. Any failure stores 0/1.
-						eStruct.EXIF.lShutter.Denominator = 2 ^ (lTmp2.Numerator / lTmp2.Denominator)
+						If lTmp2.Numerator / lTmp2.Denominator < 0 Then
+							eStruct.EXIF.lShutter.Numerator = 2 ^ (-lTmp2.Numerator / lTmp2.Denominator)
+							eStruct.EXIF.lShutter.Denominator = 1
+						Else
+							eStruct.EXIF.lShutter.Numerator = 1
+							eStruct.EXIF.lShutter.Denominator = 2 ^ (lTmp2.Numerator / lTmp2.Denominator)
+						End If
 					Catch ex As Exception
 						eStruct.EXIF.lShutter.Numerator = 0
 						eStruct.EXIF.lShutter.Denominator = 1
@@ -222,7 +227,7 @@ Partial Public Module exifCode
 				Case 3585
 					iResult = exifString(ctlEXIF, ifd, txtResult)
 					' Dev-Tech-71 Model Info: Canon Image#
-					If DP.dpIsGALNORIA() AndAlso iResult > 0 Then
+					If DP.dpIsGALNORIA() AndAlso iResult > 0 AndAlso Len(txtResult) > 18 Then
 						' Only runs when DP.dpIsGALNORIA() is true. Value 99 and values outside 99
 						' to 113 leave RawRotation unchanged.
 						Select Case Asc(txtResult.Chars(18))
