@@ -50,7 +50,7 @@ Partial Public Module exifCode
             End While
             ' A blank value is never inserted as a new tag.
             If bFound = False Then
-                If sv <> "" Then
+                If sv <> "" And newText <> "CLEAR" Then
                     ' add
                     b = ctlEXIF.IPTCInsertTag(iTag, sv)
                     ' save
@@ -355,16 +355,16 @@ Partial Public Module exifCode
         eStruct.IPTC.Creation_Date = sDate
 
         sTime = Format(FileTime, "HHmmss")
-        ' of the offset span, get the hours * 100 then format to -0500 or +0800, for example
+        ' of the offset span, get the hours * 100 plus the minutes then format to -0500 or +0530, for example
         span = tTZ.GetUtcOffset(vDateOrig)
         ' A zero offset takes the else branch and is written as "+0000".
         If span.Ticks < 0 Then
 
             ' negative time span:  this meanse UTC - Timespan (negatively) to get GMT time
-            sTime = sTime & "-" & Format((Math.Abs(CLng(span.TotalMinutes)) \ 60) * 100, "0000")
+            sTime = sTime & "-" & Format((Math.Abs(CLng(span.TotalMinutes)) \ 60) * 100 + Math.Abs(CLng(span.TotalMinutes)) Mod 60, "0000")
         Else
             ' positive time span: UTC + timespan (positively) to get cgmt time
-            sTime = sTime & "+" & Format((Math.Abs(CLng(span.TotalMinutes)) \ 60) * 100, "0000")
+            sTime = sTime & "+" & Format((Math.Abs(CLng(span.TotalMinutes)) \ 60) * 100 + Math.Abs(CLng(span.TotalMinutes)) Mod 60, "0000")
         End If
 
         eStruct.IPTC.Creation_Time = sTime
