@@ -8,6 +8,7 @@ Partial Public Module exifCode
     ''' the later groups.
     ''' </summary>
     Public Function IPTCWriteTags(ByRef mod_ctlexif As DPEXIFLib.DPEXIFCtrl, ByVal oldEStruct As imageDB.ImageMetaData, ByVal newEStruct As imageDB.ImageMetaData, ByVal bBatchAdd As Boolean, Optional ByVal bSync As Boolean = False, Optional ByVal bUpdate As Boolean = False) As Boolean
+        Dim bOK As Boolean = True
         If Not bSync Then
             Try
                 ' A missing old IPTC block is created so every field is compared against empty
@@ -23,6 +24,7 @@ Partial Public Module exifCode
                 IPTCModifyTag(mod_ctlexif, 15, oldEStruct.IPTC.Category, newEStruct.IPTC.Category, bBatchAdd)
                 If bUpdate Then oldEStruct.IPTC.Category = newEStruct.IPTC.Category
             Catch axc As Exception
+                bOK = False
                 DP.dpEx(axc, "Failure setting initial IPTC tags", True)
             End Try
 
@@ -31,6 +33,7 @@ Partial Public Module exifCode
                 If bUpdate Then oldEStruct.IPTC.Special_Instructions = newEStruct.IPTC.Special_Instructions
 
             Catch ayc As Exception
+                bOK = False
                 DP.dpEx(ayc, "Failure setting Special instruction tag", True)
             End Try
             Try
@@ -58,6 +61,7 @@ Partial Public Module exifCode
                 End If
 
             Catch ex As Exception
+                bOK = False
                 DP.dpEx(ex, "Failure date & time IPTC tags", True)
             End Try
 
@@ -96,6 +100,7 @@ Partial Public Module exifCode
                 IPTCModifyTag(mod_ctlexif, 122, oldEStruct.IPTC.Caption_Writer, newEStruct.IPTC.Caption_Writer, bBatchAdd)
                 If bUpdate Then oldEStruct.IPTC.Caption_Writer = newEStruct.IPTC.Caption_Writer
             Catch ax As Exception
+                bOK = False
                 DP.dpEx(ax, "Failure setting user supplied IPTC tags", True)
             End Try
         End If
@@ -105,9 +110,11 @@ Partial Public Module exifCode
             IPTCUpdateKeywords(mod_ctlexif, newEStruct, bBatchAdd, bSync, bUpdate, oldEStruct)
             IPTCUpdateCategories(mod_ctlexif, newEStruct, bBatchAdd, bSync, bUpdate, oldEStruct)
         Catch ayx As Exception
+            bOK = False
             DP.dpEx(ayx, "Failure updating Keywords and Categories IPTC tags", True)
         End Try
 
+        Return bOK
     End Function
 
     Public Sub IPTCUpdateKeywords(ByVal mod_ctlexif As DPEXIFLib.DPEXIFCtrl, ByVal eMeta As imageDB.ImageMetaData, ByVal bBatchAdd As Boolean, ByVal bSync As Boolean, Optional ByVal bUpdate As Boolean = False, Optional ByVal eOldMeta As imageDB.ImageMetaData = Nothing)
@@ -182,9 +189,11 @@ Partial Public Module exifCode
                 Call dpUtil.Files.SafeMove(sTempFile, sFileName, False, True)
                 Call dpUtil.Files.NudgeDate(sFileName)
             Catch ex As Exception
+                iRet = 0
                 Call DP.dpEx(ex, "Failed to update image: " & sFileName & " with IPTC information.", True)
             End Try
         End If
+        Return iRet
     End Function
 
 #Region " Atalasoft IPTC EVal "
