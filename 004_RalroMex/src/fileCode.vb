@@ -97,14 +97,16 @@ Public Module fileCode
 
         Dim lpIDList As Integer
         Dim BI As BrowseInfo
+        Dim titlePtr As IntPtr = System.Runtime.InteropServices.Marshal.StringToHGlobalAnsi(windowTitle)
         With BI
             .hWndOwner = hwnd
-            ' lstrcat with an empty source returns the address of its destination, which gives the
-            ' dialog a pointer to the title text.
-            .title = lstrcat(windowTitle, "")
+            ' The title is copied to unmanaged memory, which gives the dialog a pointer to the
+            ' title text that stays valid until the dialog closes.
+            .title = titlePtr.ToInt32()
             .Flags = GetFlags
         End With
         lpIDList = SHBrowseForFolder(BI)
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(titlePtr)
         ' A zero item list means the user cancelled the dialog.
         If lpIDList Then
             ' 260 characters matches MAX_PATH. The call null-terminates the path inside the
@@ -258,10 +260,22 @@ bail:
         Exit Sub
 
 bail:
+        closeListFile(lb1, fs)
         MsgBox("Can't create the file: " & tempF & ". Please make sure it is writable and you don't have it open in an editor.", MsgBoxStyle.Critical + MsgBoxStyle.OKOnly)
         Exit Sub
 
 
+    End Sub
+
+    Private Sub closeListFile(ByVal w As IO.StreamWriter, ByVal s As IO.Stream)
+        Try
+            If Not w Is Nothing Then w.Close()
+        Catch
+        End Try
+        Try
+            If Not s Is Nothing Then s.Close()
+        Catch
+        End Try
     End Sub
 
     Public Sub fileListRead(ByRef sFilename As String, ByRef lstBox As System.Windows.Forms.ComboBox, ByRef bAddItem As Boolean)
@@ -283,7 +297,7 @@ bail:
 
         Try
             If System.IO.File.Exists(tempF) Then
-                Dim fs As New IO.FileStream(tempF, IO.FileMode.Open)
+                Dim fs As New IO.FileStream(tempF, IO.FileMode.Open, IO.FileAccess.Read)
                 sr = New IO.StreamReader(fs)
 
                 ' The box is cleared only once the file is known to exist.
