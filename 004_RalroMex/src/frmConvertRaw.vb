@@ -63,7 +63,7 @@ Public Class frmConvertRaw
             pConvert.eFormat = Submissions.DP_Image_Format.DP_EXIF_JPEG
             ' Text is compared as a number, so only 3 to 12 is accepted; anything else falls back
             ' to 10. For example, "8" gives 8, while "15" or "2" gives 10.
-            If txtJPEGQuality.Text > 2 And txtJPEGQuality.Text < 13 Then
+            If Val(txtJPEGQuality.Text) > 2 And Val(txtJPEGQuality.Text) < 13 Then
                 pConvert.lQuality = CInt(Val(txtJPEGQuality.Text))
             Else : pConvert.lQuality = 10
             End If
@@ -97,7 +97,7 @@ Public Class frmConvertRaw
         End If
 
         ' Sample image
-        If chkFirstImage.Checked Then pConvert.bUseSampleImage = True Else pConvert.bUseSampleImage = False
+        If chkSampleImage.Checked Then pConvert.bUseSampleImage = True Else pConvert.bUseSampleImage = False
         ' First image
         If chkFirstImage.Checked Then pConvert.bUseFirstImage = True Else pConvert.bUseFirstImage = False
 
@@ -273,6 +273,7 @@ Public Class frmConvertRaw
         SetDefault(txtOtherFolder)
         SetDefault(txtSubFolder)
         SetDefault(txtWidth)
+        MyBase.OnClosing(e)
     End Sub
 
 #Region "Help handlers"
