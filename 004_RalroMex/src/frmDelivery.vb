@@ -89,15 +89,16 @@ Friend Class frmDelivery
                             Else
                                 tmpEvent.ImageUsed = tmpZoom.Meta.OriginalImage
                             End If
-                        Catch ex As Exception
-                        End Try
 
-                        ' Each event is saved and then added to both the delivery's and the
-                        ' customer's Events, so the Delivery Log grid can list it without a
-                        ' reload.
-                        tmpEvent.Save()
-                        curDelivery.Events.Add(tmpEvent)
-                        curCustomer.Events.Add(tmpEvent)
+                            ' Each event is saved and then added to both the delivery's and the
+                            ' customer's Events, so the Delivery Log grid can list it without a
+                            ' reload.
+                            tmpEvent.Save()
+                            curDelivery.Events.Add(tmpEvent)
+                            curCustomer.Events.Add(tmpEvent)
+                        Catch ex As Exception
+                            dpEx(ex, "Error Saving Delivery Event", True)
+                        End Try
 
                     Next
 
@@ -108,9 +109,13 @@ Friend Class frmDelivery
                 'Save the customer in the database if new
                 curCustomer.Save()
 
+            Else
+                MsgBox("Please enter an organization before generating a memo")
+                Exit Sub
             End If
         Catch ex As Exception
             dpEx(ex, "Error Saving Delivery Information", True)
+            Exit Sub
         End Try
 
         'call the delivery memo fields here called the function that creates the Word Document merge

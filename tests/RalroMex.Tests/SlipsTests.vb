@@ -165,20 +165,20 @@ Public Class SlipsTests
         Table("delivery-none", "IMG_0001.jpg")
         Dim sOld() As String = Memos()
         Dim iDeliveries As Integer = New XPCollection(DP.DPDB.dbSession, GetType(imageDB.Delivery), Nothing).Count
-        Deliver(0, "")
-        Assert.Single(Taken(sOld))
+        Deliver(0, "", "Please enter an organization")
+        Assert.Empty(Taken(sOld))
         Assert.Equal(iDeliveries, New XPCollection(DP.DPDB.dbSession, GetType(imageDB.Delivery), Nothing).Count)
     End Sub
 
-    ''' <summary>Tools > Prepare Delivery Memo for one selected image, to an organization, then Create Memo.</summary>
-    Private Shared Sub Deliver(ByVal iCell As Short, ByVal sOrganization As String)
+    ''' <summary>Tools > Prepare Delivery Memo for one selected image, to an organization, then Create Memo; sSaid is what the program says, if anything.</summary>
+    Private Shared Sub Deliver(ByVal iCell As Short, ByVal sOrganization As String, Optional ByVal sSaid As String = Nothing)
         SelectOnly(iCell)
         Ui.Click(resCode.fMain.btnToolsDeliveryMemo)
         Dim fDelivery As frmDelivery = Application.OpenForms.OfType(Of frmDelivery)().Single(Function(f) f.Visible)
         fDelivery.lookOrganizationDB.Text = sOrganization
         Using dialogs As New ButtonAnswers("OK")
             fDelivery.btnOkay.PerformClick()
-            Assert.Empty(dialogs.Texts)
+            If sSaid Is Nothing Then Assert.Empty(dialogs.Texts) Else Assert.Contains(sSaid, dialogs.Texts.Single())
         End Using
     End Sub
 
