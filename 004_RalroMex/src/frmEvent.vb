@@ -85,6 +85,7 @@ Partial Public Class frmEvent
             ' The list reloads after the dialog closes, whatever its result, so new customers
             ' appear in the lookup.
             f1.ShowDialog()
+            f1.Dispose()
             'update list of customers
             CustomerList.Reload()
         Catch ex As Exception
