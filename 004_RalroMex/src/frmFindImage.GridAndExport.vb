@@ -172,11 +172,15 @@ Partial Public Class frmFindImage
                 If imgCode.imgLoadPreview(dpw, clI) Then
                     ' The preview is replaced only when loading succeeds, so after a failed load
                     ' the previous image stays on screen.
+                    Dim oldImage As AtalaImage = boxPreview.Image
                     boxPreview.Image = dpw.ImageClone
+                    If oldImage IsNot Nothing Then oldImage.Dispose()
                 End If
             End If
         Catch ex As Exception
             dpEx(ex, "Drawing Preview", False)
+        Finally
+            dpw.Dispose()
         End Try
     End Sub
 
