@@ -272,6 +272,7 @@ Partial Public Class frmFindImage
                 ' The folder filter applies only when the box is checked and the folder exists.
                 ' Otherwise the search runs with no folder filter and no message.
                 If Directory.Exists(searchPath) Then
+                    If Not searchPath.EndsWith(Path.DirectorySeparatorChar.ToString()) Then searchPath += Path.DirectorySeparatorChar.ToString()
                     ' Prefix match, so images in subfolders of the chosen folder are included.
                     folderCriteria = New BinaryOperator("FullPath", _
                                     searchPath + "%", _
@@ -458,7 +459,11 @@ Partial Public Class frmFindImage
         lstKeywords.Refresh()
 
         chkCategories.Checked = False
-        chkCategories.Checked = False
+        chkSearchFolder.Checked = False
+        chkPriority.Checked = False
+        chkDateAfter.Checked = False
+        chkDateBefore.Checked = False
+        txtInCaption.Text = ""
         txtSearchName.Text = ""
         txtSearchCaption.Text = ""
         txtSearchWB.Text = ""
@@ -497,7 +502,7 @@ Partial Public Class frmFindImage
         Else
             ' The card view is created once and kept in a Static. It copies gridImages settings
             ' each time it is switched on.
-            gridImages.Assign(cardView, False)
+            cardView.Assign(gridImages, False)
             gridImagesControl.MainView = cardView
             cardViewOn = True
         End If
@@ -507,7 +512,8 @@ Partial Public Class frmFindImage
         Static thumbsOn As Boolean = False
         Dim imageThumbStyle As New DevExpress.Utils.ViewStyle("Image")
         If thumbsOn = False Then
-            Dim thumbCol As DevExpress.XtraGrid.Columns.GridColumn = gridThumbs.Columns.Add("FullPath")
+            Dim thumbCol As DevExpress.XtraGrid.Columns.GridColumn = gridThumbs.Columns("FullPath")
+            If thumbCol Is Nothing Then thumbCol = gridThumbs.Columns.Add("FullPath")
             thumbCol.VisibleIndex = 0
             thumbCol.StyleName = "Image"
             ' The thumbnail column binds FullPath, so gridThumbs_CustomDrawCardField receives the
@@ -561,8 +567,8 @@ Partial Public Class frmFindImage
             cancel = True
             ' Negative row handles are skipped, so only rows bound to an object in cImages are
             ' saved.
-            If (rowUpdate >= 0) And (rowUpdate <= cImages.Count) Then
-                Dim cTemp As imageDB.ImageMetaData = cImages.[Object](rowUpdate)
+            If (rowUpdate >= 0) Then
+                Dim cTemp As imageDB.ImageMetaData = CType(gridImages.GetRow(rowUpdate), imageDB.ImageMetaData)
                 If Not (cTemp Is Nothing) Then
                     Me.gridImages.CloseEditor()
                     Me.gridImages.UpdateCurrentRow()
