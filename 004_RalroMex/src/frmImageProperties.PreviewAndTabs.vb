@@ -300,11 +300,14 @@ ErrorHandler1:
                     ' held, so other code can see that a lookup is waiting.
                     DP.MetaSaveCount = DP.MetaSaveCount + 1
                     SyncLock DP.MetaSaveLock
+                        Try
 
-                        ' The record is looked up by the lowercased full path.
-                        tmpMeta = DP.DPDB.dbSession.FindObject(GetType(ImageMetaData), New DevExpress.Xpo.BinaryOperator("FullPath", LCase(pImage.sFullPath), DevExpress.Xpo.BinaryOperatorType.Equal), False)
+                            ' The record is looked up by the lowercased full path.
+                            tmpMeta = DP.DPDB.dbSession.FindObject(GetType(ImageMetaData), New DevExpress.Xpo.BinaryOperator("FullPath", LCase(pImage.sFullPath), DevExpress.Xpo.BinaryOperatorType.Equal), False)
 
-                        DP.MetaSaveCount = DP.MetaSaveCount - 1
+                        Finally
+                            DP.MetaSaveCount = DP.MetaSaveCount - 1
+                        End Try
                     End SyncLock
 
                     ' When no record is found, the grid keeps whatever it showed before.
@@ -371,6 +374,7 @@ ErrorHandler1:
 
             If strMonitorFolder Is Nothing OrElse Directory.Exists(strMonitorFolder) = False Then
                 MsgBox("Invalid Liberty monitoring folder chosen. Please enter the correct path in Tools->Options.", MsgBoxStyle.Exclamation)
+                Exit Sub
             End If
 
 
