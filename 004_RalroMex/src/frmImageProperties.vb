@@ -369,9 +369,11 @@ NoHeightWidth:
                     lblEXIFDescription.Text = ""
                 End If
                 If Not pImage.Meta.EXIF.DateTime Is Nothing Then
-                    ' There is no Else branch, so a missing DateTime leaves the previous image's
-                    ' date in place. Satellites and datum below behave the same way.
+                    ' A missing DateTime clears the date label. Missing satellites and datum
+                    ' below show N/A.
                     lblOrigDate.Text = pImage.Meta.EXIF.DateTime.ToString
+                Else
+                    lblOrigDate.Text = ""
                 End If
                 If exifCode.displayNormalRational(pImage.Meta.EXIF.lShutter) <> "" Then
                     lblShutterSpeed.Text = exifCode.displayNormalRational(pImage.Meta.EXIF.lShutter) & "s"
@@ -526,6 +528,7 @@ NoHeightWidth:
             Else
                 lblOwner.Text = ""
                 lblDistance.Text = ""
+                lblOrigDate.Text = ""
             End If
 
             If lblDistance.Text = "" Then
@@ -548,10 +551,14 @@ NoHeightWidth:
 
                     If Not gps.sGPSSatellites Is Nothing AndAlso gps.sGPSSatellites <> "" Then
                         lblSatelites.Text = gps.sGPSSatellites
+                    Else
+                        lblSatelites.Text = "N/A"
                     End If
 
                     If Not gps.sGPSMapDatum Is Nothing AndAlso gps.sGPSMapDatum <> "" Then
                         lblDatum.Text = gps.sGPSMapDatum
+                    Else
+                        lblDatum.Text = "N/A"
                     End If
                     gps = Nothing
                 Else
@@ -559,6 +566,8 @@ NoHeightWidth:
                     lblAltitude.Text = "(none recorded)"
                     lblLongitude.Text = "(none recorded)"
                     lblLatitude.Text = "(none recorded)"
+                    lblSatelites.Text = "N/A"
+                    lblDatum.Text = "N/A"
                 End If
             Catch ex As Exception
                 'Non-fatal.
