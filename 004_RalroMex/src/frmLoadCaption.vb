@@ -18,7 +18,7 @@ Friend Class frmLoadCaption
     End Sub
 
     Private Sub btnCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnCancel.Click
-        ' Cancel ends like OK; whether captions are kept is decided in the Closing handler.
+        ' Cancel closes without the OK result; the Closing handler decides whether captions are kept.
         Me.ctlIPTCEdit.WriteLists()
         Me.Close()
     End Sub
@@ -29,6 +29,7 @@ Friend Class frmLoadCaption
 
     Private Sub btnOkay_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnOkay.Click
         Me.ctlIPTCEdit.WriteLists()
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Close()
     End Sub
 

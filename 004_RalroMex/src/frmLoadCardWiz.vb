@@ -39,6 +39,7 @@ Public Class frmLoadCardWiz
     ''' </summary>
     Private Sub wizLoadCard_CancelButtonClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles wizLoadCard.CancelButtonClick
         bClosing = True
+        bLoadCancel = True
         DP.dpLoadProcessing = 0
         Me.Close()
     End Sub
@@ -576,6 +577,12 @@ Public Class frmLoadCardWiz
                             Else
                                 ' When MetaLoad returns nonzero, the file's last write time stands
                                 ' in for the EXIF date used by the rename pattern.
+                                If imageToMove.Meta Is Nothing Then
+                                    imageToMove.Meta = New imageDB.ImageMetaData(DP.DPDB.dbSession)
+                                End If
+                                If imageToMove.Meta.EXIF Is Nothing Then
+                                    imageToMove.Meta.EXIF = New imageDB.EXIFData(DP.DPDB.dbSession)
+                                End If
                                 imageToMove.Meta.EXIF.DateTime = CStr(fiImage.LastWriteTime)
                                 imageToLoad = IO.Path.Combine(sToDir, fileNamePattern(txtImageRename.Text, imageToMove.Meta, imageToMove.sFullPath) & IO.Path.GetExtension(imageToMove.sFullPath))
                             End If
@@ -1151,8 +1158,9 @@ Public Class frmLoadCardWiz
                     ' case. With no letter, the first removable drive that exists is chosen.
                     If Not mvar_DriveLetter = "" And LCase(oDrive.Path.Chars(0)) = LCase(mvar_DriveLetter) Then
                         ctlDrives.SelectedFolder.PathName = oDrive.Path & "\"
+                        Exit For
                     Else
-                        If oDrive.DriveType = Scripting.DriveTypeConst.Removable AndAlso IO.Directory.Exists(oDrive.Path) Then
+                        If mvar_DriveLetter = "" AndAlso oDrive.DriveType = Scripting.DriveTypeConst.Removable AndAlso IO.Directory.Exists(oDrive.Path) Then
                             ctlDrives.SelectedFolder.PathName = oDrive.Path & "\"
                             Exit For
                         End If
@@ -1206,7 +1214,7 @@ Public Class frmLoadCardWiz
                     Dim sDir As String
                     sDir = nodeSrc.PathName
                     If IO.Directory.Exists(sDir) Then
-                        If bContinue Then
+                        If bContinue AndAlso Not bClosing Then
                             Dim shootname As String
 
 
@@ -1395,11 +1403,11 @@ Public Class frmLoadCardWiz
             ctlShootCombo.SelectedIndex = iMatchIndex
         End If
 
-        ' A recent-shoot match at index 0 is handled apart from other matches. The last shoot in
-        ' the list is selected, and the saved load_card_filing_option then picks the radio button
+        ' A recent-shoot match at index 0 is handled apart from other matches. The matched shoot
+        ' is selected, and the saved load_card_filing_option then picks the radio button
         ' further down.
         If ctlShootCombo.Items.Count > 0 AndAlso iMatchIndex = 0 Then
-            ctlShootCombo.SelectedIndex = ctlShootCombo.Items.Count - 1
+            ctlShootCombo.SelectedIndex = iMatchIndex
             _optAddToShoot_0.Checked = True
         Else
             If ctlShootCombo.Items.Count = 0 Then
@@ -1476,12 +1484,12 @@ SetGetPhotoInvalid:
 
         Try
             result = frmCaption.ShowDialog()
+            ' bCustomCaption ends True unless the dialog is cancelled or throws.
+            bCustomCaption = (result <> System.Windows.Forms.DialogResult.Cancel)
         Catch ex As Exception
             DP.dpEx(ex, "Error in Load Caption Dialog", False)
             bCustomCaption = False
         End Try
-        ' bCustomCaption ends True whatever the dialog returns.
-        bCustomCaption = True
 
         ' Custom tags are written only inside the photo-info branch of LoadImages, so that box is
         ' checked here.
@@ -1516,8 +1524,8 @@ SetGetPhotoInvalid:
             dialog = New Windows.Forms.FolderBrowserDialog
             With dialog
                 .RootFolder = Environment.SpecialFolder.Desktop
-                If System.IO.Directory.Exists(lblFilingLocation.Text) Then
-                    .SelectedPath = lblFilingLocation.Text
+                If System.IO.Directory.Exists(lblBackupFolder.Text) Then
+                    .SelectedPath = lblBackupFolder.Text
                 End If
                 .Description = "Select the folder where you want a backup copy of your images placed."
                 If .ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
@@ -1700,7 +1708,7 @@ SetGetPhotoInvalid:
     Private Sub pgGetDestination_NextButtonClick(ByVal sender As Object, ByVal e As ActiproSoftware.Wizard.WizardPageCancelEventArgs) Handles pgGetDestination.NextButtonClick
         If Not VerifyFolders() Then e.Cancel = True
         ' Express mode jumps straight to pgEnd, past the caption page.
-        If DP.dpSettings_Renamed.bLoadCardExpress Then
+        If Not e.Cancel AndAlso DP.dpSettings_Renamed.bLoadCardExpress Then
             wizLoadCard.SelectedPage = pgEnd
         End If
     End Sub
