@@ -391,6 +391,11 @@ Partial Public Class frmMain
                 progDialog = Nothing
             End If
 
+            If fConfirmW IsNot Nothing Then
+                fConfirmW.Dispose()
+                fConfirmW = Nothing
+            End If
+
             Cursor.Current = Cursors.Default
 
             treeKeywords.Edited = False
@@ -495,6 +500,7 @@ Partial Public Class frmMain
             ' An image with no metadata sorts after one that has it. Otherwise images are ordered
             ' by capture date, oldest first.
             If Image1.Meta Is Nothing Then
+                If Image2.Meta Is Nothing Then Return 0
                 Return 1
             End If
 
@@ -622,7 +628,8 @@ Partial Public Class frmMain
             xAdapter.Collection.Reload()
 
             Dim TreeListColumn As DevExpress.XtraTreeList.Columns.TreeListColumn
-            TreeListColumn = KeyTree.Columns.Add("KeywordName")
+            TreeListColumn = KeyTree.Columns.ColumnByFieldName("KeywordName")
+            If TreeListColumn Is Nothing Then TreeListColumn = KeyTree.Columns.Add("KeywordName")
             TreeListColumn.ColumnEdit = New DevExpress.XtraEditors.Repository.RepositoryItemTextEdit
             TreeListColumn.ColumnEdit.ReadOnly = True
             TreeListColumn.Caption = "Keyword Name"

@@ -392,6 +392,9 @@ namespace DevExpress.XtraTreeList.Columns {
 			list.Add(column);
 			return column;
 		}
+		public TreeListColumn ColumnByFieldName(string fieldName) {
+			return list.Find(c => c.FieldName == fieldName);
+		}
 		internal List<TreeListColumn> Visible() {
 			List<TreeListColumn> shown = list.FindAll(c => c.VisibleIndex >= 0);
 			shown.Sort((a, b) => a.VisibleIndex.CompareTo(b.VisibleIndex));
