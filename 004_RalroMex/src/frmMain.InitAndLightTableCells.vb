@@ -167,7 +167,7 @@ Partial Public Class frmMain
                                                              "(These are the backups made when loading your digital film cards. " & _
                                                              "Is it okay to delete backup folder: " & pSDir.Name & _
                                                              ". You can change the interval in Tools->Options. " & _
-                                                             "Set it to 0 to turn off automatic deletion.", "RalroMex Backup Auto-Deletion Confirmation.", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
+                                                             "Set it to 0 to turn off automatic deletion.", "RalroMex Backup Auto-Deletion Confirmation.", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
                                     If answer = DialogResult.Yes Then
                                         Try
                                             ' DPDB.DeleteFolder runs before the folder is removed
