@@ -51,7 +51,6 @@ Partial Public Class frmMain
         Me.btnHelpIndex.CategoryGuid = New System.Guid("7b94475c-a6ea-4b87-b630-7a5ecdd415f5")
         Me.btnHelpIndex.Id = 260
         Me.btnHelpIndex.ImageIndex = 5
-        Me.btnHelpIndex.ItemShortcut = New DevExpress.XtraBars.BarShortcut(System.Windows.Forms.Keys.F1)
         Me.btnHelpIndex.Name = "btnHelpIndex"
         Me.mnuGettingStartedPDF.Caption = "Printable Getting Started Guide PDF"
         Me.mnuGettingStartedPDF.CategoryGuid = New System.Guid("7b94475c-a6ea-4b87-b630-7a5ecdd415f5")
