@@ -89,6 +89,7 @@ Partial Public Class frmMain
                                 backSetStatus("Invalid Selection", "", "", False, False)
                                 Exit Sub
                             End If
+                            sCurrentImage = oCurrentImage.sFullPath
                         Else
                             backSetStatus("Invalid Selection", "", "", False, False)
                             Exit Sub
@@ -277,9 +278,8 @@ Partial Public Class frmMain
                             If it.Tag = oImage.Meta.Priority Then
                                 btnItem = it
                                 btnItem.Down = True
-                                Exit For
                             Else
-                                btnItem.Down = False
+                                CType(it, DevExpress.XtraBars.BarButtonItem).Down = False
                             End If
                         Catch ex As Exception
                             dpLog("Unable to set default menu item in image popup", "", True)
@@ -340,7 +340,7 @@ HandleErr:
                 fPrintDialog = New frmPrintDialog
                 dpLog("created new print dialog", "", True)
             Catch ex2 As Exception
-                dpEx(ex, "Unable to create the Print Dialog.", True)
+                dpEx(ex2, "Unable to create the Print Dialog.", True)
                 Exit Sub
             End Try
             dpLog("setting print dialog 2 to visible", "", True)
