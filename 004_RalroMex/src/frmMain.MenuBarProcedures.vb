@@ -698,10 +698,11 @@ Partial Public Class frmMain
             fld = CType(resCode.fMain.folderCache(e.Item.Tag), dpFolder)
             bAns = MsgBox("Do you wish to move the folder: " & fld.sPathName & " and all files contained within it to the recycle bin?", MsgBoxStyle.YesNo)
             If bAns = MsgBoxResult.Yes Then
-                ' The database record for the folder is removed before the folder itself is
-                ' recycled.
-                DPDB.DeleteFolder(fld.sPathName)
-                fileRecycle(fld.sPathName, False)
+                ' The folder is recycled first, and its database record is removed only if
+                ' that succeeds.
+                If fileRecycle(fld.sPathName, False) = 0 Then
+                    DPDB.DeleteFolder(fld.sPathName)
+                End If
             End If
         Catch ex As System.Exception
             MsgBox("Error trying to delete project: " & e.Item.Caption)
@@ -719,10 +720,11 @@ Partial Public Class frmMain
             ' With no link selected, nothing is deleted.
             If Not selectedLink Is Nothing Then
                 fld = CType(resCode.fMain.folderCache(selectedLink.Item.Tag), dpFolder)
-                fileRecycle(fld.sPathName, True)
-                ' The link is disposed only after fileRecycle returns without throwing, so a
-                ' failure keeps the entry in the Projects pane.
-                selectedLink.Dispose()
+                ' The link is disposed only when fileRecycle succeeds, so a failure keeps the
+                ' entry in the Projects pane.
+                If fileRecycle(fld.sPathName, True) = 0 Then
+                    selectedLink.Dispose()
+                End If
             Else
                 Exit Sub
             End If
