@@ -224,10 +224,11 @@ Partial Public Class frmMain
         If sLayout.ShowDialog.Equals(Windows.Forms.DialogResult.OK) Then
             RefreshMe(True)
             Try
-                ' A layout file that fails to restore is ignored silently. The current layout
+                ' A layout file that fails to restore is reported. The current layout
                 ' stays.
                 barMGR.RestoreFromXml(sLayout.FileName)
-            Catch
+            Catch ex As Exception
+                dpEx(ex, "Restoring layout file: " & sLayout.FileName, True)
             End Try
             RefreshMe(False)
         End If
@@ -257,8 +258,9 @@ Partial Public Class frmMain
                 pubImages.RotateSelected(iAngle)
             End If
         Catch ex As Exception
+            dpEx(ex, "Failed to rotate selected images", True)
         Finally
-            ' Rotation errors are swallowed. Finally still restores the cursor.
+            ' Rotation errors are reported. Finally still restores the cursor.
             Me.Cursor = Cursors.Default
         End Try
     End Sub
@@ -332,7 +334,7 @@ Partial Public Class frmMain
             LayoutFolder = IO.Path.Combine(dpSettings_Renamed.sWorkingDir, "layouts")
             layoutname = dpUserLayoutName()
             userLayout = IO.Path.Combine(LayoutFolder, layoutname)
-            If IO.Directory.Exists(userLayout) Then
+            If IO.File.Exists(userLayout) Then
                 IO.File.Delete(userLayout)
             End If
             barMGR.SaveToXml(userLayout)
@@ -381,11 +383,11 @@ Partial Public Class frmMain
         Dim listCurr As New DevExpress.XtraBars.BarListItem
         Dim selected As String
 
-        listCurr = e.Item
-        listColl = listCurr.Strings
-        selected = listColl(listCurr.ItemIndex)
-
         Try
+            listCurr = e.Item
+            listColl = listCurr.Strings
+            selected = listColl(listCurr.ItemIndex)
+
             MsgBox("Caption is: " & e.Item.Caption)
             Dim index As Integer = listCurr.ItemIndex
             MsgBox("Display Window Layout for: " & selected & " here.")
