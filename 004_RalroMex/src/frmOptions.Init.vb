@@ -39,9 +39,10 @@ Partial Friend Class frmOptions
         Next
 
         ' By default, hide all debug tabs
-        For i = 0 To Me.tbsOptions.TabPages.Count - 1
-            If Me.tbsOptions.TabPages(i).Tag = "TEST" Then
+        For i = Me.tbsOptions.TabPages.Count - 1 To 0 Step -1
+            If Me.tbsOptions.TabPages(i).Tag = "TEST" OrElse Me.tbsOptions.TabPages(i).Tag = "NEF" Then
                 Me.tbsOptions.TabPages(i).Visible = False
+                Me.tbsOptions.TabPages.RemoveAt(i)
             End If
         Next i
 
@@ -532,9 +533,11 @@ L0:
         ElseIf sKey = "SHOOT_DIR" Then
             MsgBox("Current Shoots  directory path is invalid.  Setting it to application directory.")
             Me.lblDefaultFolder(1).Text = dpSettings_Renamed.sWorkingDir
+            sOriginalShootDir = dpSettings_Renamed.sWorkingDir
         ElseIf sKey = "SUBMISSION_DIR" Then
             MsgBox("Current Submissions directory path is invalid.  Setting it to application directory.")
             Me.lblDefaultFolder(2).Text = dpSettings_Renamed.sWorkingDir
+            sOriginalSubmissionDir = dpSettings_Renamed.sWorkingDir
         Else
             MsgBox("Unknown Error in Option Load")
         End If
