@@ -138,7 +138,7 @@ Partial Friend Class frmOptions
 
 	Private Sub btnLTFont_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLTFont.Click
 
-		Dim dlgFont As New FontDialog
+		Using dlgFont As New FontDialog
 
 		' Cancel leaves the font, the list captions and the saved settings unchanged.
 		If dlgFont.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
@@ -155,6 +155,7 @@ Partial Friend Class frmOptions
 		SaveSetting(dpLicense_Renamed.AppName, "Display", "LTFontName", dpSettings_Renamed.LTFont.Name)
 		SaveSetting(dpLicense_Renamed.AppName, "Display", "LTFontSize", dpSettings_Renamed.LTFont.Size.ToString)
 		lblLTFont.Text = dpSettings_Renamed.LTFont.Name & " " & dpSettings_Renamed.LTFont.Size.ToString
+		End Using
 
 	End Sub
 
