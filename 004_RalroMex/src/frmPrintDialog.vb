@@ -129,7 +129,7 @@ Err_btnListImages:
             If LCase(VB.Right(sFile, 4)) = ".prt" Then
                 With PrintTemplateArray(UBound(PrintTemplateArray))
                     .Name_Renamed = iniGet(sFile, "Name", "(un-named)")
-                    .Description = iniGet(sFile, "Name", "(un-described)")
+                    .Description = iniGet(sFile, "Description", iniGet(sFile, "Name", "(un-described)"))
                     .ImagesAcross = CShort(Val(iniGet(sFile, "ImagesAcross", "2")))
                     .ImagesDown = CShort(Val(iniGet(sFile, "ImagesDown", "2")))
                     .SpaceHorizontal = Val(iniGet(sFile, "SpaceHorizontal", ".2"))
