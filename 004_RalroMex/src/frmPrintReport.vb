@@ -18,19 +18,19 @@ Public Class frmPrintReport
             CriteriaFrom = New BinaryOperator("CaptureDate", ctlCalendarFrom.Value, BinaryOperatorType.Greater)
         End If
         If chkCalendarTo.Checked Then
-            CriteriaTo = New BinaryOperator("CaptureDate", ctlCalendarFrom.Value, BinaryOperatorType.Greater)
+            CriteriaTo = New BinaryOperator("CaptureDate", ctlCalendarTo.Value, BinaryOperatorType.Less)
         End If
         ' crit_i counts the criteria added so far; each one goes at index crit_i - 1.
         Dim crit_i As Integer = 0
         If Not CriteriaFrom Is Nothing Then
             crit_i += 1
-            ReDim Preserve crits(0 To crit_i)
+            ReDim Preserve crits(0 To crit_i - 1)
             crits(crit_i - 1) = CriteriaFrom
         End If
 
         If Not CriteriaTo Is Nothing Then
             crit_i += 1
-            ReDim Preserve crits(0 To crit_i)
+            ReDim Preserve crits(0 To crit_i - 1)
             crits(crit_i - 1) = CriteriaTo
         End If
         DateCriteria = New GroupOperator(GroupOperatorType.And, crits)
