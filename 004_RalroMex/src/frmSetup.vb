@@ -103,7 +103,10 @@ Public Class frmSetup
         Dim fldImage As New FolderBrowserDialog
         With fldImage
             .Description = "Browse to your existing image folder"
-            .ShowDialog()
+            If .ShowDialog() <> DialogResult.OK Then
+                .Dispose()
+                Exit Sub
+            End If
         End With
         ' The location and label change only when the chosen path exists. Otherwise both keep
         ' their previous values.
@@ -171,10 +174,16 @@ Public Class frmSetup
             sFolderName = txtFolderName.Text
         End If
         'Folder name OK, create Parent + Name, then sub-folders.
-        sParentFolder = System.IO.Path.Combine(lblParentFolder.Text, sFolderName)
-        ' CreateDirectory succeeds if the folder already exists, so rerunning the wizard with the
-        ' same name reuses it.
-        System.IO.Directory.CreateDirectory(sParentFolder)
+        Try
+            sParentFolder = System.IO.Path.Combine(lblParentFolder.Text, sFolderName)
+            ' CreateDirectory succeeds if the folder already exists, so rerunning the wizard with the
+            ' same name reuses it.
+            System.IO.Directory.CreateDirectory(sParentFolder)
+        Catch ex As Exception
+            MsgBox("Unable to create folder " & sFolderName & ". Please enter another folder name.")
+            e.Cancel = True
+            Exit Sub
+        End Try
         If chkFolderEvents.Checked = True Then
             sFolder = System.IO.Path.Combine(sParentFolder, "Events")
             System.IO.Directory.CreateDirectory(sFolder)
@@ -218,7 +227,10 @@ Public Class frmSetup
 
         With fldTemp
             .Description = "Choose parent folder in which you would like your image folder created."
-            .ShowDialog()
+            If .ShowDialog() <> DialogResult.OK Then
+                .Dispose()
+                Exit Sub
+            End If
         End With
         ' Only an existing folder replaces the label. Otherwise the previous choice, or the
         ' placeholder, stays.
