@@ -95,13 +95,13 @@ Partial Friend Class frmSubmission
                         ' Overwrite is on, so a file with the same title already in the
                         ' destination is replaced.
                         IO.File.Copy(m.sFullPath, sNewName, True)
+                        sResult = sNewName
 
                     Catch ex As Exception
                         DP.dpEx(ex, "Failed to copy: " & m.sFullPath & " to: " & sNewName, True)
+                        sResult = ""
 
                     End Try
-
-                    sResult = sNewName
                 End If
 
                 'T check if want to copy raw file too
@@ -303,15 +303,17 @@ Partial Friend Class frmSubmission
                             ' The pixels are already sRGB after the conversion, so the profile is
                             ' cleared and the thumbnail is saved without one.
                             m2.Image.ColorProfile = Nothing
-                            ' A failed thumbnail save is swallowed and b stays 0, so the image is
-                            ' still added to the gallery.
+                            ' A failed thumbnail save sets b nonzero, so the image is left out of
+                            ' the gallery.
                             m2.Save(Path.Combine(sDestination, sThumb), webJpegEncoder)
 
                         Catch ex As Exception
                             ' Shows up for destinations that existed (like User Directory pre-existed); No explicit check made.
                             ' Error seems to affirm that it does exists already.
 
-                            '1: modified to not generate an error now regardless of conditions
+                            '1: the error is logged and the thumbnail is treated as not saved
+                            DP.dpEx(ex, "Error saving thumbnail: " & Path.Combine(sDestination, sThumb), False)
+                            b = -1
                         End Try
 
                     Else
@@ -428,12 +430,12 @@ Partial Friend Class frmSubmission
         'M Work on this later.
 
         'T find templates
+        ' Once executed, this handler stays active for the rest of the call, so a missing
+        ' folder raised at GetFiles below also lands at dir_init_error.
+        On Error GoTo dir_init_error
         If dir Is Nothing Then
             sWorkingSubmissionsTemplateDir = IO.Path.Combine(DP.dpSettings_Renamed.sWorkingDir, "templates\submissions")
 
-            ' Once executed, this handler stays active for the rest of the call, so a missing
-            ' folder raised at GetFiles below also lands at dir_init_error.
-            On Error GoTo dir_init_error
             dir = New DirectoryInfo(sWorkingSubmissionsTemplateDir)
         End If
 
