@@ -86,7 +86,7 @@ Public Class frmWarning
     ''' unchanged, and nothing here turns Show back on.
     ''' </summary>
     Private Sub btnOkay_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOkay.Click
-        If chkShow.Checked Then
+        If chkShow.Checked AndAlso pWarning IsNot Nothing Then
             If pWarning.Show Then
                 pWarning.Show = False
                 pWarning.Save()
