@@ -65,8 +65,10 @@ Namespace imageDB
         Public Overrides Sub AfterConstruction()
             With Me
                 If (.lGPSAltitude Is Nothing) Then .lGPSAltitude = New exifCode.eRational
-                .lGPSAltitude.Numerator = 0
-                .lGPSAltitude.Denominator = 1
+                Dim rAlt As New exifCode.eRational
+                rAlt.Numerator = 0
+                rAlt.Denominator = 1
+                .lGPSAltitude = rAlt
                 ' Each degree, minute and second part starts at 0/1, so an unfilled coordinate
                 ' reads as zero with a nonzero denominator.
                 If (.lGPSLattitude Is Nothing) Then .lGPSLattitude = New exifCode.GPSInfo
