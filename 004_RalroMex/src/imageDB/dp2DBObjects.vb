@@ -111,6 +111,8 @@ Public Class ImageMetaData : Inherits XPBaseObject
         ' MemberwiseClone is shallow. IPTC and GPS are given their own copies, and OID is set to
         ' -1 so the copy does not carry the source's key.
         Copy = CType(MemberwiseClone(), ImageMetaData)
+        Copy.dGPSData = New XPDelayedProperty()
+        Copy.dIPTCData = New XPDelayedProperty()
         If IPTC IsNot Nothing Then Copy.IPTC = IPTC.Copy()
         If GPS IsNot Nothing Then Copy.GPS = GPS.Copy
         Copy.OID = -1
@@ -140,8 +142,8 @@ Public Class ImageMetaData : Inherits XPBaseObject
         dbUtilities.TrimData(Me)
         ' A new EXIF record is saved ahead of the image so the image row can refer to it.
         If EXIF IsNot Nothing AndAlso Session.IsNewObject(EXIF) Then EXIF.Save()
-        If IPTC IsNot Nothing AndAlso Session.IsNewObject(EXIF) Then IPTC.Save()
-        If GPS IsNot Nothing AndAlso Session.IsNewObject(EXIF) Then GPS.Save()
+        If IPTC IsNot Nothing AndAlso Session.IsNewObject(IPTC) Then IPTC.Save()
+        If GPS IsNot Nothing AndAlso Session.IsNewObject(GPS) Then GPS.Save()
         dpLog("Finished beforesave of: " & FullPath, ", with OID: " & CStr(OID), False)
     End Sub
 
@@ -273,8 +275,11 @@ Public Class ImageMetaData : Inherits XPBaseObject
                 If bSave Then
                     DP.MetaSaveCount += 1
                     SyncLock DP.MetaSaveLock
-                        Save()
-                        DP.MetaSaveCount -= 1
+                        Try
+                            Save()
+                        Finally
+                            DP.MetaSaveCount -= 1
+                        End Try
                     End SyncLock
                 End If
 
@@ -294,12 +299,18 @@ Public Class ImageMetaData : Inherits XPBaseObject
     Friend Sub RemoveKeyword(ByRef cKeyword As Keyword, Optional ByVal bWrite As Boolean = True, Optional ByVal bSave As Boolean = True)
 
         Dim cKeywordX As Keyword
-        For Each cKeywordX In Keywords
+        Dim i As Integer
+        For i = Keywords.Count - 1 To 0 Step -1
+            cKeywordX = DirectCast(Keywords(i), Keyword)
             If cKeywordX.KeywordName = cKeyword.KeywordName Then
                 Keywords.Remove(cKeywordX)
                 If bSave = True Then
                     DP.MetaSaveCount += 1 : SyncLock DP.MetaSaveLock
-                        Save() : DP.MetaSaveCount -= 1
+                        Try
+                            Save()
+                        Finally
+                            DP.MetaSaveCount -= 1
+                        End Try
                     End SyncLock
                 End If
                 ' Runs after the keyword is removed from the collection, so the file is rewritten
@@ -444,7 +455,11 @@ Public Class ImageMetaData : Inherits XPBaseObject
 
         If bSave Then
             DP.MetaSaveCount += 1 : SyncLock DP.MetaSaveLock
-                Save() : DP.MetaSaveCount -= 1
+                Try
+                    Save()
+                Finally
+                    DP.MetaSaveCount -= 1
+                End Try
             End SyncLock
         End If
     End Function
