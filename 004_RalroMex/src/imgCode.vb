@@ -116,7 +116,7 @@ Module imgCode
     Public Function imgBackGeneratePreview(ByVal sFileName As String, ByVal iSelected As Short, ByVal bUseTurbo As Boolean, Optional ByVal tmpimage As clImage = Nothing, Optional ByRef ctlPreview As dpWorkspace = Nothing) As clImage
         Static sLastStatus As String
         Dim displayInfo As imgDisplayInfo
-        Dim bKeepPreview As Boolean = False
+        Dim bKeepPreview As Boolean = ctlPreview IsNot Nothing
         Dim iResult As Integer
         Dim fInfo As IO.FileInfo
 
@@ -331,7 +331,7 @@ Module imgCode
         Dim clOldImage As clImage
         pubImages.GetSelected(oldImages)
         If oldImages.Count > 0 Then
-            clOldImage = CType(oldImages.Item(1), clImage)
+            clOldImage = CType(oldImages.GetByIndex(0), clImage)
             gImageFileName = clOldImage.sFullPath
             If sType = "LEAD" Then
                 dpUpgrade("Used to show frmImageProperties.")
@@ -480,8 +480,8 @@ vbErrorHandler:
                 If tStatus <> 0 Then
                     Continue For
                 End If
-                ' From here, an error in SetCell jumps past the end of the loop, so the remaining
-                ' images are not processed.
+                ' From here, an error in SetCell is reported and the loop carries on with the
+                ' remaining images.
                 On Error GoTo vbEx2
                 pubImages.SetCell(tImage.lDisplayIndex, tImage, True)
             Next
@@ -489,7 +489,8 @@ vbErrorHandler:
         End If
         Exit Sub
 vbEx2:
-
+        dpError("Refreshing thumbnail display")
+        Resume Next
     End Sub
 
     ''' <summary>
