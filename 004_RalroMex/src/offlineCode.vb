@@ -128,7 +128,9 @@ Public Module offlineCode
                     If dpImaging.IsImageFile(fiSource.FullName) = eImageType.dp_image Then
                         oClImage.Init(fiSource.FullName, True)
                         Dim sOffImage As String
-                        sOffImage = IO.Path.Combine(sArchivePath, dpSafeName(fiSource.Name, DP_OFFLINE_EXTENSION))
+                        Dim sRelName As String
+                        sRelName = fiSource.FullName.Substring(diSource.FullName.Length).TrimStart(IO.Path.DirectorySeparatorChar).Replace(IO.Path.DirectorySeparatorChar, "_"c)
+                        sOffImage = IO.Path.Combine(sArchivePath, dpSafeName(sRelName, DP_OFFLINE_EXTENSION))
 
                         iRet = oClImage.LoadFile(dpImage, 0, 3, oDisplay, True, False, Nothing, False)
 
