@@ -372,7 +372,7 @@ Module winCode
         'including to provide the next two end point values
         'that are NULL, but not provided by KB article thus
         'meaning they have to be done here
-        MyColorSpace.lcsGammaBlue = 1
+        MyColorSpace.lcsGammaRed = 1
         MyColorSpace.lcsGammaGreen = 1
         MyColorSpace.lcsGammaBlue = 1
         MyColorSpace.lcsEndPoints.ciexyBlue.ciexyzX = 0
@@ -492,8 +492,8 @@ Module winCode
         Dim dwHighDateTime As Integer
     End Structure
 
-    Private Declare Function FileTimeToSystemTime Lib "kernel32" (ByRef lpFileTime As FILETIME, ByRef lpSystemTime As SYSTEMTIME) As Long
-    Private Declare Function FileTimeToLocalFileTime Lib "kernel32" (ByRef lpFileTime As FILETIME, ByRef lpLocalFileTime As FILETIME) As Long
+    Private Declare Function FileTimeToSystemTime Lib "kernel32" (ByRef lpFileTime As FILETIME, ByRef lpSystemTime As SYSTEMTIME) As Integer
+    Private Declare Function FileTimeToLocalFileTime Lib "kernel32" (ByRef lpFileTime As FILETIME, ByRef lpLocalFileTime As FILETIME) As Integer
 
     Public Structure SYSTEMTIME
         Dim wYear As Short
@@ -613,6 +613,7 @@ Module winCode
             oIO.Save(sJpegDir, CType(6, ImageType))
             ' // Change Wall paper;
             If SystemParametersInfo(SPI_SETDESKWALLPAPER, Convert.ToUInt16(0), sJpegDir, 3) Then
+                SetWallpaper = True
             Else
                 dpError("Failed to set Wallpaper")
             End If
@@ -638,17 +639,20 @@ ErrHandler:
 
 
                 Case "My Documents"
-                    ret = SHGetFolderPath(0, CSIDL_PERSONAL, 1, 0, pathRet)
+                    ret = SHGetFolderPath(0, CSIDL_PERSONAL, 0, 0, pathRet)
+                    If ret <> "0" Then Throw New IOException("Folder path not found")
                 Case "Application Data"
-                    ret = SHGetFolderPath(0, CSIDL_COMMON_APPDATA, 1, 0, pathRet)
+                    ret = SHGetFolderPath(0, CSIDL_COMMON_APPDATA, 0, 0, pathRet)
+                    If ret <> "0" Then Throw New IOException("Folder path not found")
                 Case "My Pictures"
                     Try
                         ' For this case the result is the folder the setup dialog saved, or this
                         ' fixed path when it saved none. Errors from the dialog are ignored.
                         pathRet = "C:\Photos"
-                        Dim frm As New frmSetup()
-                        frm.WindowState = System.Windows.Forms.FormWindowState.Normal
-                        frm.ShowDialog()
+                        Using frm As New frmSetup()
+                            frm.WindowState = System.Windows.Forms.FormWindowState.Normal
+                            frm.ShowDialog()
+                        End Using
                         pathRet = GetSetting(dpLicense_Renamed.AppName, "Options", "file_cabinet_dir", pathRet)
                     Catch ex As Exception
 
