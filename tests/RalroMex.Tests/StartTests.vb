@@ -389,7 +389,9 @@ Public Class StartTests
     Public Sub OptionsImportsATrackLogAndTagsTheImagesTakenOnIt()
         Dim img As clImage = Catalogued("gps")
         Dim sLog As String = Path.Combine(Program.Root, "gps", "track.txt")
-        File.WriteAllLines(sLog, New String() {"Header", "Trackpoint" & vbTab & "N40 26.78 W111 50.10" & vbTab & "2006-07-14 09:00:00 AM",
+        ' A point whose date does not parse starts no range, and the points after it still do.
+        File.WriteAllLines(sLog, New String() {"Header", "Trackpoint" & vbTab & "N40 26.00 W111 50.00" & vbTab & "2006-07-14 25:00:00 AM",
+                                              "Trackpoint" & vbTab & "N40 26.78 W111 50.10" & vbTab & "2006-07-14 09:00:00 AM",
                                               "Trackpoint" & vbTab & "N40 27.00 W111 51.00" & vbTab & "2006-07-14 10:00:00 AM"})
         Using boxes As New Dialogs
             boxes.Files.Enqueue(sLog)
