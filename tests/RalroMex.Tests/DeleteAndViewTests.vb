@@ -157,6 +157,7 @@ Public Class DeleteAndViewTests
         Click(resCode.fMain.btnDelete)
         Assert.Equal("From the light table only", sChoice)
         Assert.True(File.Exists(sA))
+        Assert.True(Cataloged(sA))
         Assert.Equal(New String() {"b.jpg"}, Cells())
     End Sub
 
