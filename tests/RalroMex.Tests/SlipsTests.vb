@@ -272,12 +272,22 @@ Public Class SlipsTests
     Public Sub SetupWizardStaysOnAPageUntilAnOptionAndAnExistingParentAreGiven()
         Dim fPages As New List(Of String)
         Using dialogs As New ButtonAnswers("OK", Sub(f)
+                                              ' A folder browser is cancelled, as a user may, which says nothing.
+                                              If Not TypeOf f Is frmSetup Then
+                                                  Press(f, "Cancel")
+                                                  Return
+                                              End If
                                               Dim fSetup As frmSetup = DirectCast(f, frmSetup)
                                               Press(fSetup, "Next >")
                                               Press(fSetup, "Next >")
                                               fPages.Add(fSetup.wizSetup.SelectedPage.Name)
+                                              fSetup.btnUseExisting.Checked = True
+                                              Press(fSetup, "Next >")
+                                              fSetup.btnImageFolder.PerformClick()
+                                              Press(fSetup, "< Back")
                                               fSetup.btnCreateNew.Checked = True
                                               Press(fSetup, "Next >")
+                                              fSetup.btnParentFolder.PerformClick()
                                               fSetup.lblParentFolder.Text = Path.Combine(Program.Root, "no-such-parent")
                                               Press(fSetup, "Next >")
                                               fPages.Add(fSetup.wizSetup.SelectedPage.Name)
