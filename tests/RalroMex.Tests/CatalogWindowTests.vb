@@ -68,6 +68,7 @@ Public Class CatalogWindowTests
         DP.DPDB.CreateKeyword("Osprey", "Raptors")
         Dim sText As String = Report(resCode.fMain.btnReportKeywords)
         Assert.Matches("Raptors\s+Osprey", sText)
+        Assert.Equal(sText, Report(resCode.fMain.btnReportKeywords))
     End Sub
 
     <Fact>
