@@ -243,11 +243,15 @@ Public Class StartTests
     <Fact>
     Public Sub MainWindowLoadListsShootsAndReadsSettings()
         Directory.CreateDirectory(Path.Combine(DP.dpSettings_Renamed.sShootDir, "2006-07-14 Heron"))
+        Directory.CreateDirectory(Path.Combine(DP.dpSettings_Renamed.sShootDir, "2006-07-15 St. Marks"))
+        Directory.CreateDirectory(Path.Combine(DP.dpSettings_Renamed.sSubmissionDir, "Audubon Mag. 2006"))
         SaveSetting(DP.dpLicense_Renamed.AppName, "Settings", "JPEG_RAW", "1")
         SaveSetting(DP.dpLicense_Renamed.AppName, "Settings", "image_backup_folder", "")
         Try
             Ui.ShowMain()
             Assert.Contains("2006-07-14 Heron", Ui.Links(resCode.fMain.cProjects.Groups(0)))
+            Assert.Contains("2006-07-15 St. Marks", Ui.Links(resCode.fMain.cProjects.Groups(0)))
+            Assert.Contains("Audubon Mag. 2006", Ui.Links(resCode.fMain.cProjects.Groups(1)))
             Assert.True(DP.dpSettings_Renamed.bJPEGRaw)
             Assert.True(resCode.fMain.btnViewJPEGRAW.Down)
             Assert.StartsWith("1 - ", resCode.fMain.btnPriority1.Caption)
