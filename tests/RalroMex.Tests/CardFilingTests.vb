@@ -463,6 +463,10 @@ Public Class CardFilingTests
             wiz.chkJPEG.Checked = True
             wiz.chkSubFolder.Checked = True
             wiz.txtSubFolder.Text = "converted"
+            ' Only a largest width is set.
+            wiz.chkResize.Checked = True
+            wiz.txtWidth.Text = "200"
+            wiz.txtHeight.Text = "0"
             PressWizard(wiz.wizConvertRaw, "Next >")
             PressWizard(wiz.wizConvertRaw, "Next >")
             PressWizard(wiz.wizConvertRaw, "Next >")
@@ -473,6 +477,9 @@ Public Class CardFilingTests
             Assert.True(wiz.IsDisposed)
         End Using
         Assert.Equal(2, Directory.GetFiles(Path.Combine(sDir, "converted")).Length)
+        Using bmp As New Bitmap(Path.Combine(sDir, "converted", "IMG_0002.jpg"))
+            Assert.Equal(New Size(200, 150), bmp.Size)
+        End Using
         Dim again As New frmConvertRaw
         Assert.True(again.chkSubFolder.Checked)
         Assert.Equal("converted", again.txtSubFolder.Text)
