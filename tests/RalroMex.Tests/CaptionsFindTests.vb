@@ -293,6 +293,10 @@ Public Class CaptionsFindTests
             Application.DoEvents()
             Assert.True(1 = resCode.fMain.ImgList.CellTotal, resCode.fMain.ImgList.CellTotal & " cells; " & String.Join(vbLf, Said(boxes)))
             Assert.Equal("IMG_0002.jpg", Path.GetFileName(imgCode.pubImages.GetImageObject(0).sFullPath))
+            ' An image file dropped on the keyword from another window gets it too.
+            Dim at As Point = tree.PointToScreen(New Point(node.Bounds.Left + 2, node.Bounds.Top + node.Bounds.Height \ 2))
+            Raise(tree, "OnDragDrop", New DragEventArgs(New DataObject(DataFormats.FileDrop, {Path.Combine(sDir, "IMG_0003.jpg")}), 0, at.X, at.Y, DragDropEffects.Copy, DragDropEffects.Copy))
+            Assert.Equal(New String() {"Wading birds"}, Cataloged(Path.Combine(sDir, "IMG_0003.jpg")).Meta.Keywords.Cast(Of imageDB.Keyword)().Select(Function(k) k.KeywordName).ToArray())
             Assert.Empty(Said(boxes))
         End Using
     End Sub
