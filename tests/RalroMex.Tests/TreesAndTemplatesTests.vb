@@ -51,6 +51,8 @@ Public Class TreesAndTemplatesTests
             Dim group As TreeListNode = tree.FindNodeByKeyID("Shorebirds")
             Assert.NotNull(group)
             Assert.Equal("0", CType(Row(GetType(imageDB.Keyword), "KeywordName", "Shorebirds"), imageDB.Keyword).KeywordGroup)
+            ' A category of the same name does not stand in the way.
+            DP.DPDB.CreateCategory("Sandpiper", "Sandpiper", "0")
             boxes.Files.Enqueue("Sandpiper")
             PickFromMenu(tree, group, 0) ' Add Keyword
             Assert.Equal("Shorebirds", CType(Row(GetType(imageDB.Keyword), "KeywordName", "Sandpiper"), imageDB.Keyword).KeywordGroup)
