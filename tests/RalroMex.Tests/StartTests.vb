@@ -412,6 +412,7 @@ Public Class StartTests
         Dim meta As imageDB.ImageMetaData = CType(Stored(GetType(imageDB.ImageMetaData), New BinaryOperator("FullPath", img.Meta.FullPath)), imageDB.ImageMetaData)
         Assert.Equal(40.4463, meta.GPS.GPSLatitude, 3)
         Assert.Equal(-111.835, meta.GPS.GPSLongitude, 3)
+        Assert.Equal(1, meta.GPS.lGPSAltitude.Denominator)
     End Sub
 
     <Fact>
