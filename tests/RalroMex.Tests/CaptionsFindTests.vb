@@ -175,6 +175,11 @@ Public Class CaptionsFindTests
             f.btnFind.PerformClick()
             f.btnDisplay.PerformClick()
             Assert.Contains("No images in found collection to display", Said(boxes).Single())
+            ' Clear drops the caption, so the next search finds the folder's other images too.
+            f.btnClear.PerformClick()
+            f.btnFind.PerformClick()
+            f.btnDisplay.PerformClick()
+            Assert.True(resCode.fMain.ImgList.CellTotal >= 3)
             f.Close()
         End Using
     End Sub
