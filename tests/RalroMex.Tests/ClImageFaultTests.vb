@@ -187,6 +187,7 @@ Public Class ClImageFaultTests
             Dim fBatch As New frmBatchCaption
             fBatch.Show()
             fBatch.ctlIPTCEdit.lblIPTCCity.Text = "Lima"
+            fBatch.ctlIPTCEdit.lblIPTCState.Text = "CLEAR"
             fBatch.btnApply.PerformClick()
             Assert.Equal("IPTC information written.", MainWindow.Said(boxes).Single().Split(": ".ToCharArray(), 2)(1).Trim())
             fBatch.Dispose()
@@ -194,6 +195,7 @@ Public Class ClImageFaultTests
         For Each sFile As String In Directory.GetFiles(Path.GetDirectoryName(sFirst), "*.jpg")
             Dim rec As imageDB.ImageMetaData = MainWindow.Record(sFile)
             Assert.Equal("Lima", rec.IPTC.City)
+            Assert.True(String.IsNullOrEmpty(rec.IPTC.State))
             Assert.Equal("Heron at dawn", rec.IPTC.Caption)
         Next
     End Sub
