@@ -610,7 +610,7 @@ Module winCode
         ' // Save as bmp file;
         I = 1
         If I Then
-            oIO.Save(sJpegDir, CType(6, ImageType))
+            oIO.Save(sJpegDir, Atalasoft.Imaging.Codec.ImageType.Bmp)
             ' // Change Wall paper;
             If SystemParametersInfo(SPI_SETDESKWALLPAPER, Convert.ToUInt16(0), sJpegDir, 3) Then
                 SetWallpaper = True
