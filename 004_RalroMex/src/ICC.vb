@@ -624,8 +624,6 @@ TRANSFORM_ERR:
     ''' </summary>
     Public Function iccJPEGProfile(ByRef estruct As imageDB.ImageMetaData) As String
 
-        Dim lReturn As Integer
-
         Dim iccMsg As New StringBuilder(12000)
 
         Dim ICCFile As String
