@@ -61,7 +61,6 @@ Public Module fileCode
 
     Private Declare Function SHBrowseForFolder Lib "shell32" (ByRef bi As BrowseInfo) As Integer
     Private Declare Function SHGetPathFromIDList Lib "shell32" (ByVal itemID As Integer, ByVal path As String) As Integer
-    Private Declare Function lstrcat Lib "kernel32" Alias "lstrcatA" (ByVal dest As String, ByVal src As String) As Integer
 
     Public bComputer As Boolean, bPrinter As Boolean, bFiles As Boolean
     Public bNotBelowDomain As Boolean, bEdit As Boolean, bAncestors As Boolean

@@ -252,14 +252,6 @@ namespace DevExpress.XtraBars {
 		public bool ShowNumbers;
 		public BarListItem() {strings.Changed += delegate {UpdateViews();};}
 		public Strings Strings {get {return strings;}}
-		/// <summary>One link for each string, captioned with it.</summary>
-		public BarItemLinkCollection ItemLinks {
-			get {
-				List<BarItemLink> links = new List<BarItemLink>();
-				foreach (string s in strings) links.Add(new BarItemLink(this, false, s));
-				return new BarItemLinkCollection(links);
-			}
-		}
 		internal override ToolStripItem CreateView(ViewPlace place) {
 			ToolStripDropDownItem view;
 			if (place == ViewPlace.Menu || place == ViewPlace.MenuBar) {
