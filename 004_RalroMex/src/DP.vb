@@ -1097,16 +1097,16 @@ done:
     ''' Duplicates are checked against the existing Strings, where new entries go.
     ''' </summary>
     Public Sub dpUniqueAdd(ByVal cList As DevExpress.XtraBars.BarListItem, ByVal sFolder As String)
-        Dim bill As Boolean
+        Dim bFound As Boolean
 
         For i As Integer = 0 To cList.Strings.Count - 1
             If cList.Strings(i) = sFolder Then
-                bill = True
+                bFound = True
                 Exit For
             End If
         Next
 
-        If bill = False Then
+        If bFound = False Then
             cList.Strings.Add(sFolder)
         End If
     End Sub
