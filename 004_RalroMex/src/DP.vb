@@ -1689,10 +1689,10 @@ done:
         backgroundCreatePreviewThread(sDir, False, -1, -1)
 
         If bRecurse Then
-            Dim bob As DirectoryInfo = New DirectoryInfo(sDir)
-            Dim dimples As DirectoryInfo
-            For Each dimples In bob.GetDirectories
-                CreateThumbnails(dimples.FullName, bRecurse)
+            Dim diFolder As DirectoryInfo = New DirectoryInfo(sDir)
+            Dim diSubFolder As DirectoryInfo
+            For Each diSubFolder In diFolder.GetDirectories
+                CreateThumbnails(diSubFolder.FullName, bRecurse)
             Next
         End If
     End Sub

@@ -37,7 +37,7 @@ Partial Class frmMain
 
         Try
             Dim SelNode As IPTxShTreeNode
-            Dim xx As IPTxMenuItem
+            Dim shellMenuItem As IPTxMenuItem
             SelNode = e.aSelectedNode
             ' Selecting the node first makes the right-clicked folder, not the previous selection,
             ' the current folder.
@@ -55,7 +55,7 @@ Partial Class frmMain
             dp_catalogFolderItemID = dp_printSFLItemID + 1
             dp_ReCatalogFolderItemID = dp_catalogFolderItemID + 1
 
-            For Each xx In e.aMenu.MenuItems()
+            For Each shellMenuItem In e.aMenu.MenuItems()
 
             Next
 
