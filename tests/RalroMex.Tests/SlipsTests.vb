@@ -133,6 +133,9 @@ Public Class SlipsTests
     ''' <summary>Types a name into a file dialog and saves, or cancels it for Nothing.</summary>
     Private Shared Sub SaveAs(ByVal f As Form, ByVal sName As String)
         Dim dlg As Object = Field(f, "owner")
+        ' Mono's file dialog draws the folder's image thumbnails on a thread that waits for this one, and closing the
+        ' dialog while it does so waits for that thread: let it finish first.
+        For i As Integer = 1 To 30 : Application.DoEvents() : Threading.Thread.Sleep(20) : Next
         If sName Is Nothing Then
             DirectCast(Field(dlg, "cancelButton"), Button).PerformClick()
         Else
