@@ -1329,9 +1329,6 @@ Public Class clImgView
 
                     If tmpImage.bHide Then
                         tmpCollection.RemoveAt(i)
-
-                    Else
-                        tmpImage.lDisplayIndex = i
                     End If
 
                 Next
