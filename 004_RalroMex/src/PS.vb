@@ -473,13 +473,12 @@ Module PSUtil
                                 .Quality = Conversion.lQuality
                             End With
                             psDoc.SaveAs(sTIFFFile, JPEGOptions)
-                        Case Submissions.DP_Image_Format.DP_TIFF_RGB, Submissions.DP_Image_Format.DP_TIFF_RGB_COMPRESSED, Submissions.DP_Image_Format.DP_TIFF_CMYK, Submissions.DP_Image_Format.DP_TIFF_CMYK_COMPRESSED
+                        Case Submissions.DP_Image_Format.DP_TIFF_RGB, Submissions.DP_Image_Format.DP_TIFF_RGB_COMPRESSED
                             Dim TIFFOptions As New Photoshop.TiffSaveOptions
-                            If Conversion.eFormat = Submissions.DP_Image_Format.DP_TIFF_CMYK OrElse Conversion.eFormat = Submissions.DP_Image_Format.DP_TIFF_CMYK_COMPRESSED Then psDoc.ChangeMode(Photoshop.PsChangeMode.psConvertToCMYK)
                             With TIFFOptions
                                 .EmbedColorProfile = True
                                 .Layers = False
-                                If Conversion.eFormat = Submissions.DP_Image_Format.DP_TIFF_RGB OrElse Conversion.eFormat = Submissions.DP_Image_Format.DP_TIFF_CMYK Then
+                                If Conversion.eFormat = Submissions.DP_Image_Format.DP_TIFF_RGB Then
                                     .ImageCompression = Photoshop.PsTiffEncodingType.psNoTIFFCompression
                                 Else
                                     .ImageCompression = Photoshop.PsTiffEncodingType.psTiffLZW

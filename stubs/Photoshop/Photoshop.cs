@@ -15,7 +15,6 @@ using System.Windows.Forms;
 
 namespace Photoshop
 {
-    public enum PsChangeMode { psConvertToCMYK = 3 }
     public enum PsDialogModes { psDisplayAllDialogs = 1, psDisplayNoDialogs = 3 }
     public enum PsFormatOptionsType { psStandardBaseline = 1 }
     public enum PsResampleMethod { psBicubic = 4 }
@@ -193,9 +192,6 @@ namespace Photoshop
             bitmap.Dispose();
             bitmap = next;
         }
-
-        // GDI+ holds no CMYK pixels, so the stand-in keeps the image as it is.
-        public void ChangeMode(PsChangeMode destinationMode) { }
 
         public void SaveAs(string path, object options)
         {
