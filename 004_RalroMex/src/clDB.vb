@@ -86,9 +86,9 @@ Public Class clDB
 
     Friend Function ListFolder(ByVal sFolder As String) As XPCollection
         Try
-            ' Matches every FullPath that starts with sFolder. This covers subfolders and any
-            ' sibling folder whose name begins with the same text.
-            Dim uniFirst As New BinaryOperator("FullPath", sFolder & "%", BinaryOperatorType.Like)
+            ' Matches every FullPath under sFolder, subfolders included. The separator keeps a
+            ' sibling folder whose name begins with the same text out.
+            Dim uniFirst As New BinaryOperator("FullPath", sFolder & Path.DirectorySeparatorChar & "%", BinaryOperatorType.Like)
             Dim collection As XPCollection = New XPCollection(DPDB.dbSession, GetType(imageDB.ImageMetaData), uniFirst)
             Return collection
         Catch ex As Exception
@@ -104,7 +104,7 @@ Public Class clDB
         Try
             ' Uses the same prefix match as ListFolder. Each entry is deleted and saved one at a
             ' time.
-            Dim uniFirst As New BinaryOperator("FullPath", sFolder & "%", BinaryOperatorType.Like)
+            Dim uniFirst As New BinaryOperator("FullPath", sFolder & Path.DirectorySeparatorChar & "%", BinaryOperatorType.Like)
             Dim collection As XPCollection = New XPCollection(DPDB.dbSession, GetType(imageDB.ImageMetaData), uniFirst)
             If collection.Count > 0 Then
                 Dim ImageMeta As imageDB.ImageMetaData

@@ -236,6 +236,11 @@ Public Class CatalogWindowTests
         Directory.CreateDirectory(sOld)
         Directory.CreateDirectory(sNew)
         Directory.SetLastWriteTime(sOld, Now.AddDays(-60))
+        Dim gone As New imageDB.ImageMetaData(DP.DPDB.dbSession) With {.FullPath = Path.Combine(sOld, "a.jpg")}
+        gone.Save()
+        ' A folder whose name begins with the deleted one's keeps its catalog rows.
+        Dim kept As New imageDB.ImageMetaData(DP.DPDB.dbSession) With {.FullPath = Path.Combine(sOld & "-b", "b.jpg")}
+        kept.Save()
         SaveSetting(DP.dpLicense_Renamed.AppName, "Settings", "image_backup_folder", sArchives)
         SaveSetting(DP.dpLicense_Renamed.AppName, "Settings", "BackupDays", "30")
         Using boxes As New Dialogs
@@ -244,6 +249,8 @@ Public Class CatalogWindowTests
         End Using
         Assert.False(Directory.Exists(sOld))
         Assert.Equal(New String() {"card-today"}, Ui.Links(resCode.fMain.cProjects.Groups(2)))
+        Assert.Null(StartTests.Stored(GetType(imageDB.ImageMetaData), New BinaryOperator("FullPath", gone.FullPath)))
+        Assert.NotNull(StartTests.Stored(GetType(imageDB.ImageMetaData), New BinaryOperator("FullPath", kept.FullPath)))
     End Sub
 
     <Fact>
