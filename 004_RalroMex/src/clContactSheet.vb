@@ -265,7 +265,8 @@ Public Class clContactSheet
                 Next
 
                 ' Marginal header and footer bricks are repeated by the printing system on every
-                ' page, so they are drawn once after the grid.
+                ' page, so they are drawn once after the grid; the printing system puts each page's
+                ' number in them.
                 If tPrintTemplate.bHeader Then
                     If tPrintTemplate.PageTitle <> "" Then
                         Dim sPageTitle As String = TextReplace(tPrintTemplate.PageTitle, p, ccount, printImages.Count)
@@ -318,7 +319,7 @@ Public Class clContactSheet
         iCleft = 0
 
         Dim uBox As DevExpress.XtraPrinting.PageInfoBrick
-        uBox = gr.DrawPageInfo(DevExpress.XtraPrinting.PageInfo.None, sFooter, Color.Blue, New System.Drawing.RectangleF(iCleft, 0.0!, iStr, gr.MeasureString(sFooter).Height), DevExpress.XtraPrinting.BorderSide.None)
+        uBox = gr.DrawPageInfo(DevExpress.XtraPrinting.PageInfo.Number, sFooter, Color.Blue, New System.Drawing.RectangleF(iCleft, 0.0!, iStr, gr.MeasureString(sFooter).Height), DevExpress.XtraPrinting.BorderSide.None)
         uBox.Alignment = DevExpress.XtraPrinting.BrickAlignment.Center
         uBox.LineAlignment = DevExpress.XtraPrinting.BrickAlignment.Center
         uBox.AutoWidth = True
@@ -350,7 +351,7 @@ Public Class clContactSheet
         ' uses the current culture's long date format.
         sNew = Replace(tString, "#DATE#", Format(Date.Now, "D"))
         sNew = Replace(sNew, "#USER#", dpLicense_Renamed.UserName)
-        sNew = Replace(sNew, "#PAGE#", Format(iPageNumber))
+        sNew = Replace(sNew, "#PAGE#", "{0}")
         sNew = Replace(sNew, "#PAGETOTAL#", Format(iPageTotal))
         sNew = Replace(sNew, "#TOTAL#", CStr(iCount))
         Return sNew
@@ -369,7 +370,7 @@ Public Class clContactSheet
         gr.Modifier = DevExpress.XtraPrinting.BrickModifier.MarginalHeader
 
         ' draw the box for the page info the title
-        PageDateBox = gr.DrawPageInfo(DevExpress.XtraPrinting.PageInfo.None, sFooter, Color.Black, New System.Drawing.RectangleF(0.0!, 0.0!, 0.0!, gr.Font.Height), DevExpress.XtraPrinting.BorderSide.None)
+        PageDateBox = gr.DrawPageInfo(DevExpress.XtraPrinting.PageInfo.Number, sFooter, Color.Black, New System.Drawing.RectangleF(0.0!, 0.0!, 0.0!, gr.Font.Height), DevExpress.XtraPrinting.BorderSide.None)
 
         ' align it properly
         PageDateBox.Alignment = DevExpress.XtraPrinting.BrickAlignment.Center

@@ -1,7 +1,7 @@
 // Stand-in for DevExpress.XtraPrinting (PrintingSystem, BrickGraphics, bricks, PrintableComponentLink):
 // BrickGraphics records the bricks a program draws, in document units (1/300 inch) unless PageUnit says
 // otherwise; End() lays the detail bricks out on pages and repeats the marginal header and footer on
-// each page. The pages are previewed with PrintPreviewDialog and printed through a PrintDocument; where
+// each page, a page-info brick with that page's number. The pages are previewed with PrintPreviewDialog and printed through a PrintDocument; where
 // no printer is installed (PrintDocument cannot run then) the preview shows the same pages in a form.
 using System;
 using System.Collections.Generic;
@@ -26,9 +26,10 @@ namespace DevExpress.XtraPrinting {
 	public enum BorderSide {
 		None
 	}
-	/// <summary>What a page-info brick shows besides its format text (only the text itself here).</summary>
+	/// <summary>What a page-info brick shows besides its format text: Number puts the page's number in its {0}.</summary>
 	public enum PageInfo {
-		None
+		None,
+		Number
 	}
 
 	public class BrickStringFormat {
@@ -63,6 +64,14 @@ namespace DevExpress.XtraPrinting {
 		public BrickAlignment Alignment {get; set;}
 		public BrickAlignment LineAlignment {get; set;}
 		public bool AutoWidth {get; set;}
+		internal PageInfo PageInfo {get; set;}
+		/// <summary>The brick as it stands on the page of that number.</summary>
+		internal Brick ForPage(int number) {
+			if(PageInfo != PageInfo.Number) return this;
+			PageInfoBrick copy = (PageInfoBrick)MemberwiseClone();
+			copy.Text = Text.Replace("{0}", number.ToString());
+			return copy;
+		}
 	}
 	public class ImageBrick : Brick {
 		public Image Image {get; set;}
@@ -181,6 +190,7 @@ namespace DevExpress.XtraPrinting {
 		}
 		public PageInfoBrick DrawPageInfo(PageInfo pageInfo, string format, Color foreColor, RectangleF rect, BorderSide sides) {
 			PageInfoBrick brick = new PageInfoBrick();
+			brick.PageInfo = pageInfo;
 			brick.Text = format;
 			brick.Font = Font;
 			brick.ForeColor = foreColor;
@@ -262,10 +272,17 @@ namespace DevExpress.XtraPrinting {
 			float headerHeight = 0;
 			foreach(Brick brick in header) headerHeight = Math.Max(headerHeight, brick.Rect.Bottom);
 			foreach(Page page in Pages) {
-				foreach(Brick brick in header) page.Items.Add(new KeyValuePair<Brick, RectangleF>(brick, Marginal(brick, left, top - headerHeight, width)));
+				foreach(Brick brick in header) AddMarginal(page, OnPage(brick, page), left, top - headerHeight, width);
 				foreach(Brick brick in Graph.Bricks)
-					if(brick.Modifier == BrickModifier.MarginalFooter) page.Items.Add(new KeyValuePair<Brick, RectangleF>(brick, Marginal(brick, left, top + height, width)));
+					if(brick.Modifier == BrickModifier.MarginalFooter) AddMarginal(page, OnPage(brick, page), left, top + height, width);
 			}
+		}
+		static Brick OnPage(Brick brick, Page page) {
+			PageInfoBrick info = brick as PageInfoBrick;
+			return info != null ? info.ForPage(page.Index + 1) : brick;
+		}
+		static void AddMarginal(Page page, Brick brick, float left, float top, float width) {
+			page.Items.Add(new KeyValuePair<Brick, RectangleF>(brick, Marginal(brick, left, top, width)));
 		}
 		static RectangleF Marginal(Brick brick, float left, float top, float width) {
 			RectangleF rect = brick.Rect;

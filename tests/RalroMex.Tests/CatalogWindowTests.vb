@@ -11,7 +11,7 @@ Public Class CatalogWindowTests
     End Sub
 
     ''' <summary>The text of the pages in a report preview.</summary>
-    Private Shared Function PreviewText(ByVal f As Form) As String
+    Friend Shared Function PreviewText(ByVal f As Form) As String
         Const flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
         Dim ps As Object = f.GetType().GetField("printingSystem", flags).GetValue(f)
         Dim sText As New Text.StringBuilder

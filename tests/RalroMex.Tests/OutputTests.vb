@@ -88,15 +88,20 @@ Public Class OutputTests
         Dim sFirst As String = Program.CopyData("IMG_0001.jpg", "proof")
         Program.CopyData("IMG_0001.jpg", "proof", "IMG_0002.jpg")
         MainWindow.ShowFolder(Path.GetDirectoryName(sFirst))
-        Dim sPreview As String = ""
+        ' A template of one image a page, whose title numbers the pages.
+        Dim sTemplate As String = Path.Combine(Program.Root, "templates", "print", "One a page.prt")
+        File.WriteAllText(sTemplate, "[" & DP.dpLicense_Renamed.AppName & "]" & vbLf & "Name=One a page" & vbLf & "ImagesAcross=1" & vbLf & "ImagesDown=1" & vbLf & "PageTitle=Page #PAGE# of #PAGETOTAL#" & vbLf)
+        Dim sPreview As String = "", sText As String = ""
         Using boxes As New MessageBoxes, closer As New Timer With {.Interval = 200}
             Ui.Click(resCode.fMain.btnPrintProofSheets)
+            File.Delete(sTemplate)
             Dim fPrint As frmPrintDialog = Application.OpenForms.OfType(Of frmPrintDialog)().Single(Function(f) f.Visible)
             Assert.Equal(New String() {"IMG_0001.jpg", "IMG_0002.jpg"}, fPrint.lstPrintImages.Items.Cast(Of String)().ToArray())
+            fPrint.lstTemplates.SelectedItem = "One a page"
             ' The preview is a dialog (the page form: no printer here); closed as a user would.
             AddHandler closer.Tick, Sub()
                                         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
-                                            If f.Modal AndAlso f.Text = "Print preview" Then sPreview = f.Text : f.Close()
+                                            If f.Modal AndAlso f.Text = "Print preview" Then sPreview = f.Text : sText = CatalogWindowTests.PreviewText(f) : f.Close()
                                         Next
                                     End Sub
             closer.Start()
@@ -105,5 +110,7 @@ Public Class OutputTests
             Assert.Empty(MainWindow.Said(boxes))
         End Using
         Assert.Equal("Print preview", sPreview)
+        Assert.Contains("Page 1 of 2", sText)
+        Assert.Contains("Page 2 of 2", sText)
     End Sub
 End Class
