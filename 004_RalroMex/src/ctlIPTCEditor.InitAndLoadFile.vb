@@ -191,7 +191,7 @@ Partial Public Class ctlIPTCEditor
             'Trap the next tab index on the form
 
             If (TypeOf Me.Controls.Item(j) Is System.Windows.Forms.Label) Or (TypeOf Me.Controls.Item(j) Is System.Windows.Forms.TextBox) Then
-              EditControl(CType(Me.Controls.Item(j), System.Windows.Forms.ComboBox), txtEdit.Text)
+              EditControlLabel(Me.Controls.Item(j), txtEdit.Text)
             Else
               Me.Controls.Item(j).Focus()
 
