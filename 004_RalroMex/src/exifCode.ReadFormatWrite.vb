@@ -257,9 +257,10 @@ ErrHand:
         t2 = -256
 
         ' Only the low byte survives the mask, since 511 And 767 is 255, and it is moved up by one
-        ' byte. The high byte is moved down. For example, 258 (bytes 01 02) gives 2*256 + 1 = 513.
-        C2 = (sIn And B3) * 256 '256
-        C3 = (sIn And t2) \ 256 '1
+        ' byte, its top bit becoming the sign. The high byte is moved down. For example, 258 (bytes
+        ' 01 02) gives 2*256 + 1 = 513, and -32767 (bytes 80 01) gives 1*256 + 128 = 384.
+        C2 = (sIn And B3 And 127) * 256 - (sIn And 128) * 256 '256
+        C3 = ((sIn And t2) \ 256) And 255 '1
 
         B5 = C2 + C3
         Return B5
