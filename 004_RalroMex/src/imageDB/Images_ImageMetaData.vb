@@ -464,9 +464,9 @@ Namespace imageDB
             dbUtilities.TrimData(Me)
         End Sub
 
-        Public Function Copy() As IPTCData
-            Dim data As IPTCData
-            data = CType(Me.MemberwiseClone(), IPTCData)
+        Public Function Copy() As EXIFData
+            Dim data As EXIFData
+            data = CType(Me.MemberwiseClone(), EXIFData)
             Return data
         End Function
 
