@@ -280,6 +280,7 @@ Partial Class frmMain
 
                         Catch ex As Exception
                             dpEx(ex, "Unable to move directory: " & sFolder & " to: " & sTarget, True)
+                            Continue For
                         End Try
 
                         xcFolderImages = DP.DPDB.ListFolder(sFolder)
