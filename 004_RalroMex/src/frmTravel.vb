@@ -231,6 +231,9 @@ Err_Handler:
 				If fInfo.lCount > 0 Then lDoIt = MsgBox("About to Move " & Format(fInfo.lCount, "###,##0") & " files containing " & Format(fInfo.lbytes, "###,###,###,000") & " bytes from: " & .readFolder("Notebook") & " to: " & .readFolder("Server") & ". Do you want to continue?", MsgBoxStyle.YesNo) Else MsgBox("No images found in the travel location to move to your File Cabinet.") : Exit Sub
 				If lDoIt = MsgBoxResult.No Then Exit Sub
 
+				bAsked = False
+				bRenameOnConflict = False
+
 				System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
 
 				pCommand = "Sync"

@@ -266,13 +266,13 @@ Public Class CatalogWindowTests
     End Sub
 
     ''' <summary>Travel &amp; Return as its menu item opens it after the Pro check, with the server and notebook folders typed in.</summary>
-    Private Shared Sub Travel(ByVal boxes As Dialogs, ByVal sServer As String, ByVal sNotebook As String, ByVal btn As Func(Of frmTravel, Button))
+    Private Shared Sub Travel(ByVal boxes As Dialogs, ByVal sServer As String, ByVal sNotebook As String, ByVal btn As Func(Of frmTravel, Button), Optional ByVal bCopy As Boolean = True)
         boxes.Seen.Clear()
         boxes.OnForm = Sub(f)
                            Dim fTravel As frmTravel = CType(f, frmTravel)
                            fTravel.txtServerFolder.Text = sServer
                            fTravel.txtNotebookFolder.Text = sNotebook
-                           fTravel.chkCopyReturn.Checked = True
+                           fTravel.chkCopyReturn.Checked = bCopy
                            btn(fTravel).PerformClick()
                            fTravel.btnClose.PerformClick()
                        End Sub
@@ -299,6 +299,26 @@ Public Class CatalogWindowTests
             Assert.Contains("About to Copy 1 files", boxes.Texts(2))
         End Using
         Assert.True(File.Exists(Path.Combine(sServer, "Birds", "Herons", "IMG_0100.jpg")))
+    End Sub
+
+    <Fact>
+    Public Sub ReturnByMovingAsksAgainAboutAConflictAnsweredInAnEarlierReturn()
+        Dim sServer As String = Path.Combine(Program.Root, "server-back"), sNotebook As String = Path.Combine(Program.Root, "notebook-back")
+        Dim sFiled As String = Program.CopyData("IMG_0001.jpg", "server-back", "IMG_0100.jpg")
+        Dim sTaken As String = Program.CopyData("IMG_0001.jpg", "notebook-back", "IMG_0100.jpg")
+        File.SetLastWriteTimeUtc(sFiled, File.GetLastWriteTimeUtc(sTaken).AddHours(1)) ' the server's file is newer: a conflict
+        Using boxes As New Dialogs
+            For Each answer As DialogResult In New DialogResult() {DialogResult.Yes, DialogResult.Yes, DialogResult.No} ' copy, rename, keep the File Cabinet
+                boxes.Answers.Enqueue(answer)
+            Next
+            Travel(boxes, sServer, sNotebook, Function(f) f.btnSync)
+            For Each answer As DialogResult In New DialogResult() {DialogResult.Yes, DialogResult.No, DialogResult.No} ' move, skip, keep the File Cabinet
+                boxes.Answers.Enqueue(answer)
+            Next
+            Travel(boxes, sServer, sNotebook, Function(f) f.btnSync, False)
+            Assert.Equal(2, boxes.Texts.Where(Function(t) t.Contains("already exists")).Count())
+        End Using
+        Assert.True(File.Exists(sTaken))
     End Sub
 
     <Fact>
