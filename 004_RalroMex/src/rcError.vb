@@ -1,14 +1,14 @@
 Friend Module rcError
     ''' <summary>
-    ''' A code packs four fields: bit 27 flags a specific code, then the component field, a reserved
-    ''' nibble, and the error ID in the low 16 bits. Mask with cdERROR_ERRORID_MASK before comparing
+    ''' A code packs four fields: bit 31 flags a specific code, then the component field, a reserved
+    ''' byte, and the error ID in the low 16 bits. Mask with cdERROR_ERRORID_MASK before comparing
     ''' against the generic codes below. For example, &amp;H2000022 And &amp;HFFFF gives &amp;H22
     ''' (cdFIE_NOT_FOUND), and &amp;H2000022 And cdERROR_COMPONENTID_MASK gives &amp;H2000000
     ''' (cdERROR_SDK_COMPONENTID).
     ''' </summary>
-    Public Const cdERROR_ISSPECIFIC_MASK As Integer = &H8000000
-    Public Const cdERROR_COMPONENTID_MASK As Integer = &H7F00000
-    Public Const cdERROR_RESERVED_MASK As Integer = &HF0000
+    Public Const cdERROR_ISSPECIFIC_MASK As Integer = &H80000000
+    Public Const cdERROR_COMPONENTID_MASK As Integer = &H7F000000
+    Public Const cdERROR_RESERVED_MASK As Integer = &HFF0000
     Public Const cdERROR_ERRORID_MASK As Integer = &HFFFF
     ''' <summary>
     ''' Component IDs are combined with an error ID rather than used alone. Their low 16 bits are

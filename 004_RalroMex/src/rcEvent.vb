@@ -1,8 +1,8 @@
 Friend Module rcEvent
     ''' <summary>
-    ''' Event codes use the same layout as error codes, except that the &amp;HF0000 nibble holds
-    ''' severity. For &amp;H20005, cdEVENT_SEVERITY gives &amp;H20000 (warning) and cdEVENT_EVENTID
-    ''' gives 5 (cdEVENT_CONNECTION_TIME_OUT).
+    ''' Event codes hold a specific flag, a reserved field and, in the &amp;HF0000 nibble, the
+    ''' severity above the event ID in the low 16 bits. For &amp;H20005, cdEVENT_SEVERITY gives
+    ''' &amp;H20000 (warning) and cdEVENT_EVENTID gives 5 (cdEVENT_CONNECTION_TIME_OUT).
     ''' </summary>
     Public Const cdEVENT_ISSPECIFIC_MASK As Integer = &H8000000
     Public Const cdEVENT_RESERVED_MASK As Integer = &H7F00000
