@@ -149,7 +149,7 @@ Public Class dpWorkspace
             ' The TiffDecoder path is taken for every extension other than .tif and .tiff, and
             ' Load sends .dng here. Files named .tif or .tiff are opened with the file-path
             ' AtalaImage constructor. Return codes are 0 ok, -203 not a TIFF, -101 decode
-            ' failed and -102 no image.
+            ' failed, -102 no image and -202 when opening throws.
             If LCase(Path.GetExtension(sFileName)) <> ".tif" AndAlso LCase(Path.GetExtension(sFileName)) <> ".tiff" Then
 
 
@@ -233,6 +233,7 @@ Public Class dpWorkspace
 
         Catch iBad As Exception
             Call DP.dpEx(iBad, "General exception reading tiff file: " & sFileName, False)
+            Return -202
 
         End Try
 
