@@ -394,10 +394,13 @@ READ_ERR:
             Case "Proof"
                 ' Proofing applies only to monitor output. The configured printer profile becomes
                 ' the proof profile and the monitor profile the output. For other output types the
-                ' output profile is left as the first Select set it.
+                ' profile the first Select chose becomes the output when its file exists, as under
+                ' ICC.
                 If useProfiles.outputType = "Monitor" Then
                     If System.IO.File.Exists(dpSettings_Renamed.sICC_PRINTER) Then useProfiles.proofProfile = dpSettings_Renamed.sICC_PRINTER Else useProfiles.proofProfile = ""
                     If System.IO.File.Exists(sPrinterProfile) Then useProfiles.outputProfile = sPrinterProfile Else Return 0
+                ElseIf System.IO.File.Exists(sPrinterProfile) Then
+                    useProfiles.outputProfile = sPrinterProfile
                 End If
         End Select
 
