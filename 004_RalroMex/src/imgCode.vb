@@ -1109,8 +1109,8 @@ vbErrorHandler:
     End Sub
 
     ''' <summary>
-    ''' One call loads, rotates and re-saves the file in place as JPEG, whatever its original
-    ''' format.
+    ''' One call loads, rotates and re-saves the file in place with the given encoder, a JPEG one
+    ''' at iSaveQuality.
     ''' </summary>
     Public Function imgFileRotate(ByVal sFileName As String, ByVal lAmount As Integer, ByVal gPreviewFormat As ImageEncoder, ByVal iSaveQuality As Integer)
         ' A single workspace is reused by every call and keeps the last image loaded, so calls
@@ -1135,7 +1135,8 @@ vbErrorHandler:
                 Case 270, -90
                     imgLoadControl.Rotate(270)
             End Select
-            imgLoadControl.Save(sFileName, Atalasoft.Imaging.Codec.ImageType.Jpeg)
+            If TypeOf gPreviewFormat Is JpegEncoder Then gPreviewFormat = New JpegEncoder(iSaveQuality)
+            imgLoadControl.Save(sFileName, gPreviewFormat)
 
             fTemp = New IO.FileInfo(sFileName)
             If fTemp.LastWriteTime < fNew.LastWriteTime Then

@@ -244,6 +244,11 @@ Public Class GlyphsAndRawTests
             Assert.Equal(90, Cataloged(Path.Combine(sDir, "IMG_0001.jpg")).Rotation)
             Ui.Click(Slideshow().btnBarRotateRight)
             Assert.Equal(0, Cataloged(Path.Combine(sDir, "IMG_0001.jpg")).Rotation)
+            ' The turned preview is written at the quality the slideshow asks, 70: its first
+            ' quantizer is 10 (8 at 75).
+            Dim b As Byte() = File.ReadAllBytes(imgCode.imgPreviewPath(Path.Combine(sDir, "IMG_0001.jpg")))
+            Dim iDqt As Integer = Enumerable.Range(0, b.Length - 1).First(Function(i) b(i) = &HFF AndAlso b(i + 1) = &HDB)
+            Assert.Equal(10, CInt(b(iDqt + 5)))
             boxes.AssertNone()
         End Using
     End Sub
