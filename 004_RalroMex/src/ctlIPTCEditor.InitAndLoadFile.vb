@@ -470,6 +470,7 @@ Partial Public Class ctlIPTCEditor
       If eResult = Windows.Forms.DialogResult.OK Then SaveToFile(oFD.FileName)
 
     Catch ex As System.Exception
+      DP.dpEx(ex, "Failed to save IPTC template: " & oFD.FileName, True)
       Exit Function
     End Try
   End Function

@@ -156,10 +156,19 @@ Public Class CardFilingTests
     <Fact>
     Public Sub LoadCardMovesIntoAnExistingShootWithACustomCaption()
         Dim sCard As String = Card("card-move", "IMG_0001.jpg")
+        Dim sSaid As New List(Of String)
         Dim typeCaption As Action(Of Form) = Sub(f)
                                                  AllControls(f).First(Function(c) c.Name = "txtIPTCCaption").Text = "Egret fishing"
+                                                 ' Saving a template where its folder can't be made says so.
+                                                 Using said As New MessageBoxes
+                                                     Answers.Press("Save ...")(f)
+                                                     sSaid.AddRange(said.Texts)
+                                                 End Using
                                                  Answers.Press("OK")(f)
                                              End Sub
+        Dim sIPTCTemplates As String = Path.Combine(Program.Root, "templates", "IPTC")
+        Directory.CreateDirectory(Path.GetDirectoryName(sIPTCTemplates))
+        File.WriteAllText(sIPTCTemplates, "not a folder")
         Using boxes As New Answers(typeCaption)
             ClickMenu("Load Card")
             Dim wiz As frmLoadCardWiz = resCode.fMain.fGetPhotos
@@ -175,6 +184,8 @@ Public Class CardFilingTests
             PressWizard(wiz.wizLoadCard, "Start")
             Assert.Single(boxes.Texts) ' the caption window
         End Using
+        File.Delete(sIPTCTemplates)
+        Assert.Contains("Failed to save IPTC template", sSaid.Single())
         Dim sLoaded As String = Path.Combine(Program.Root, "shoots", "Egrets", "IMG_0001.jpg")
         Assert.Empty(Names(sCard))
         Dim img As New clImage
