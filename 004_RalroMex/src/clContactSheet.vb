@@ -71,7 +71,7 @@ Public Class clContactSheet
     End Function
 
     Friend Function PrintContactSheet(ByVal tPrintTemplate As PrintTemplate, ByVal cPreview As Atalasoft.Imaging.WinControls.WorkspaceViewer, ByVal iccRequest As imgCode.imgDisplayInfo) As Boolean
-        Dim iresult As Int32, ifont As Drawing.Font, left As Int32, top As Int32, bRet As Boolean, x As Single, y As Single, ccount As Int32, b As Boolean, p As Int32
+        Dim iresult As Int32, ifont As Drawing.Font, left As Int32, top As Int32, bRet As Boolean, x As Single, y As Single, ccount As Int32, b As Boolean
         Dim img0 As clImage
         Dim u, pageHeight, pageWidth, imagesPerPage, iHeaderHeight, clientHeight, intColCount, intRowCount As Int32
         Dim v As Single
@@ -269,7 +269,7 @@ Public Class clContactSheet
                 ' number in them.
                 If tPrintTemplate.bHeader Then
                     If tPrintTemplate.PageTitle <> "" Then
-                        Dim sPageTitle As String = TextReplace(tPrintTemplate.PageTitle, p, ccount, printImages.Count)
+                        Dim sPageTitle As String = TextReplace(tPrintTemplate.PageTitle, ccount, printImages.Count)
                         PrintPageTitle(ps.Graph, fBox, sPageTitle)
                     End If
                 End If
@@ -277,7 +277,7 @@ Public Class clContactSheet
 
                 If tPrintTemplate.bHeader Then
                     If tPrintTemplate.PageFooter <> "" Then
-                        Dim sFooter As String = TextReplace(tPrintTemplate.PageFooter, p, ccount, printImages.Count)
+                        Dim sFooter As String = TextReplace(tPrintTemplate.PageFooter, ccount, printImages.Count)
                         PrintPageFooter(ps.Graph, ifont, sFooter)
                     End If
                 End If
@@ -345,7 +345,7 @@ Public Class clContactSheet
 
     End Sub
 
-    Private Function TextReplace(ByVal tString As String, ByVal iPageNumber As Int32, ByVal iPageTotal As Int32, ByVal iCount As Int32) As String
+    Private Function TextReplace(ByVal tString As String, ByVal iPageTotal As Int32, ByVal iCount As Int32) As String
         Dim sNew As String
         ' VB Replace is case-sensitive by default, so placeholders must be upper case. The date
         ' uses the current culture's long date format.

@@ -1,8 +1,9 @@
 // Stand-in for DevExpress.XtraPrinting (PrintingSystem, BrickGraphics, bricks, PrintableComponentLink):
 // BrickGraphics records the bricks a program draws, in document units (1/300 inch) unless PageUnit says
 // otherwise; End() lays the detail bricks out on pages and repeats the marginal header and footer on
-// each page, a page-info brick with that page's number. The pages are previewed with PrintPreviewDialog and printed through a PrintDocument; where
-// no printer is installed (PrintDocument cannot run then) the preview shows the same pages in a form.
+// each page, a page-info brick with that page's number. The pages are previewed with PrintPreviewDialog
+// and printed through a PrintDocument; where no printer is installed (PrintDocument cannot run then) the
+// preview shows the same pages in a form.
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
@@ -272,16 +273,14 @@ namespace DevExpress.XtraPrinting {
 			float headerHeight = 0;
 			foreach(Brick brick in header) headerHeight = Math.Max(headerHeight, brick.Rect.Bottom);
 			foreach(Page page in Pages) {
-				foreach(Brick brick in header) AddMarginal(page, OnPage(brick, page), left, top - headerHeight, width);
+				foreach(Brick brick in header) AddMarginal(page, brick, left, top - headerHeight, width);
 				foreach(Brick brick in Graph.Bricks)
-					if(brick.Modifier == BrickModifier.MarginalFooter) AddMarginal(page, OnPage(brick, page), left, top + height, width);
+					if(brick.Modifier == BrickModifier.MarginalFooter) AddMarginal(page, brick, left, top + height, width);
 			}
 		}
-		static Brick OnPage(Brick brick, Page page) {
-			PageInfoBrick info = brick as PageInfoBrick;
-			return info != null ? info.ForPage(page.Index + 1) : brick;
-		}
 		static void AddMarginal(Page page, Brick brick, float left, float top, float width) {
+			PageInfoBrick info = brick as PageInfoBrick;
+			if(info != null) brick = info.ForPage(page.Index + 1);
 			page.Items.Add(new KeyValuePair<Brick, RectangleF>(brick, Marginal(brick, left, top, width)));
 		}
 		static RectangleF Marginal(Brick brick, float left, float top, float width) {
